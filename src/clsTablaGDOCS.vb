@@ -1,7 +1,7 @@
 Public Class clsTablaGDOCS
 
     'Datos de conexión
-    Private lcl_ConnectionString As String = "uid=usr_app;pwd=CONTRASEÑA_AQUI;database=rd083bd02;language=Español;network=DBMSSOCN;address=servidor.example,8058;"
+    Private lcl_ConnectionString As String = sConexion
     Private lcl_Tabla As String = "GDOCS"
     Private lcl_DireccionDatos As String = ""
     Private lcl_ProveedorDeDatos As String = ""

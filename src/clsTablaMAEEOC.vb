@@ -1,7 +1,7 @@
 Public Class clsTablaMAEEOC
 
     'Variables de ruteo a la base de datos
-    Private lcl_ConnectionString As String = "uid=<usuario>;pwd=<contraseña>;database=rd083bd02;language=Español;network=DBMSSOCN;address=db.example,8058;"
+    Private lcl_ConnectionString As String = sConexion
     Private lcl_Tabla As String = "MAEEOC"
     Private lcl_DireccionDatos As String = "" 'Puede ser Ruta UNC, una direccion ip accesible ó el mismo de la instancia SQL
     Private lcl_ProveedorDeDatos As String = "" 'Esta varible es para la compatibiblidad con el codigo anterior

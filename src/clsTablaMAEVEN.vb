@@ -3,7 +3,7 @@ Imports System.Data.OleDb
 Public Class clsTablaMAEVEN
 #Region "Variables"
 
-    Private lcl_ConnectionString As String = "uid=YOUR_USER;pwd=YOUR_PASSWORD;database=rd083bd02;language=Español;network=DBMSSOCN;address=db.example,8058;"
+    Private lcl_ConnectionString As String = sConexion
     Private lcl_Tabla As String = "MAEVEN"
     Private lcl_DireccionDatos As String = ""
     Private lcl_ParametrosConexion As String

@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class clsTablaTABBO
 
-    Private lcl_ConnectionString As String = "uid=USUARIO;pwd=CONTRASEÑA;database=rd083bd02;language=Español;network=DBMSSOCN;address=db.servidor.example,8058;"
+    Private lcl_ConnectionString As String = sConexion
 
     Private lcl_Tabla As String = "TABBO"               'Tabla principal asociada
     Private lcl_DireccionDatos As String = ""           'Comprobar que la direcion de datos tenga un valor

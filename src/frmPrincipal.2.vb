@@ -169,8 +169,8 @@ Partial Public Class frmPrincipal
         With oTablaGDOCS.Parametros
             ' DbType.Date sends only the date part of the pickers, and both ends of the range are
             ' inclusive.
-            .Add(New SqlClient.SqlParameter With {.ParameterName = "FechaInicial", .DbType = DbType.Date, .Value = dtGuiasFInicial.Value})
-            .Add(New SqlClient.SqlParameter With {.ParameterName = "FechaFinal", .DbType = DbType.Date, .Value = dtGuiasFFinal.Value})
+            .Add(New SqlClient.SqlParameter With {.ParameterName = "FechaInicial", .DbType = DbType.Date, .Value = dtGuiasFInicial.Value.Date})
+            .Add(New SqlClient.SqlParameter With {.ParameterName = "FechaFinal", .DbType = DbType.Date, .Value = dtGuiasFFinal.Value.Date})
         End With
 
         oTablaGDOCS.EjecutaQry("SELECT * FROM GDOCS WHERE EMISION >= @FechaInicial AND EMISION <= @FechaFinal ")

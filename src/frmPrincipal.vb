@@ -22,4 +22,15 @@ Partial Public Class frmPrincipal
         InitializeComponent()
     End Sub
 
+    ''' <summary>
+    ''' Plain square of one colour for ImageList1: index 0 received, 1 not found, 2 amount differs.
+    ''' </summary>
+    Private Shared Function ImagenEstado(ByVal Relleno As Color) As Image
+        Dim Imagen As New Bitmap(16, 16)
+        Using g As Graphics = Graphics.FromImage(Imagen)
+            g.Clear(Relleno)
+        End Using
+        Return Imagen
+    End Function
+
 End Class
