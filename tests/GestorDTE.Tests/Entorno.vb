@@ -3,7 +3,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' What the tests share: the program's connection pointed at the scratch database that tests/run
-''' starts (port 14331), SQL to lay out each test's data, the program's private handlers, and
+''' starts (port 14331, or PUERTO_PRUEBAS), SQL to lay out each test's data, the program's private handlers, and
 ''' answers to the dialogs the program opens.
 ''' </summary>
 Public Module Entorno
@@ -13,7 +13,7 @@ Public Module Entorno
     Public Sub Inicia()
         If Iniciado Then Return
         Iniciado = True
-        sConexion = sConexion.Replace(",14330;", ",14331;")
+        sConexion = sConexion.Replace(",14330;", "," & If(Environment.GetEnvironmentVariable("PUERTO_PRUEBAS"), "14331") & ";")
     End Sub
 
     Public Function Consulta(ByVal Texto As String) As DataTable
