@@ -300,8 +300,8 @@ Partial Public Class frmPrincipal
     End Sub
 
     ''' <summary>
-    ''' Same toggle and column-type mapping as ListView1, so both lists must keep the same column
-    ''' layout.
+    ''' Same toggle as ListView1, with the column types of the guide list: amounts as numbers and
+    ''' the issue date as a date.
     ''' </summary>
     Private Sub ListView2_ColumnClick(
        ByVal sender As Object,
@@ -322,9 +322,9 @@ Partial Public Class frmPrincipal
 
         ' Set the column number that is to be sorted; default to text sorting
         Select Case e.Column
-            Case 4, 8 'monto, recibido
+            Case 6, 7, 8 'neto, iva, total
                 objSorter.TipoOrden = ListViewColumnSortSimple._DataType.Numerico
-            Case 1, 2, 6, 7
+            Case 1
                 objSorter.TipoOrden = ListViewColumnSortSimple._DataType.Fecha
             Case Else
                 objSorter.TipoOrden = ListViewColumnSortSimple._DataType.Caracteres
