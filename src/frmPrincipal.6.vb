@@ -304,7 +304,7 @@ Partial Public Class frmPrincipal
         ' A zero result from EjecutaQry is taken as no matching header, and the window is then
         ' never shown. oRes also stays 0 for a column outside 12 to 15.
         If oRes = 0 Then
-            MsgBox("No está registrada la guia " + orow.Cells("GuiaRandom").Value)
+            MsgBox("No está registrada la guia " + orow.Cells(Math.Min(e.ColumnIndex, 14)).Value)
             Exit Sub
         End If
         oEncabezados.MoveFirst()
@@ -312,7 +312,7 @@ Partial Public Class frmPrincipal
         oAuxSU.MoveFirst()
 
         With frmMostrar
-            .TxtNumero.Text = orow.Cells("GuiaRandom").Value
+            .TxtNumero.Text = orow.Cells(Math.Min(e.ColumnIndex, 14)).Value
             ' A non-blank ENDOFI takes precedence over ENDO, both for the issuer code and for the
             ' name looked up in MAEEN.
             If Not oEncabezados.ENDOFI.Trim = "" Then
