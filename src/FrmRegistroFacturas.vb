@@ -151,7 +151,7 @@ Public Class FrmRegistroFacturas
                         .ARCHIRST = "MAEDDO"
                         .IDRST = Documentos.IDMAEDDO
                         .EMPRESA = "01"
-                        .TIDO = Documentos.TIDO
+                        .TIDO = cabecera.TIDO
                         .NUDO = cabecera.NUDO
                         .ENDO = cabecera.ENDO
                         .ENDOFI = cabecera.ENDOFI
