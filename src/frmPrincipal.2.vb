@@ -167,8 +167,8 @@ Partial Public Class frmPrincipal
         oTablaGDOCS.Parametros.Clear()
 
         With oTablaGDOCS.Parametros
-            ' DbType.Date sends only the date part of the pickers, and both ends of the range are
-            ' inclusive.
+            ' Only the date part of the pickers is sent (Mono's SqlClient keeps the time with
+            ' DbType.Date), and both ends of the range are inclusive.
             .Add(New SqlClient.SqlParameter With {.ParameterName = "FechaInicial", .DbType = DbType.Date, .Value = dtGuiasFInicial.Value.Date})
             .Add(New SqlClient.SqlParameter With {.ParameterName = "FechaFinal", .DbType = DbType.Date, .Value = dtGuiasFFinal.Value.Date})
         End With
