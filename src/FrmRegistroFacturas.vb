@@ -73,7 +73,7 @@ Public Class FrmRegistroFacturas
                 Dim totsupuesto1 As Double = 0
                 Dim Netosupuesto1 As Double = 0
                 Dim ivasupuesto1 As Double = 0
-                Dim vRes As String() = row.Cells("CondicionPago").Value.ToString.Split("-"c)
+                Dim vRes As String() = If(row.Cells("CondicionPago").Value, "").ToString.Split("-"c)
                 DocuemntosSel.EjecutaQry("SELECT * FROM MAEEDO WHERE TIDO = 'GRC' AND NUDO = '" & row.Cells("GuiaRandom").Value.ToString.Replace("'", "''") & "'")
                 DocuemntosSel.MoveFirst()
                 Documentos.EjecutaQry("SELECT * FROM MAEDDO WHERE IDMAEEDO = " & DocuemntosSel.IDMAEEDO.ToString & " ORDER BY NULIDO")

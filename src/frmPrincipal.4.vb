@@ -132,9 +132,8 @@ Partial Public Class frmPrincipal
         Dim oItem As DataGridViewRow
         Dim porRecibido As Single
 
-        ' A single row is treated as no data, matching the stop on an empty Factura in the loop
-        ' below.
-        If DataGridView1.Rows.Count = 1 Then
+        ' An empty grid is left alone; the grid has no blank new row, so one row is one invoice.
+        If DataGridView1.Rows.Count = 0 Then
             Exit Sub
         End If
 

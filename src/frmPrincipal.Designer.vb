@@ -754,7 +754,7 @@ Partial Class frmPrincipal
         'ColumnHeader14
         '
         Me.ColumnHeader14.Text = "Guia"
-        Me.ColumnHeader14.Width = 83
+        Me.ColumnHeader14.Width = 110
         '
         'ColumnHeader15
         '

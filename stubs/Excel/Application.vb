@@ -1,7 +1,9 @@
 ' Stands in for Microsoft Excel's interop assembly (Microsoft.Office.Interop.Excel): the Excel
 ' application and its Workbooks collection, working on .xlsx files through ClosedXML. There is no
 ' window: making the application visible saves each workbook that has no file yet as an .xlsx in
-' the folder "Planillas" beside the program (Libro1.xlsx, Libro2.xlsx, ... never overwriting).
+' the folder "Planillas" beside the program (Libro1.xlsx, Libro2.xlsx, ... never overwriting), and
+' the next time the program waits for the user each workbook opened from a file and left open is
+' written there too, leaving its own file as it was.
 Imports System.IO
 
 Namespace Microsoft.Office.Interop.Excel
@@ -31,9 +33,20 @@ Namespace Microsoft.Office.Interop.Excel
                     For Each wb In _workbooks.Items
                         If wb.FullName = "" Then wb.Save()
                     Next
+                    RemoveHandler System.Windows.Forms.Application.Idle, AddressOf ShowOpened
+                    AddHandler System.Windows.Forms.Application.Idle, AddressOf ShowOpened
                 End If
             End Set
         End Property
+
+        ' Runs once, when the program next waits for the user: what it left in each workbook it
+        ' opened from a file is written as the next LibroN.xlsx in Planillas.
+        Private Sub ShowOpened(sender As Object, e As EventArgs)
+            RemoveHandler System.Windows.Forms.Application.Idle, AddressOf ShowOpened
+            For Each wb In _workbooks.Items
+                If wb.FromFile Then wb.Book.SaveAs(NewFileName())
+            Next
+        End Sub
 
         ' The range last selected on the active sheet (A1 when nothing was selected).
         Public ReadOnly Property Selection As Object

@@ -7,12 +7,14 @@ Namespace Microsoft.Office.Interop.Excel
         Private ReadOnly _sheets As New List(Of Worksheet)
         Friend ReadOnly Book As ClosedXML.Excel.XLWorkbook
         Friend FullName As String
+        Friend ReadOnly FromFile As Boolean
         Friend Active As Worksheet
 
         Friend Sub New(app As Application, book As ClosedXML.Excel.XLWorkbook, fullName As String)
             _app = app
             Me.Book = book
             Me.FullName = fullName
+            FromFile = fullName <> ""
             For Each s In book.Worksheets
                 _sheets.Add(New Worksheet(Me, s))
             Next

@@ -192,22 +192,32 @@ Public Class ExcelTests
                                          {New Date(2026, 4, 1), 1001, 19000, "NC 77"},
                                          {New Date(2026, 4, 1), 1001, 119000, "", "F"})
 
-        ' With the workbook shown the file is left as it was.
+        Dim Comprueba = Sub(Libro As String)
+                            Using Leido As New XLWorkbook(New IO.MemoryStream(IO.File.ReadAllBytes(Libro)))
+                                Dim Hoja As IXLWorksheet = Leido.Worksheet(2)
+                                Assert.Equal({"6666", "6666", "5555", ""}, {2, 3, 4, 5}.Select(Function(f) Hoja.Cell(f, 11).GetString()))
+                                Assert.Equal({"F", "F", "F", "F"}, {2, 3, 4, 5}.Select(Function(f) Hoja.Cell(f, 6).GetString()))
+                                Assert.Equal({False, True, False, False}, {2, 3, 4, 5}.Select(Function(f) Hoja.Cell(f, 4).Style.Fill.PatternType = XLFillPatternValues.Solid))
+                                ' The credit note's row turns green.
+                                Assert.Equal(XLColor.FromArgb(0, 176, 80), Hoja.Cell("C4").Style.Font.FontColor)
+                            End Using
+                        End Sub
+
+        ' With the workbook shown the file is left as it was and the result is shown in Planillas.
+        Dim Antes As String() = Libros()
         ActualizaVencimientos(Archivo, "5", True)
+        ' The program waits for the user again.
+        Application.RaiseIdle(EventArgs.Empty)
         Using Libro As New XLWorkbook(Archivo)
             Assert.Equal("", Libro.Worksheet(2).Cell("F2").GetString())
         End Using
+        Dim Mostrado As String = Libros().Except(Antes).Single()
+        Comprueba(Mostrado)
+        IO.File.Delete(Mostrado)
 
         ActualizaVencimientos(Archivo, "5", False)
 
-        Using Libro As New XLWorkbook(Archivo)
-            Dim Hoja As IXLWorksheet = Libro.Worksheet(2)
-            Assert.Equal({"6666", "6666", "5555", ""}, {2, 3, 4, 5}.Select(Function(f) Hoja.Cell(f, 11).GetString()))
-            Assert.Equal({"F", "F", "F", "F"}, {2, 3, 4, 5}.Select(Function(f) Hoja.Cell(f, 6).GetString()))
-            Assert.Equal({False, True, False, False}, {2, 3, 4, 5}.Select(Function(f) Hoja.Cell(f, 4).Style.Fill.PatternType = XLFillPatternValues.Solid))
-            ' The credit note's row turns green.
-            Assert.Equal(XLColor.FromArgb(0, 176, 80), Hoja.Cell("C4").Style.Font.FontColor)
-        End Using
+        Comprueba(Archivo)
         IO.File.Delete(Archivo)
     End Sub
 

@@ -14,7 +14,7 @@ Public Class GuiasTests
                 "INSERT INTO PRODGUIAS (ID, NUDO, CODIGO, NOMBRE, CANTIDAD, PUNITARIO, TOTAL) VALUES (2, '0000004512', 'CLA-2', 'CLAVO 2 PULGADAS', 2.5, 1345, 3363)",
                 "INSERT INTO PRODGUIAS (ID, NUDO, CODIGO, NOMBRE, CANTIDAD, PUNITARIO, TOTAL) VALUES (3, '0000000087', 'TAB-1', 'TABLA PINO', 4, 25210, 100840)",
                 "INSERT INTO FACTURAS (IDFACTURAS, NUDO, EMISION, VENCIMIENTO, TOTALFACTURA, ESTADO, RUTSECUNDARIO, GUIA, RECIBIDO) VALUES (1, '0000001001', '2026-01-10', '2026-02-09', 9000, 'R', '77111222-3', '0000004512', 0)",
-                "INSERT INTO FACTURAS (IDFACTURAS, NUDO, EMISION, VENCIMIENTO, TOTALFACTURA, ESTADO, RUTSECUNDARIO, GUIA, RECIBIDO) VALUES (2, '0000001002', '2026-01-10', '2026-02-09', 120000, 'R', '76555444-1', '0000000087', 0)",
+                "INSERT INTO FACTURAS (IDFACTURAS, NUDO, EMISION, VENCIMIENTO, TOTALFACTURA, ESTADO, RUTSECUNDARIO, GUIA, RECIBIDO) VALUES (2, '0000001002', '2026-01-20', '2026-02-09', 120000, 'R', '76555444-1', '0000000087', 0)",
                 "INSERT INTO PRODFACTURAS (IDPRODFACTURAS, IDFACTURAS, NUDO, PRODUCTO, CANTIDAD) VALUES (1, 1, '0000001001', 'TOR-10', 12)",
                 "INSERT INTO PRODFACTURAS (IDPRODFACTURAS, IDFACTURAS, NUDO, PRODUCTO, CANTIDAD) VALUES (2, 1, '0000001001', 'CLA-2', 3)",
                 "INSERT INTO PRODFACTURAS (IDPRODFACTURAS, IDFACTURAS, NUDO, PRODUCTO, CANTIDAD) VALUES (3, 1, '0000001001', '', 1)",
@@ -46,15 +46,20 @@ Public Class GuiasTests
     <Fact>
     Public Sub VerificarRecepcionPoneElPorcentajeRecibidoDeCadaFactura()
         Dim Ventana As frmPrincipal = VentanaPrincipal()
-        Ventana.RadioButton1.Checked = True
-        Ventana.dtFechaInicial.Value = #1/1/2026#
-        Ventana.dtFechaFinal.Value = #1/31/2026#
-        Ventana.cmdListar.PerformClick()
-        Ventana.btnVerificarRecepcion.PerformClick()
+        Dim Verifica = Function(Hasta As Date) As String()
+                           Ventana.RadioButton1.Checked = True
+                           Ventana.dtFechaInicial.Value = #1/1/2026#
+                           Ventana.dtFechaFinal.Value = Hasta
+                           Ventana.cmdListar.PerformClick()
+                           Ventana.btnVerificarRecepcion.PerformClick()
+                           Return Ventana.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(Fila) CStr(Fila.Cells("Recibido").Value)).ToArray()
+                       End Function
 
         ' 13 of 16 units: the GRC guide's lines, and a line with no product counts only as invoiced;
-        ' the second invoice's guide is found only as FCC.
-        Assert.Equal({"81,25", "100"}, Ventana.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(Fila) CStr(Fila.Cells("Recibido").Value)))
+        ' a list of one invoice is checked too.
+        Assert.Equal({"81,25"}, Verifica(#1/15/2026#))
+        ' The second invoice's guide is found only as FCC.
+        Assert.Equal({"81,25", "100"}, Verifica(#1/31/2026#))
         Cierra(Ventana)
     End Sub
 

@@ -18,7 +18,6 @@ Public Class RegistroTests
                 "INSERT INTO TABBO (EMPRESA, KOSU, KOBO) VALUES ('01', 'SN', 'B07')",
                 "INSERT INTO MAEPR (TIPR, KOPR, NOKOPR) VALUES ('SSN', 'ZCOM', 'COMISION VENTA')",
                 "INSERT INTO MAEEOC (NroOrdenCompra, CondicionPago) VALUES (4500, '30-60-90')",
-                "INSERT INTO MAEEOC (NroOrdenCompra, CondicionPago) VALUES (4501, '30')",
                 "INSERT INTO FACTURAS (IDFACTURAS, NUDO, EMISION, VENCIMIENTO, TOTALFACTURA, ESTADO, OCC, RUTSECUNDARIO, GUIA, GUIAIXLERO, GUIARANDOM) " &
                 "VALUES (1, '0000001234', '2026-03-02', '2026-04-01', 306425, 'P', '4500', '77111222', '5001', '', '')",
                 "INSERT INTO MAEEDO (IDMAEEDO, EMPRESA, TIDO, NUDO, ENDO, ENDOFI, FEEMDO, VANEDO, VAIVDO, VABRDO) " &
@@ -100,7 +99,8 @@ Public Class RegistroTests
                      {C("EMPRESA"), C("TIDO"), C("NUDO"), C("ENDO"), C("ENDOFI"), C("SUDO"), C("KOFUDO"), C("LIBRO")})
         Assert.Equal({#3/2/2026#, #4/1/2026#, #5/31/2026#}, {C("FEEMDO"), C("FE01VEDO"), C("FEULVEDO")})
         Assert.Equal({257500.0, 48925.0, 306425.0, 3.0}, {C("VANEDO"), C("VAIVDO"), C("VABRDO"), C("NUVEDO")})
-        ' The second guide has no ENDOFI, so the invoice's secondary supplier is used; one term, one due date.
+        ' The second guide has no ENDOFI, so the invoice's secondary supplier is used; its order is not in
+        ' MAEEOC, so it has one due date.
         C = Cabeceras.Rows(1)
         Assert.Equal({"0000001235", "76555444", 103000.0, 19570.0, 122570.0, 1.0, #4/9/2026#, #4/9/2026#},
                      {C("NUDO"), C("ENDOFI"), C("VANEDO"), C("VAIVDO"), C("VABRDO"), C("NUVEDO"), C("FE01VEDO"), C("FEULVEDO")})
