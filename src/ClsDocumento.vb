@@ -247,7 +247,7 @@ Public Class ClsDocumento
             Electronico = _Electronico
         End Get
         Set(value As String)
-
+            _Electronico = value
         End Set
     End Property
     Public Property MontoNeto() As Double
