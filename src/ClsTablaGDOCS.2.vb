@@ -21,7 +21,11 @@ Public Class ClsTablaGDOCS
 		Dim lcl_Proximo As Long = 1
 
 		myCmd.SelectCommand.CommandText = "SELECT TOP 1 ID FROM GDOCS ORDER BY ID DESC"
-		myCmd.Fill(lcl_UltimoRecibido)
+		Try
+			myCmd.Fill(lcl_UltimoRecibido)
+		Finally
+			oCon.Close()
+		End Try
 
 		If lcl_UltimoRecibido.Rows.Count > 0 Then
 			lcl_Proximo = lcl_UltimoRecibido.Rows(0).Item(0) + 1
@@ -68,13 +72,12 @@ Public Class ClsTablaGDOCS
 	End Sub
 
 	''' <summary>
-	''' The fields keep the row reloaded from lcl_Indice after Datos is emptied.
+	''' The fields are reloaded from the row at lcl_Indice.
 	''' </summary>
 	Sub Cancelar()
 		lcl_Nuevo = False
 		LimpiaDatos()
 		CargaDatos(lcl_Indice)
-		Datos.Clear()
 	End Sub
 
 #End Region
@@ -432,7 +435,7 @@ Public Class ClsTablaGDOCS
 	End Function
 
 	Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
-		Dim lcl_Resultado As DataRow() = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+		Dim lcl_Resultado As DataRow() = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
 		Buscar = lcl_Resultado.Count
 		If Buscar > 0 Then
 			CargaDatos(Datos.Rows.IndexOf(lcl_Resultado(0)))
@@ -504,12 +507,12 @@ Public Class ClsTablaGDOCS
 		End Try
 		myCmd.Dispose()
 		oCon.Close()
-		' An empty cache is reloaded from the database. Otherwise the new row is appended locally
-		' without a reload.
+		' An empty cache is reloaded from the database. Otherwise a successfully inserted row is
+		' appended locally without a reload.
 		If Datos.Rows.Count = 0 Then
 			RecargaDatosTabla()
 			MoveFirst()
-		Else
+		ElseIf Agregar > 0 Then
 			Dim NuevaFila As DataRow = Datos.NewRow
 			NuevaFila.BeginEdit()
 			NuevaFila.Item("ID") = lcl_ID
@@ -593,9 +596,14 @@ Public Class ClsTablaGDOCS
 			MsgBox(ex.Message)
 			Eliminar = 0
 		End Try
-		' The cached row is removed too, keeping Datos in step without a reload.
-		Dim lcl_Fila As DataRow() = Datos.Select("ID = '" & lcl_ID & "'")
-		Datos.Rows.Remove(lcl_Fila(0))
+		' After a successful delete the cached row, if present, is removed too, keeping Datos in
+		' step without a reload.
+		If Eliminar > 0 Then
+			Dim lcl_Fila As DataRow() = Datos.Select("ID = '" & lcl_ID & "'")
+			If lcl_Fila.Length > 0 Then
+				Datos.Rows.Remove(lcl_Fila(0))
+			End If
+		End If
 		myCmd.Dispose()
 		oCon.Close()
 	End Function
