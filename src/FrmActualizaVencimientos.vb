@@ -28,6 +28,10 @@ Public Class FrmActualizaVencimientos
     End Sub
 
     Private Sub BtnActualizar_Click(sender As System.Object, e As System.EventArgs) Handles BtnActualizar.Click
+        If Not IsNumeric(Me.TxtTolerancia.Text) Then
+            MsgBox("Ingrese una tolerancia numérica")
+            Exit Sub
+        End If
         ' Settings are saved before the run, so they persist even if the run fails.
         My.Settings.ArchivoVencimientos = Me.TxtArchivo.Text
         My.Settings.MostrarPlanilla = Me.CBMostrar.Checked
@@ -38,13 +42,14 @@ Public Class FrmActualizaVencimientos
 
     Private Sub ActualizaVencimientos()
         Dim Planilla_ As New Microsoft.Office.Interop.Excel.Application
+        Dim Doc_ As Microsoft.Office.Interop.Excel.Workbook = Nothing
+        Try
         ' Columns: B due date, C invoice number, D amount, E credit note, F status mark, K
         ' delivery-note number.
         Dim Col1 As String = "A", Col2 As String = "B", Col3 As String = "C", Col4 As String = "D"
         Dim Col5 As String = "E", Col6 As String = "F", Col11 As String = "K", Vencimiento As clsTablaMAEVEN
         Dim TablaEDOCLI As New clsTablaMAEEDO With {.ConnectionString = sConexion}
-        ' An empty or non-numeric tolerance makes this conversion throw before the workbook is
-        ' opened.
+        ' BtnActualizar_Click lets only a numeric tolerance through to this conversion.
         Dim Encontrado As Boolean = False, NCC As Boolean = False, Tolerancia As Integer = Me.TxtTolerancia.Text
         Dim NroFactura As String
 
@@ -54,7 +59,7 @@ Public Class FrmActualizaVencimientos
             Planilla_.Visible = True
         End If
 
-        Dim Doc_ = Planilla_.Workbooks.Open(fileName:=Me.TxtArchivo.Text)
+        Doc_ = Planilla_.Workbooks.Open(fileName:=Me.TxtArchivo.Text)
         ' Worksheets is 1-based, so this is the workbook's second sheet.
         Dim Hoja As Microsoft.Office.Interop.Excel.Worksheet = Doc_.Worksheets(2)
         ' Data starts at row 2.
@@ -94,8 +99,8 @@ Public Class FrmActualizaVencimientos
                 If TablaEDOCLI.Count > 0 Then
 
                     If NCC Then
-                        ' Substring(0, 2) throws when column E holds fewer than two characters.
-                        If Hoja.Range(Col5 & I.ToString).Value.ToString.Substring(0, 2) <> "NC" Then
+                        ' Left takes at most the first two characters of column E.
+                        If Microsoft.VisualBasic.Left(Hoja.Range(Col5 & I.ToString).Value.ToString, 2) <> "NC" Then
                             '----------------------------------------------------------------------------------------------
                             ' Nota de Credito
                             '
@@ -283,7 +288,6 @@ Public Class FrmActualizaVencimientos
             End If
             I += 1
         Loop Until I > 65000
-        On Error GoTo 0
         ' With the sheet shown, the workbook is left open and unsaved for the user; hidden, it is
         ' saved and Excel quits.
         If Not Me.CBMostrar.Checked Then
@@ -291,8 +295,16 @@ Public Class FrmActualizaVencimientos
             Doc_.Close()
             Planilla_.Quit()
         End If
-        Planilla_ = Nothing
-        Me.Cursor = Cursors.Default
+        Catch
+            If Not Me.CBMostrar.Checked Then
+                If Doc_ IsNot Nothing Then Doc_.Close(False)
+                Planilla_.Quit()
+            End If
+            Throw
+        Finally
+            Planilla_ = Nothing
+            Me.Cursor = Cursors.Default
+        End Try
         MsgBox("Fin de la Actualización")
     End Sub
 

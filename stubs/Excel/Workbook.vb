@@ -49,8 +49,9 @@ Namespace Microsoft.Office.Interop.Excel
             End If
         End Sub
 
-        ' Releases the workbook without saving it.
-        Public Sub Close()
+        ' Releases the workbook, saving it first only when SaveChanges is True.
+        Public Sub Close(Optional SaveChanges As Object = False)
+            If SaveChanges Then Save()
             _app.Workbooks.Items.Remove(Me)
             If _app.ActiveWorkbook Is Me Then _app.ActiveWorkbook = _app.Workbooks.Items.LastOrDefault()
             Book.Dispose()

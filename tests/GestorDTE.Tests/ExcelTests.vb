@@ -175,6 +175,9 @@ Public Class ExcelTests
         GestorDTE.My.MySettings.Default.Reload()
         Assert.Equal(Archivo, GestorDTE.My.MySettings.Default.ArchivoVencimientos)
         Assert.Equal(5, GestorDTE.My.MySettings.Default.Tolerancia)
+
+        ActualizaVencimientos(Archivo, "", False)
+        Assert.Equal({"Ingrese una tolerancia numérica"}, Mensajes)
         IO.File.Delete(Archivo)
     End Sub
 
