@@ -44,9 +44,9 @@ Public Class FrmImportacion
                         "WHERE (SRD.TIPODTE = 52) AND (SRE.FECHARE >= CONVERT(DATETIME, '" & fInicial.Year.ToString & "-" & Format(fInicial.Month, "00") & "-" & Format(fInicial.Day, "00") & " 00:00:00', 102)) AND RUTEMISOR NOT LIKE '78222260-0'"
 
         If dtGFechaFinal.Enabled Then
-            ' One day is added so that "<= next midnight" includes all of the final day.
+            ' One day is added so that "< next midnight" includes all of the final day.
             fFinal = DateAdd(DateInterval.Day, 1, dtGFechaFinal.Value)
-            sQry &= " AND (SRE.FECHARE <= CONVERT(DATETIME, '" & fFinal.Year.ToString & "-" & Format(fFinal.Month, "00") & "-" & Format(fFinal.Day, "00") & " 00:00:00', 102))"
+            sQry &= " AND (SRE.FECHARE < CONVERT(DATETIME, '" & fFinal.Year.ToString & "-" & Format(fFinal.Month, "00") & "-" & Format(fFinal.Day, "00") & " 00:00:00', 102))"
         End If
         oRecep.EjecutaQry(sQry)
 
@@ -269,10 +269,10 @@ Public Class FrmImportacion
 
         If dtFechaFinal.Enabled Then
             fFinal = DateAdd(DateInterval.Day, 1, dtFechaFinal.Value)
-            ' The end date was moved one day ahead, so BETWEEN takes in the whole chosen final day
-            ' up to the next midnight.
-            sQry &= "AND (SRE.FECHARE BETWEEN {d '" & fInicial.Year.ToString & "-" & Format(fInicial.Month, "00") & "-" & Format(fInicial.Day, "00") & "'}" & _
-                                    " AND {d '" & fFinal.Year.ToString & "-" & Format(fFinal.Month, "00") & "-" & Format(fFinal.Day, "00") & " '})"
+            ' The end date was moved one day ahead, so the range takes in the whole chosen final day
+            ' up to, but not including, the next midnight.
+            sQry &= "AND (SRE.FECHARE >= {d '" & fInicial.Year.ToString & "-" & Format(fInicial.Month, "00") & "-" & Format(fInicial.Day, "00") & "'}" & _
+                                    " AND SRE.FECHARE < {d '" & fFinal.Year.ToString & "-" & Format(fFinal.Month, "00") & "-" & Format(fFinal.Day, "00") & " '})"
         Else
             ' Without a cut date, only rows whose FECHARE equals the start date at midnight match.
             sQry &= "AND (SRE.FECHARE = {d '" & fInicial.Year.ToString & "-" & Format(fInicial.Month, "00") & "-" & Format(fInicial.Day, "00") & "'})"
@@ -395,7 +395,7 @@ Public Class FrmImportacion
                         xFact.RutEmisor = oFact.RUTEMISOR
                         xFact.TotalFactura = oFact.TOTALFACTURA
                         xFact.Occ = oFact.OCC
-                        oEnc.EjecutaQry("SELECT FEEMDO, FE01VEDO FROM MAEEDO WITH (NOLOCK) WHERE TIDO = 'OCC' AND NUDO = '" & Replace(xFact.Occ, "'", "''") & "'")
+                        oEnc.EjecutaQry("SELECT ENDOFI, FEEMDO, FE01VEDO FROM MAEEDO WITH (NOLOCK) WHERE TIDO = 'OCC' AND NUDO = '" & Replace(xFact.Occ, "'", "''") & "'")
                         oEnc.MoveFirst()
                         xFact.EmisionOC = oEnc.FEEMDO
                         xFact.VencimientoOC = oEnc.FE01VEDO
@@ -464,7 +464,8 @@ Public Class FrmImportacion
                             ' The code is first taken from the second child's VlrCodigo. In the
                             ' loop below, any VlrCodigo other than "0" replaces it, and the last
                             ' one wins.
-                            .CodAlt = nodoDTE.ChildNodes(1).Item("VlrCodigo").InnerText
+                            Dim nodoVlr As Xml.XmlNode = nodoDTE.ChildNodes(1).Item("VlrCodigo")
+                            .CodAlt = If(IsNothing(nodoVlr), "", nodoVlr.InnerText)
                             For Each nodoCampo As Xml.XmlElement In nodoDTE
                                 Select Case nodoCampo.Name
                                     Case "NroLinDet"

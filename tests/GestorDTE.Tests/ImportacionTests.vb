@@ -97,7 +97,7 @@ Public Class ImportacionTests
         Assert.Empty(Mensajes)
         Assert.Equal("Facturas Encontradas: 2 / Facturas Agregadas: 1", Contadores)
         Dim EmisionOC As String = CStr(Today.AddDays(-3))
-        Assert.Equal({"0000001234|0000004501|" & EmisionOC & "|MADERAS DEL NORTE SPA", "0000000999|0000004501|" & EmisionOC & "|"}, Lista)
+        Assert.Equal({"0000001234|0000004501|" & EmisionOC & "|MADERAS DEL NORTE SPA", "0000000999|0000004501|" & EmisionOC & "|MADERAS DEL NORTE SPA"}, Lista)
         Assert.Equal({"0000001234"}, Amarillas)
         Assert.Equal({"0000001234|" & Today & "|" & Today.AddDays(30) & "|10000|1900|11900|P|0000004501|96726970-0|76555444|MADERAS DEL NORTE SPA|11900|10000|1900|0000000881",
                       "0000000999|" & Today.AddDays(-3) & "|" & Today.AddDays(27)},
@@ -143,13 +143,16 @@ Public Class ImportacionTests
 
     <Fact>
     Public Sub ConFechaDeCorteImportaSoloLasRecepcionesDelRango()
-        Recibe(1, 33, 2001, "96726970-0", {Linea(1, "7801234", "TORNILLO", "1", 1000)}, {}, -1)
+        ' 2001's only line has no item code (CdgItem is optional).
+        Recibe(1, 33, 2001, "96726970-0", {<Detalle><NroLinDet>1</NroLinDet><NmbItem>TORNILLO</NmbItem><QtyItem>1</QtyItem><MontoItem>1000</MontoItem></Detalle>}, {}, -1)
         Recibe(2, 33, 2002, "96726970-0", {Linea(1, "7801234", "TORNILLO", "1", 1000)}, {}, -5)
         Recibe(3, 33, 2003, "76555444-1", {Linea(1, "7801234", "TORNILLO", "1", 1000)}, {}, 0)
         Recibe(4, 52, 3001, "76555444-1", {Linea(1, "7801234", "TORNILLO", "1", 1000)}, {}, 0)
         Recibe(5, 52, 3002, "76555444-1", {Linea(1, "7801234", "TORNILLO", "1", 1000)}, {}, -5)
         Recibe(6, 52, 3003, "76555444-1", {Linea(1, "7801234", "TORNILLO", "1", 1000)}, {}, 3)
         Recibe(7, 52, 3004, "78222260-0", {Linea(1, "7801234", "TORNILLO", "1", 1000)}, {}, 0)
+        Recibe(8, 33, 2004, "96726970-0", {Linea(1, "7801234", "TORNILLO", "1", 1000)}, {}, 1)
+        Recibe(9, 52, 3005, "76555444-1", {Linea(1, "7801234", "TORNILLO", "1", 1000)}, {}, 1)
 
         Importa(Sub(Importacion)
                     Importacion.dtFechaInicial.Value = Today.AddDays(-2)
