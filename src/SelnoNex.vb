@@ -410,6 +410,7 @@ Module SelnoNex
         End If
 
         cedula2 = SelnoNex.RemueveFormato(sCedula)
+        If cedula2 = "" Then Return ""
 
         sformtado = FormatNumber(cedula2, 0, True)
 
@@ -421,6 +422,7 @@ Module SelnoNex
         Dim li_UltimaDiagonal As Integer
 
         li_UltimaDiagonal = InStrRev(sPath, "\")
+        If li_UltimaDiagonal = 0 Then Return ""
 
         SoloPath = Left(sPath, li_UltimaDiagonal - 1)
     End Function
@@ -437,6 +439,7 @@ Module SelnoNex
         Dim sRes As String = ""
         Dim li_Digono As Integer
         li_Digono = InStrRev(sNArchivo, ".")
+        If li_Digono = 0 Then Return sNArchivo
         sRes = Left(sNArchivo, li_Digono - 1)
         Return sRes
     End Function
@@ -657,6 +660,7 @@ Module SelnoNex
 
         Inicio = Int(Ancho / 2)
         Inicio = Inicio - Int(Len(sTexto) / 2)
+        If Inicio < 0 Then Inicio = 0
         strFinal = StrDup(Inicio, " ") + sTexto
         Return strFinal
     End Function
@@ -667,7 +671,7 @@ Module SelnoNex
         Dim Largo As Integer
         Extencion = ""
         Largo = Len(nArchivo)
-        Do
+        Do While Largo > 0
             Letra = Mid(nArchivo, Largo, 1)
             If Letra = "." Then
                 Exit Do
@@ -678,6 +682,7 @@ Module SelnoNex
             Extencion = Letra + Extencion
             Largo = Largo - 1
         Loop
+        If Largo = 0 Then Extencion = ""
 
         Return Extencion
     End Function
@@ -832,7 +837,7 @@ Module SelnoNex
 
         s = Solo_Path(sArc)
 
-        If FileIO.FileSystem.DirectoryExists(Solo_Path(s)) = False Then
+        If Solo_Path(s) <> "" AndAlso FileIO.FileSystem.DirectoryExists(Solo_Path(s)) = False Then
             CreaDireccion(s)
         End If
 
