@@ -526,7 +526,9 @@ Public Class clsTablaFACTURAS
             sbOLE.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = sbOLE.ConnectionString
 
-            oCon.ConnectionString = lcl_ConnectionString
+            Dim sbSQL As New SqlConnectionStringBuilder
+            sbSQL.DataSource = lcl_DireccionDatos
+            oCon.ConnectionString = sbSQL.ConnectionString
 
         End Set
     End Property
@@ -577,7 +579,7 @@ Public Class clsTablaFACTURAS
         Buscar = 0
         ' The field name is wrapped in brackets so that names with spaces or reserved words
         ' still parse in the DataTable filter.
-        drAux = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        drAux = Datos.Select("[" & sCampo & "] = '" & sValorClave.Replace("'", "''") & "'")
         Buscar = drAux.Count
         If Buscar > 0 Then
             CargaDatos(Datos.Rows.IndexOf(drAux(0)))
@@ -655,7 +657,9 @@ Public Class clsTablaFACTURAS
                 Agregar = .InsertCommand.ExecuteNonQuery()
             Catch EX As Exception
                 MsgBox(EX.Message)
-                Agregar = 0
+                .Dispose()
+                oCon.Close()
+                Return 0
             End Try
 
             .Dispose()
