@@ -515,7 +515,9 @@ Public Class clsTablaFMAESRD
             oOLEBuilder.DataSource = lcl_DireccionDatos
             oOLEBuilder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = oOLEBuilder.ConnectionString
-            oCon.ConnectionString = lcl_ConnectionString
+            ' SqlConnection does not accept a Provider key, so it receives only the address.
+            Dim oSQLBuilder As New SqlConnectionStringBuilder With {.DataSource = lcl_DireccionDatos}
+            oCon.ConnectionString = oSQLBuilder.ConnectionString
         End Set
     End Property
 
@@ -539,7 +541,8 @@ Public Class clsTablaFMAESRD
             oOLEBuilder.DataSource = lcl_DireccionDatos
             oOLEBuilder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = oOLEBuilder.ConnectionString
-            oCon.ConnectionString = lcl_ConnectionString
+            Dim oSQLBuilder As New SqlConnectionStringBuilder With {.DataSource = lcl_DireccionDatos}
+            oCon.ConnectionString = oSQLBuilder.ConnectionString
         End Set
     End Property
 
@@ -676,15 +679,15 @@ Public Class clsTablaFMAESRD
             ' whose Value is Nothing, and the statement would then fail for a missing parameter.
             ' Every string field below is handled the same way.
             .AddWithValue("@DESACEP", If(lcl_DESACEP, ""))
-            ' Dates go to the server as text holding only hour and minute, and the day is not
-            ' sent. A value of 14:05:37 on any day is sent as "14:05". A cleared date,
+            ' Dates go to the server as text holding day and time. A value of 14:05:37 on
+            ' 3 May 2021 is sent as "20210503 14:05:37". A cleared date,
             ' DateTime.MinValue, is sent as "00:00". FECHCOME and FEEMDO below follow the same
             ' rule.
-            .AddWithValue("@FECHACEP", lcl_FECHACEP.ToString("HH:mm"))
+            .AddWithValue("@FECHACEP", If(lcl_FECHACEP = DateTime.MinValue, "00:00", lcl_FECHACEP.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)))
             .AddWithValue("@HORAACEP", lcl_HORAACEP)
             .AddWithValue("@ESCOME", lcl_ESCOME)
             .AddWithValue("@DESCOME", If(lcl_DESCOME, ""))
-            .AddWithValue("@FECHCOME", lcl_FECHCOME.ToString("HH:mm"))
+            .AddWithValue("@FECHCOME", If(lcl_FECHCOME = DateTime.MinValue, "00:00", lcl_FECHCOME.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)))
             .AddWithValue("@HORACOME", lcl_HORACOME)
             .AddWithValue("@XML", If(lcl_XML, ""))
             .AddWithValue("@DIGEST", If(lcl_DIGEST, ""))
@@ -697,7 +700,7 @@ Public Class clsTablaFMAESRD
             .AddWithValue("@NUDO", If(lcl_NUDO, ""))
             .AddWithValue("@ENDO", If(lcl_ENDO, ""))
             .AddWithValue("@SUENDO", If(lcl_SUENDO, ""))
-            .AddWithValue("@FEEMDO", lcl_FEEMDO.ToString("HH:mm"))
+            .AddWithValue("@FEEMDO", If(lcl_FEEMDO = DateTime.MinValue, "00:00", lcl_FEEMDO.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)))
             .AddWithValue("@VABRDO", lcl_VABRDO)
         End With
     End Sub
@@ -719,6 +722,9 @@ Public Class clsTablaFMAESRD
         Catch Ex As Exception
             MsgBox(Ex.Message)
             iRetorno = 0
+            adpAdapta.Dispose()
+            oCon.Close()
+            Return iRetorno
         End Try
         adpAdapta.Dispose()
         oCon.Close()
@@ -805,12 +811,16 @@ Public Class clsTablaFMAESRD
         Catch Ex As Exception
             MsgBox(Ex.Message)
             iRetorno = 0
+            adpAdapta.Dispose()
+            oCon.Close()
+            Return iRetorno
         End Try
         adpAdapta.Dispose()
         oCon.Close()
         ' Actualiza los datos del DataTable
         Dim dr() As DataRow = Datos.Select("IDSRD = '" & lcl_IDSRD & "'")        ' Primera tabla
-        ' A row with this IDSRD must already be in Datos, since the first match is used directly.
+        If dr.Length = 0 Then Return iRetorno
+        ' Without a row with this IDSRD in Datos only the server is updated; else the first match is used.
         ' The filter converts the quoted number to the column type, so IDSRD = '42' matches 42.
         dr(0).BeginEdit()
         dr(0)("IDSRD") = lcl_IDSRD
@@ -857,13 +867,16 @@ Public Class clsTablaFMAESRD
         Catch Ex As Exception
             MsgBox(Ex.Message)
             iRetorno = 0
+            adpAdapta.Dispose()
+            oCon.Close()
+            Return iRetorno
         End Try
 
         Dim drDelete() As DataRow = Datos.Select("IDSRD = '" & lcl_IDSRD & "'")        ' Primera tabla
         ' Remove takes the row out at once rather than marking it Deleted, so every later row
         ' moves down one index. lcl_Indice, CantidadRegistros and the fields are left as they
         ' were.
-        Datos.Rows.Remove(drDelete(0))                                              ' ES BORRADO
+        If drDelete.Length > 0 Then Datos.Rows.Remove(drDelete(0))                  ' ES BORRADO
 
         adpAdapta.Dispose()
         oCon.Close()
