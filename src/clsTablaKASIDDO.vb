@@ -219,7 +219,6 @@ Public Class clsTablaKASIDDO
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
     ''' <summary>
@@ -303,7 +302,7 @@ Public Class clsTablaKASIDDO
         If Datos.Columns.Contains("BOSULIDO") Then lcl_BOSULIDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("BOSULIDO")), "", Datos.Rows(vIndice).Item("BOSULIDO"))
         If Datos.Columns.Contains("KOFULIDO") Then lcl_KOFULIDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("KOFULIDO")), "", Datos.Rows(vIndice).Item("KOFULIDO"))
         If Datos.Columns.Contains("NULILG") Then lcl_NULILG = IIf(IsDBNull(Datos.Rows(vIndice).Item("NULILG")), "", Datos.Rows(vIndice).Item("NULILG"))
-        If Datos.Columns.Contains("PRCT") Then lcl_PRCT = (Datos.Rows(vIndice).Item("PRCT"))
+        If Datos.Columns.Contains("PRCT") Then lcl_PRCT = IIf(IsDBNull(Datos.Rows(vIndice).Item("PRCT")), False, Datos.Rows(vIndice).Item("PRCT"))
         If Datos.Columns.Contains("TICT") Then lcl_TICT = IIf(IsDBNull(Datos.Rows(vIndice).Item("TICT")), "", Datos.Rows(vIndice).Item("TICT"))
         If Datos.Columns.Contains("TIPR") Then lcl_TIPR = IIf(IsDBNull(Datos.Rows(vIndice).Item("TIPR")), "", Datos.Rows(vIndice).Item("TIPR"))
         If Datos.Columns.Contains("NUSEPR") Then lcl_NUSEPR = IIf(IsDBNull(Datos.Rows(vIndice).Item("NUSEPR")), "", Datos.Rows(vIndice).Item("NUSEPR"))
@@ -370,7 +369,7 @@ Public Class clsTablaKASIDDO
         If Datos.Columns.Contains("SUBLOTE") Then lcl_SUBLOTE = IIf(IsDBNull(Datos.Rows(vIndice).Item("SUBLOTE")), "", Datos.Rows(vIndice).Item("SUBLOTE"))
         If Datos.Columns.Contains("NOKOPR") Then lcl_NOKOPR = IIf(IsDBNull(Datos.Rows(vIndice).Item("NOKOPR")), "", Datos.Rows(vIndice).Item("NOKOPR"))
         If Datos.Columns.Contains("ALTERNAT") Then lcl_ALTERNAT = IIf(IsDBNull(Datos.Rows(vIndice).Item("ALTERNAT")), "", Datos.Rows(vIndice).Item("ALTERNAT"))
-        If Datos.Columns.Contains("PRENDIDO") Then lcl_PRENDIDO = (Datos.Rows(vIndice).Item("PRENDIDO"))
+        If Datos.Columns.Contains("PRENDIDO") Then lcl_PRENDIDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("PRENDIDO")), False, Datos.Rows(vIndice).Item("PRENDIDO"))
         If Datos.Columns.Contains("OBSERVA") Then lcl_OBSERVA = IIf(IsDBNull(Datos.Rows(vIndice).Item("OBSERVA")), "", Datos.Rows(vIndice).Item("OBSERVA"))
         If Datos.Columns.Contains("KOFUAULIDO") Then lcl_KOFUAULIDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("KOFUAULIDO")), "", Datos.Rows(vIndice).Item("KOFUAULIDO"))
         If Datos.Columns.Contains("KOOPLIDO") Then lcl_KOOPLIDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("KOOPLIDO")), "", Datos.Rows(vIndice).Item("KOOPLIDO"))
@@ -384,13 +383,13 @@ Public Class clsTablaKASIDDO
         If Datos.Columns.Contains("CAPRODRE") Then lcl_CAPRODRE = IIf(IsDBNull(Datos.Rows(vIndice).Item("CAPRODRE")), 0, Datos.Rows(vIndice).Item("CAPRODRE"))
         If Datos.Columns.Contains("TASADORIG") Then lcl_TASADORIG = IIf(IsDBNull(Datos.Rows(vIndice).Item("TASADORIG")), 0, Datos.Rows(vIndice).Item("TASADORIG"))
         If Datos.Columns.Contains("CUOGASDIF") Then lcl_CUOGASDIF = IIf(IsDBNull(Datos.Rows(vIndice).Item("CUOGASDIF")), 0, Datos.Rows(vIndice).Item("CUOGASDIF"))
-        If Datos.Columns.Contains("SEMILLA") Then lcl_SEMILLA = (Datos.Rows(vIndice).Item("SEMILLA"))
+        If Datos.Columns.Contains("SEMILLA") Then lcl_SEMILLA = IIf(IsDBNull(Datos.Rows(vIndice).Item("SEMILLA")), 0, Datos.Rows(vIndice).Item("SEMILLA"))
         If Datos.Columns.Contains("PROYECTO") Then lcl_PROYECTO = IIf(IsDBNull(Datos.Rows(vIndice).Item("PROYECTO")), "", Datos.Rows(vIndice).Item("PROYECTO"))
         If Datos.Columns.Contains("POTENCIA") Then lcl_POTENCIA = IIf(IsDBNull(Datos.Rows(vIndice).Item("POTENCIA")), 0, Datos.Rows(vIndice).Item("POTENCIA"))
         If Datos.Columns.Contains("HUMEDAD") Then lcl_HUMEDAD = IIf(IsDBNull(Datos.Rows(vIndice).Item("HUMEDAD")), 0, Datos.Rows(vIndice).Item("HUMEDAD"))
         If Datos.Columns.Contains("IDTABITPRE") Then lcl_IDTABITPRE = IIf(IsDBNull(Datos.Rows(vIndice).Item("IDTABITPRE")), 0, Datos.Rows(vIndice).Item("IDTABITPRE"))
         If Datos.Columns.Contains("IDODDGDV") Then lcl_IDODDGDV = IIf(IsDBNull(Datos.Rows(vIndice).Item("IDODDGDV")), 0, Datos.Rows(vIndice).Item("IDODDGDV"))
-        If Datos.Columns.Contains("LINCONDESP") Then lcl_LINCONDESP = (Datos.Rows(vIndice).Item("LINCONDESP"))
+        If Datos.Columns.Contains("LINCONDESP") Then lcl_LINCONDESP = IIf(IsDBNull(Datos.Rows(vIndice).Item("LINCONDESP")), False, Datos.Rows(vIndice).Item("LINCONDESP"))
         If Datos.Columns.Contains("PODEIVLI") Then lcl_PODEIVLI = IIf(IsDBNull(Datos.Rows(vIndice).Item("PODEIVLI")), 0, Datos.Rows(vIndice).Item("PODEIVLI"))
         If Datos.Columns.Contains("VADEIVLI") Then lcl_VADEIVLI = IIf(IsDBNull(Datos.Rows(vIndice).Item("VADEIVLI")), 0, Datos.Rows(vIndice).Item("VADEIVLI"))
         If Datos.Columns.Contains("PRIIDETIQ") Then lcl_PRIIDETIQ = IIf(IsDBNull(Datos.Rows(vIndice).Item("PRIIDETIQ")), 0, Datos.Rows(vIndice).Item("PRIIDETIQ"))
@@ -1819,11 +1818,11 @@ Public Class clsTablaKASIDDO
 
         ' A row from Datos.NewRow takes its columns from Datos, and the named assignments below
         ' need those columns to exist. An empty Datos may have none. In that case the inserted row
-        ' is read back from the table instead, by TIDO, IDMAEEDO and NULIDO with EMPRESA fixed at
-        ' '01', and Fill adds the table's columns to Datos. In this branch the returned count is
+        ' is read back from the table instead, by EMPRESA, TIDO, IDMAEEDO and NULIDO, and Fill
+        ' adds the table's columns to Datos. In this branch the returned count is
         ' the number of rows Fill read, not the number inserted.
         If Datos.Rows.Count = 0 Then
-            DAdapter.SelectCommand.CommandText = "SELECT TOP 1 * FROM KASIDDO WHERE EMPRESA = '01' AND TIDO = '" & ComillasSql(lcl_TIDO) & "' AND IDMAEEDO = " & lcl_IDMAEEDO.ToString & " AND NULIDO = '" & ComillasSql(lcl_NULIDO) & "'"
+            DAdapter.SelectCommand.CommandText = "SELECT TOP 1 * FROM KASIDDO WHERE EMPRESA = '" & ComillasSql(lcl_EMPRESA) & "' AND TIDO = '" & ComillasSql(lcl_TIDO) & "' AND IDMAEEDO = " & lcl_IDMAEEDO.ToString & " AND NULIDO = '" & ComillasSql(lcl_NULIDO) & "'"
             nCant = DAdapter.Fill(Datos)
             DAdapter.Dispose()
             oCon.Close()
@@ -2004,7 +2003,7 @@ Public Class clsTablaKASIDDO
                                                       "KASIDDO.BOSULIDO = '" & ComillasSql(lcl_BOSULIDO) & "', " & _
                                                       "KASIDDO.KOFULIDO = '" & ComillasSql(lcl_KOFULIDO) & "', " & _
                                                       "KASIDDO.NULILG = '" & ComillasSql(lcl_NULILG) & "', " & _
-                                                      "KASIDDO.PRCT = " & lcl_PRCT & ", " & _
+                                                      "KASIDDO.PRCT = " & CInt(lcl_PRCT).ToString & ", " & _
                                                       "KASIDDO.TICT = '" & ComillasSql(lcl_TICT) & "', " & _
                                                       "KASIDDO.TIPR = '" & ComillasSql(lcl_TIPR) & "', " & _
                                                       "KASIDDO.NUSEPR = '" & ComillasSql(lcl_NUSEPR) & "', " & _
@@ -2047,8 +2046,8 @@ Public Class clsTablaKASIDDO
                                                       "KASIDDO.ENDOPA = '" & ComillasSql(lcl_ENDOPA) & "', " & _
                                                       "KASIDDO.NULIDOPA = '" & ComillasSql(lcl_NULIDOPA) & "', " & _
                                                       "KASIDDO.LLEVADESP = " & CorrigeDecimal(lcl_LLEVADESP) & ", " & _
-                                                      "KASIDDO.FEEMLI = #" & lcl_FEEMLI.ToString("HH:mm") & "#" & ", " & _
-                                                      "KASIDDO.FEERLI = #" & lcl_FEERLI.ToString("HH:mm") & "#" & ", " & _
+                                                      "KASIDDO.FEEMLI = '" & lcl_FEEMLI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" & ", " & _
+                                                      "KASIDDO.FEERLI = '" & lcl_FEERLI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" & ", " & _
                                                       "KASIDDO.PPPRPM = " & CorrigeDecimal(lcl_PPPRPM) & ", " & _
                                                       "KASIDDO.OPERACION = '" & ComillasSql(lcl_OPERACION) & "', " & _
                                                       "KASIDDO.CODMAQ = '" & ComillasSql(lcl_CODMAQ) & "', " & _
@@ -2061,17 +2060,17 @@ Public Class clsTablaKASIDDO
                                                       "KASIDDO.CAFAEX = " & CorrigeDecimal(lcl_CAFAEX) & ", " & _
                                                       "KASIDDO.CMLIDO = " & CorrigeDecimal(lcl_CMLIDO) & ", " & _
                                                       "KASIDDO.NULOTE = '" & ComillasSql(lcl_NULOTE) & "', " & _
-                                                      "KASIDDO.FVENLOTE = #" & lcl_FVENLOTE.ToString("HH:mm") & "#" & ", " & _
+                                                      "KASIDDO.FVENLOTE = '" & lcl_FVENLOTE.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" & ", " & _
                                                       "KASIDDO.ARPROD = '" & ComillasSql(lcl_ARPROD) & "', " & _
                                                       "KASIDDO.NULIPROD = '" & ComillasSql(lcl_NULIPROD) & "', " & _
                                                       "KASIDDO.NUCOCO = '" & ComillasSql(lcl_NUCOCO) & "', " & _
                                                       "KASIDDO.NULICO = '" & ComillasSql(lcl_NULICO) & "', " & _
                                                       "KASIDDO.PERIODO = '" & ComillasSql(lcl_PERIODO) & "', " & _
-                                                      "KASIDDO.FCRELOTE = #" & lcl_FCRELOTE.ToString("HH:mm") & "#" & ", " & _
+                                                      "KASIDDO.FCRELOTE = '" & lcl_FCRELOTE.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" & ", " & _
                                                       "KASIDDO.SUBLOTE = '" & ComillasSql(lcl_SUBLOTE) & "', " & _
                                                       "KASIDDO.NOKOPR = '" & ComillasSql(lcl_NOKOPR) & "', " & _
                                                       "KASIDDO.ALTERNAT = '" & ComillasSql(lcl_ALTERNAT) & "', " & _
-                                                      "KASIDDO.PRENDIDO = " & lcl_PRENDIDO & ", " & _
+                                                      "KASIDDO.PRENDIDO = " & CInt(lcl_PRENDIDO).ToString & ", " & _
                                                       "KASIDDO.OBSERVA = '" & ComillasSql(lcl_OBSERVA) & "', " & _
                                                       "KASIDDO.KOFUAULIDO = '" & ComillasSql(lcl_KOFUAULIDO) & "', " & _
                                                       "KASIDDO.KOOPLIDO = '" & ComillasSql(lcl_KOOPLIDO) & "', " & _
@@ -2091,7 +2090,7 @@ Public Class clsTablaKASIDDO
                                                       "KASIDDO.HUMEDAD = " & CorrigeDecimal(lcl_HUMEDAD) & ", " & _
                                                       "KASIDDO.IDTABITPRE = " & lcl_IDTABITPRE & ", " & _
                                                       "KASIDDO.IDODDGDV = " & lcl_IDODDGDV & ", " & _
-                                                      "KASIDDO.LINCONDESP = " & lcl_LINCONDESP & ", " & _
+                                                      "KASIDDO.LINCONDESP = " & CInt(lcl_LINCONDESP).ToString & ", " & _
                                                       "KASIDDO.PODEIVLI = " & CorrigeDecimal(lcl_PODEIVLI) & ", " & _
                                                       "KASIDDO.VADEIVLI = " & CorrigeDecimal(lcl_VADEIVLI) & ", " & _
                                                       "KASIDDO.PRIIDETIQ = " & lcl_PRIIDETIQ & ", " & _
@@ -2104,13 +2103,13 @@ Public Class clsTablaKASIDDO
                                                       "KASIDDO.SUENDOFI = '" & ComillasSql(lcl_SUENDOFI) & "', " & _
                                                       "KASIDDO.COMISION = " & CorrigeDecimal(lcl_COMISION) & ", " & _
                                                       "KASIDDO.FLUVTCALZA = '" & ComillasSql(lcl_FLUVTCALZA) & "', " & _
-                                                      "KASIDDO.FEERLIMODI = #" & lcl_FEERLIMODI.ToString("HH:mm") & "#" & _
+                                                      "KASIDDO.FEERLIMODI = '" & lcl_FEERLIMODI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" & _
                                                       " WHERE KASIDDO.IDMAEDDO = " & lcl_IDMAEDDO & _
                                                       "", oCon)
         End With
 
-        ' A failed update shows the message and returns 0, but the local row below is still
-        ' overwritten with the field values.
+        ' A failed update shows the message and returns 0, and the local row below is then left
+        ' as it was.
         Try
             nCant = DAdapter.UpdateCommand.ExecuteNonQuery() 'Número de Filas afectadas
         Catch ex As Exception
@@ -2122,6 +2121,7 @@ Public Class clsTablaKASIDDO
         ' update below leaves oCon closed.
         DAdapter.Dispose()
         oCon.Close()
+        If nCant = 0 Then Return nCant
 
         ' Actualizamos la fila correspondiente en Datos.
         Dim dr As DataRow() = Datos.Select("IDMAEDDO = '" & lcl_IDMAEDDO & "'")
@@ -2284,12 +2284,11 @@ Public Class clsTablaKASIDDO
 
         ' Quitamos la fila correspondiente de Datos.
         Dim dr As DataRow() = Datos.Select("IDMAEDDO = '" & lcl_IDMAEDDO & "'")
-        ' Datos must contain a row with this key. Otherwise dr(0) throws before the adapter is
-        ' disposed and oCon is closed, and the next Open on oCon then throws as well. The row is
-        ' removed here even when the delete failed and nCant is 0. Afterwards the fields still
+        ' The row is removed only when the delete affected rows and Datos holds a row with this
+        ' key. Afterwards the fields still
         ' hold the deleted row's values and lcl_Indice is not adjusted, so it may point past the
         ' last row; CargaDatos treats that as no row and clears the fields on the next load.
-        Datos.Rows.Remove(dr(0))
+        If nCant > 0 AndAlso dr.Length > 0 Then Datos.Rows.Remove(dr(0))
 
         DAdapter.Dispose()
         oCon.Close()
@@ -2382,6 +2381,7 @@ Public Class clsTablaKASIDDO
                 End Try
         End Select
 
+        DAdapter.SelectCommand.Parameters.Clear()
         DAdapter.Dispose()
         oCon.Close()
 
