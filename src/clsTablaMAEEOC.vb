@@ -116,8 +116,8 @@ Public Class clsTablaMAEEOC
         ' select, reads as "" or 0.
         LimpiaDatos()
 
-        ' With no rows, or an index above the row count, the fields stay as LimpiaDatos left them.
-        If Datos.Rows.Count = 0 Or vIndice > Datos.Rows.Count Then
+        ' With no rows, or an index outside the rows, the fields stay as LimpiaDatos left them.
+        If Datos.Rows.Count = 0 Or vIndice < 0 Or vIndice >= Datos.Rows.Count Then
             Exit Sub
         End If
 
@@ -570,6 +570,9 @@ Public Class clsTablaMAEEOC
         Catch ex As Exception
             MsgBox(ex.Message())
             Retorno = 0
+            oComm.Dispose()
+            oCon.Close()
+            Return (Retorno)
         End Try
 
         oComm.Dispose()
@@ -626,6 +629,9 @@ Public Class clsTablaMAEEOC
         Catch ex As Exception
             MsgBox(ex.Message())
             Retorno = 0
+            oComm.Dispose()
+            oCon.Close()
+            Return (Retorno)
         End Try
 
         oComm.Dispose()
@@ -673,13 +679,16 @@ Public Class clsTablaMAEEOC
         Catch ex As Exception
             MsgBox(ex.Message())
             Retorno = 0
+            oComm.Dispose()
+            oCon.Close()
+            Return (Retorno)
         End Try
 
-        ' The current key must be in Datos, or aFilas(0) raises. Remove drops the row outright and
+        ' If the current key is not in Datos, only the database row is removed. Remove drops the row outright and
         ' does not mark it Deleted. The fields and lcl_Indice still point at the removed order
         ' until the next move.
         aFilas = Datos.Select("NroOrdenCompra = '" & lcl_NroOrdenCompra & "'")
-        Datos.Rows.Remove(aFilas(0))
+        If aFilas.Length > 0 Then Datos.Rows.Remove(aFilas(0))
 
         oComm.Dispose()
         oCon.Close()
@@ -763,6 +772,7 @@ Public Class clsTablaMAEEOC
                 End Try
         End Select
 
+        oSqlCmd.SelectCommand.Parameters.Clear()
         oSqlCmd.Dispose()
         oCon.Close()
 
