@@ -382,8 +382,8 @@ Public Class clsTablaMAEUS
             'No hay registros se recargan los datos!!
             RecargaDatosTabla()
             Me.MoveFirst()
-        Else
-            ' The local row is added whatever aRet returned.
+        ElseIf aRet > 0 Then
+            ' The local row is added only when the server stored it.
             Dim aFila As System.Data.DataRow = Datos.NewRow
             aFila.BeginEdit()
             aFila("EMPRESA") = lcl_EMPRESA
@@ -430,17 +430,19 @@ Public Class clsTablaMAEUS
         oCon.Close()
         ' A row with this KOUS must already be in Datos, or aDatos(0) throws. AcceptChanges leaves
         ' the row unchanged so it is not seen as a pending edit.
-        Dim aDatos() As DataRow = Datos.Select("KOUS = '" & Replace(lcl_KOUS, "'", "''") & "'")
-        aDatos(0).BeginEdit()
-        aDatos(0).Item("EMPRESA") = lcl_EMPRESA
-        aDatos(0).Item("KOUS") = lcl_KOUS
-        aDatos(0).Item("KOOP") = lcl_KOOP
-        aDatos(0).Item("ECKOUS") = lcl_ECKOUS
-        aDatos(0).Item("TIPO") = lcl_TIPO
-        aDatos(0).Item("VALOR") = lcl_VALOR
-        aDatos(0).Item("PORADIDMAX") = lcl_PORADIDMAX
-        aDatos(0).EndEdit()
-        aDatos(0).AcceptChanges()
+        If aRet > 0 Then
+            Dim aDatos() As DataRow = Datos.Select("KOUS = '" & Replace(lcl_KOUS, "'", "''") & "'")
+            aDatos(0).BeginEdit()
+            aDatos(0).Item("EMPRESA") = lcl_EMPRESA
+            aDatos(0).Item("KOUS") = lcl_KOUS
+            aDatos(0).Item("KOOP") = lcl_KOOP
+            aDatos(0).Item("ECKOUS") = lcl_ECKOUS
+            aDatos(0).Item("TIPO") = lcl_TIPO
+            aDatos(0).Item("VALOR") = lcl_VALOR
+            aDatos(0).Item("PORADIDMAX") = lcl_PORADIDMAX
+            aDatos(0).EndEdit()
+            aDatos(0).AcceptChanges()
+        End If
         Return aRet
     End Function
     
@@ -456,11 +458,13 @@ Public Class clsTablaMAEUS
             MsgBox(ex.Message)
             aRet = 0
         End Try
-        ' The local row is removed whatever aRet returned, and it must exist in Datos.
-        Dim aDatos() As DataRow = Datos.Select("KOUS = '" & Replace(lcl_KOUS, "'", "''") & "'")
-        Datos.Rows.Remove(aDatos(0))
         aDataAdapter.Dispose()
         oCon.Close()
+        ' The local row is removed only when the server deleted it, and it must exist in Datos.
+        If aRet > 0 Then
+            Dim aDatos() As DataRow = Datos.Select("KOUS = '" & Replace(lcl_KOUS, "'", "''") & "'")
+            Datos.Rows.Remove(aDatos(0))
+        End If
         Return aRet
     End Function
     Public Function EjecutaQry(ByVal StringQry As String) As Integer
@@ -513,6 +517,7 @@ Public Class clsTablaMAEUS
                     MsgBox(ex.Message)
                 End Try
         End Select
+        aAdaptador.SelectCommand.Parameters.Clear()
         aAdaptador.Dispose()
         oCon.Close()
         Return aRet
