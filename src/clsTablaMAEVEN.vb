@@ -64,7 +64,6 @@ Public Class clsTablaMAEVEN
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
     ''' <summary>
     ''' Count reads the live rows. CantidadRegistros is the count stored by the last reload or
@@ -435,7 +434,7 @@ Public Class clsTablaMAEVEN
         If Datos.Rows.Count = 0 Then
             RecargaDatosTabla()
             MoveFirst()
-        Else
+        ElseIf Agregar > 0 Then
             Dim oNNewRow As DataRow
             oNNewRow = Datos.NewRow
             oNNewRow.BeginEdit()
@@ -485,6 +484,7 @@ Public Class clsTablaMAEVEN
         End With
         oDA.Dispose()
         oCon.Close()
+        If Guardar = 0 Then Exit Function
         'Recargar los datos del registro editado
         Dim FilasAreglo() As DataRow
         ' The local row is found by the current key, so a row with that IDMAEVEN must already be
@@ -524,7 +524,7 @@ Public Class clsTablaMAEVEN
         ' As in Guardar, a row with the current IDMAEVEN must be loaded in Datos for index 0 to
         ' exist.
         FilasAreglo = Datos.Select("IDMAEVEN = '" & lcl_IDMAEVEN & "'")
-        Datos.Rows.Remove(FilasAreglo(0))
+        If Eliminar > 0 Then Datos.Rows.Remove(FilasAreglo(0))
 
 
         oDA.Dispose()
@@ -590,6 +590,7 @@ Public Class clsTablaMAEVEN
                     MsgBox(ex.Message)
                 End Try
         End Select
+        oDA.SelectCommand.Parameters.Clear()
         oDA.Dispose()
         oCon.Close()
         ' Returns the rows filled or the rows affected, and a caught error leaves 0.
