@@ -675,6 +675,7 @@ End Function
       End Try
       iCursor.Dispose()
       oCon.Close()
+      If Agregar = 0 Then Exit Function
 
       ' With Datos empty, the whole table is read again and positioned on the first row. Otherwise
       ' a copy of the fields is appended locally and the database is not queried again.
@@ -780,9 +781,10 @@ End Function
       End Try
       iCursor.Dispose()
       oCon.Close()
-      ' The cached row with the same key is overwritten. AcceptChanges marks it unchanged, so it
-      ' matches what was just written.
+      ' After a successful update the cached row with the same key, if present, is overwritten.
+      ' AcceptChanges marks it unchanged, so it matches what was just written.
       Dim rowArray As DataRow() = Datos.Select("IDPRODFACTURAS = " & lcl_IDPRODFACTURAS.ToString)
+      If Guardar > 0 AndAlso rowArray.Length > 0 Then
       rowArray(0).BeginEdit()
       rowArray(0)("IDPRODFACTURAS") = lcl_IDPRODFACTURAS
       rowArray(0)("IDFACTURAS") = lcl_IDFACTURAS
@@ -807,6 +809,7 @@ End Function
       rowArray(0)("GUIA") = lcl_GUIA
       rowArray(0).EndEdit()
       rowArray(0).AcceptChanges()
+      End If
 
    End Function
 
@@ -827,10 +830,10 @@ End Function
          MsgBox(ex.Message)
          Eliminar = False
       End Try
-      ' The row leaves Datos, but lcl_Indice and the field values stay as they were. Reposition
+      ' On success the row leaves Datos, but lcl_Indice and the field values stay as they were. Reposition
       ' afterwards.
       Dim rowArray As DataRow() = Datos.Select("IDPRODFACTURAS = '" & lcl_IDPRODFACTURAS & "'")
-      Datos.Rows.Remove(rowArray(0))
+      If Eliminar > 0 AndAlso rowArray.Length > 0 Then Datos.Rows.Remove(rowArray(0))
       iCursor.Dispose()
       oCon.Close()
       Return Eliminar
@@ -904,6 +907,7 @@ End Function
                MsgBox(ex.Message)
             End Try
       End Select
+      EjecOK.SelectCommand.Parameters.Clear()
       EjecOK.Dispose()
       oCon.Close()
    End Function
