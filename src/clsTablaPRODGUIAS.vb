@@ -107,7 +107,7 @@ Public Class clsTablaPRODGUIAS
     ''' </summary>
     Public Sub CargaDatos(ByVal vIndice As Int32)
         Call LimpiaDatos()
-        If Datos.Rows.Count = 0 Or vIndice > Datos.Rows.Count Then Exit Sub
+        If Datos.Rows.Count = 0 Or vIndice < 0 Or vIndice >= Datos.Rows.Count Then Exit Sub
         If Datos.Columns.Contains("ID") Then lcl_ID = IIf(IsDBNull(Datos.Rows(vIndice).Item("ID")), 0, Datos.Rows(vIndice).Item("ID"))
         If Datos.Columns.Contains("IDDOCUMENTO") Then lcl_IDDOCUMENTO = IIf(IsDBNull(Datos.Rows(vIndice).Item("IDDOCUMENTO")), 0, Datos.Rows(vIndice).Item("IDDOCUMENTO"))
         If Datos.Columns.Contains("NUDO") Then lcl_NUDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("NUDO")), "", Datos.Rows(vIndice).Item("NUDO"))
@@ -334,7 +334,8 @@ Public Class clsTablaPRODGUIAS
             oCS.DataSource = lcl_DireccionDatos
             oCS.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = oCS.ConnectionString
-            oCon.ConnectionString = lcl_ConnectionString
+            oCS.Remove("Provider")
+            oCon.ConnectionString = oCS.ConnectionString
         End Set
     End Property
     Property DireccionDatos() As String
@@ -349,7 +350,8 @@ Public Class clsTablaPRODGUIAS
             oCS.DataSource = lcl_DireccionDatos
             oCS.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = oCS.ConnectionString
-            oCon.ConnectionString = lcl_ConnectionString
+            oCS.Remove("Provider")
+            oCon.ConnectionString = oCS.ConnectionString
         End Set
     End Property
     Property ParametrosConexion() As String
@@ -438,12 +440,14 @@ Public Class clsTablaPRODGUIAS
         End With
         oDA.Dispose()
         oCon.Close()
+        If Agregar = 0 Then Exit Function
 
         ' With an empty Datos the whole table is reloaded and positioned on the first row.
         ' Otherwise a copy of the new row is appended locally, with no second query.
         If Datos.Rows.Count = 0 Then
             Call RecargaDatosTabla()
             Call MoveFirst()
+            lcl_Nuevo = False
         Else
             oDr = Datos.NewRow
             oDr.BeginEdit()
@@ -487,6 +491,7 @@ Public Class clsTablaPRODGUIAS
         End With
         oDA.Dispose()
         oCon.Close()
+        If Guardar = 0 Then Exit Function
 
         ' Copies the saved values into the matching row of Datos so the in-memory table matches
         ' the server without reloading. A row with lcl_ID must already be in Datos. AcceptChanges
@@ -514,8 +519,8 @@ Public Class clsTablaPRODGUIAS
         Dim Linea() As DataRow
         oCon.Open()
         Dim oDA As New SqlDataAdapter("", oCon)
-        ' The row with lcl_ID is removed from Datos as well. That row must be present, or Linea(0)
-        ' fails.
+        ' The row with lcl_ID is removed from Datos as well, when the delete succeeds and that row
+        ' is present.
         oDA.DeleteCommand = New SqlClient.SqlCommand("DELETE FROM PRODGUIAS WHERE ID = " & lcl_ID & "", oCon)
         Try
             Eliminar = oDA.DeleteCommand.ExecuteNonQuery
@@ -524,7 +529,7 @@ Public Class clsTablaPRODGUIAS
             Eliminar = 0
         End Try
         Linea = Datos.Select("ID = " & lcl_ID.ToString)
-        Datos.Rows.Remove(Linea(0))
+        If Eliminar <> 0 AndAlso Linea.Length > 0 Then Datos.Rows.Remove(Linea(0))
         oDA.Dispose()
         oCon.Close()
 
@@ -583,6 +588,7 @@ Public Class clsTablaPRODGUIAS
                     MsgBox(ex.Message)
                 End Try
         End Select
+        oDa.SelectCommand.Parameters.Clear()
         oDa.Dispose()
         oCon.Close()
 
