@@ -368,7 +368,7 @@ Public Class clsTablaRECEPCIONES
             lcl_ConnectionString = value
 
             ' Provider and Data Source are kept separately so ProveedorDeDatos and DireccionDatos
-            ' can rebuild the string. Those rebuilds use only these two keys, so any other key in
+            ' can rebuild the string. Those rebuilds keep only Data Source, so any other key in
             ' this value is dropped by them.
             Dim ConectionString As New System.Data.OleDb.OleDbConnectionStringBuilder(value)
 
@@ -392,11 +392,12 @@ Public Class clsTablaRECEPCIONES
         Set(ByVal value As String)
             lcl_ProveedorDeDatos = value
 
-            ' The new string holds only Provider and Data Source; keys added through
+            ' The new string holds only Data Source; keys added through
             ' ConnectionString or ParametrosConexion are lost.
             Dim buildconex As New System.Data.OleDb.OleDbConnectionStringBuilder
             buildconex.DataSource = lcl_DireccionDatos
             buildconex.Provider = lcl_ProveedorDeDatos
+            buildconex.Remove("Provider")
             lcl_ConnectionString = buildconex.ConnectionString
 
             oCon.ConnectionString = lcl_ConnectionString
@@ -413,6 +414,7 @@ Public Class clsTablaRECEPCIONES
             Dim buildconex As New System.Data.OleDb.OleDbConnectionStringBuilder
             buildconex.DataSource = lcl_DireccionDatos
             buildconex.Provider = lcl_ProveedorDeDatos
+            buildconex.Remove("Provider")
             lcl_ConnectionString = buildconex.ConnectionString
 
             oCon.ConnectionString = lcl_ConnectionString
@@ -608,10 +610,10 @@ Public Class clsTablaRECEPCIONES
         End Try
         Act.Dispose()
         oCon.Close()
-        ' The cached row is located by IDSRD, so a row with lcl_IDSRD must exist in Datos before
-        ' calling. It is overwritten whatever Res holds, and AcceptChanges marks it unchanged so
-        ' it carries no pending edit.
+        ' After a successful update the cached row with lcl_IDSRD, if present, is overwritten, and
+        ' AcceptChanges marks it unchanged so it carries no pending edit.
         Dim regs() As DataRow = Datos.Select("IDSRD = '" & lcl_IDSRD & "'")
+        If Res = 0 OrElse regs.Length = 0 Then Return Res
         regs(0).BeginEdit()
         regs(0)("IDSRD") = lcl_IDSRD
         regs(0)("IDSRE") = lcl_IDSRE
@@ -657,11 +659,11 @@ Public Class clsTablaRECEPCIONES
             Res = 0
         End Try
 
-        ' The same precondition as in Guardar applies. The row leaves Datos whatever Res holds.
+        ' After a successful delete the row, if present, leaves Datos.
         ' lcl_Indice is not moved and the fields keep the deleted values, so the index may now
         ' point at the following row or past the end.
         Dim regs() As DataRow = Datos.Select("IDSRD = '" & lcl_IDSRD & "'")
-        Datos.Rows.Remove(regs(0))
+        If Res > 0 AndAlso regs.Length > 0 Then Datos.Rows.Remove(regs(0))
         Act.Dispose()
         oCon.Close()
         Return Res
