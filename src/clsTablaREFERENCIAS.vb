@@ -95,14 +95,12 @@ Public Class clsTablaREFERENCIAS
     End Sub
 
     ''' <summary>
-    ''' The fields end up holding the row at lcl_Indice, but Datos is emptied afterwards, so Count
-    ''' is 0 until the table is reloaded.
+    ''' The fields end up holding the row at lcl_Indice, and Datos keeps its loaded rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
     ''' <summary>
@@ -386,7 +384,7 @@ Public Class clsTablaREFERENCIAS
     End Function
 
     Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
-        Dim rw() As DataRow = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        Dim rw() As DataRow = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         Dim iCuenta As Integer = rw.Count
         If iCuenta > 0 Then
             CargaDatos(Datos.Rows.IndexOf(rw(0)))
@@ -465,12 +463,12 @@ Public Class clsTablaREFERENCIAS
         oCon.Close()
 
         ' With an empty table the record is reloaded from the database. Otherwise the row is
-        ' appended locally whether or not the insert succeeded. lcl_Nuevo is reset only on the
+        ' appended locally only when the insert succeeded. lcl_Nuevo is reset only on the
         ' append path.
         If Datos.Rows.Count = 0 Then
             Me.RecargaDatosTabla()
             MoveFirst()
-        Else
+        ElseIf resultado > 0 Then
             rw = Datos.NewRow
             rw.BeginEdit()
             rw.Item("IDREFERENCIA") = lcl_IDREFERENCIA
@@ -512,6 +510,7 @@ Public Class clsTablaREFERENCIAS
 
         ' A row with this IDREFERENCIA must already be in Datos. If there is none, rws(0) throws
         ' after the database has already been updated.
+        If resultado = 0 Then Return resultado
         Dim rws() As DataRow = Datos.Select("IDREFERENCIA = '" & lcl_IDREFERENCIA & "'")
         rws(0).BeginEdit()
         rws(0).Item("IDREFERENCIA") = lcl_IDREFERENCIA
@@ -538,10 +537,9 @@ Public Class clsTablaREFERENCIAS
             MsgBox(ex.Message)
             resultado = 0
         End Try
-        ' The local row is removed whatever the delete returned, and it must exist in Datos or
-        ' rws(0) throws.
+        ' The local row is removed only when the delete succeeded and the row exists in Datos.
         Dim rws() As DataRow = Datos.Select("IDREFERENCIA = '" & lcl_IDREFERENCIA & "'")
-        Datos.Rows.Remove(rws(0))
+        If resultado > 0 AndAlso rws.Length > 0 Then Datos.Rows.Remove(rws(0))
         da.Dispose()
         oCon.Close()
 
@@ -562,7 +560,7 @@ Public Class clsTablaREFERENCIAS
         Dim da As New SqlDataAdapter("", oCon)
         ' Only the select command gets these parameters. The insert, update and delete commands
         ' below are built new without them. A SqlParameter can belong to only one command at a
-        ' time, so each call needs parameter objects that an earlier call has not already added.
+        ' time, so they are removed from the select command again before this call returns.
         For Each parametro As SqlParameter In lcl_Parametros
             da.SelectCommand.Parameters.Add(parametro)
         Next
@@ -603,6 +601,7 @@ Public Class clsTablaREFERENCIAS
                     MsgBox(ex.Message)
                 End Try
         End Select
+        da.SelectCommand.Parameters.Clear()
         da.Dispose()
         oCon.Close()
         Return resultado
@@ -633,8 +632,8 @@ Public Class clsTablaREFERENCIAS
             lcl_ParametrosConexion = ""
             oCon.ConnectionString = lcl_ConnectionString
         End If
-        ' Loads a single row, so CantidadRegistros ends at 0 or 1.
-        Dim da As New SqlDataAdapter("SELECT TOP (1) * FROM REFERENCIAS", oCon)
+        ' Loads every row, so CantidadRegistros holds the number of records.
+        Dim da As New SqlDataAdapter("SELECT * FROM REFERENCIAS", oCon)
         Datos.Clear()
         lcl_CantidadRegistros = da.Fill(Datos)
 
