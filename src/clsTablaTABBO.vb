@@ -630,12 +630,13 @@ Public Class clsTablaTABBO
             nRetorno = adp.InsertCommand.ExecuteNonQuery()
         Catch e As Exception
             ' A failed insert shows the message and returns 0, and the table adjustment below
-            ' still runs, so callers must check the return value.
+            ' is skipped, so callers must check the return value.
             MsgBox(e.Message)
             nRetorno = 0
         End Try
         adp.Dispose()
         oCon.Close()
+        If nRetorno = 0 Then Return nRetorno
         '
         '   Bloque de Ajuste del datatable
         '
@@ -730,7 +731,8 @@ Public Class clsTablaTABBO
                 '
                 '   Consulta INSERT
                 '
-                adp.InsertCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                adp.InsertCommand = adp.SelectCommand
+                adp.InsertCommand.CommandText = StringQry
                 Try
                     CantidadRegistros = adp.InsertCommand.ExecuteNonQuery()
                 Catch e As Exception
@@ -740,7 +742,8 @@ Public Class clsTablaTABBO
                 '
                 '   Consulta UPDATE
                 '
-                adp.UpdateCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                adp.UpdateCommand = adp.SelectCommand
+                adp.UpdateCommand.CommandText = StringQry
                 Try
                     CantidadRegistros = adp.UpdateCommand.ExecuteNonQuery
 
@@ -751,13 +754,15 @@ Public Class clsTablaTABBO
                 '
                 '   Consulta DELETE
                 '
-                adp.DeleteCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                adp.DeleteCommand = adp.SelectCommand
+                adp.DeleteCommand.CommandText = StringQry
                 Try
                     CantidadRegistros = adp.DeleteCommand.ExecuteNonQuery()
                 Catch e As Exception
                     MsgBox(e.Message)
                 End Try
         End Select
+        adp.SelectCommand.Parameters.Clear()
         adp.Dispose()
         oCon.Close()
         Return CantidadRegistros
