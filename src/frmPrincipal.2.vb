@@ -32,6 +32,10 @@ Partial Public Class frmPrincipal
 
         Destino = System.IO.Path.Combine(CurrentDirectory, nombreFicheroXML)
 
+        If e.Cancelled OrElse e.Error IsNot Nothing Then
+            Return
+        End If
+
         System.IO.File.WriteAllBytes(Destino, e.Result)
 
     End Sub
