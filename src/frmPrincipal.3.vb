@@ -96,7 +96,7 @@ Partial Public Class frmPrincipal
             RefFactura.EjecutaQry("SELECT * FROM REFERENCIAS WITH ( NOLOCK ) WHERE NUDO = '" & TextoSQL(oFacturas.NUDO) & "' ORDER BY LINEA")
             RefFactura.MoveFirst()
 
-            TablaOC1.EjecutaQry("SELECT FEEMDO, FE01VEDO FROM MAEEDO WHERE TIDO = 'OCC' AND NUDO = '" & TextoSQL(oFacturas.OCC) & "'")
+            TablaOC1.EjecutaQry("SELECT FEEMDO, FE01VEDO, ENDOFI FROM MAEEDO WHERE TIDO = 'OCC' AND NUDO = '" & TextoSQL(oFacturas.OCC) & "'")
             TablaOC1.MoveFirst()
 
             ' Only invoices without a secondary supplier get their supplier name filled from the
@@ -426,10 +426,13 @@ Partial Public Class frmPrincipal
                         End If
                         TablaMAEDDO.MoveNext()
                     Loop
-                    ' A single matching product is enough to return True. Lines that fail to match
-                    ' do not reset cEstado.
+                    ' Every invoice product must appear on the guide. The first line that fails to
+                    ' match sets cEstado to False and ends the comparison.
                     If existe = True Then
                         cEstado = True
+                    Else
+                        cEstado = False
+                        Exit Do
                     End If
                     TablaProductosFactura.MoveNext()
                 Loop

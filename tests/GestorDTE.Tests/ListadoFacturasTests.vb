@@ -21,6 +21,7 @@ Public Class ListadoFacturasTests
                 "(7, '0000001007', '2026-03-24', '2026-04-23', 7350, 'P', '4507', '76555444', 'MADERAS DEL NORTE SPA', '', '', '8001', 1)",
                 "INSERT INTO MAEEDO (IDMAEEDO, TIDO, NUDO, VABRDO) VALUES (11, 'GRC', '0000005001', 10000), (12, 'GRC', '0000005002', 10000), (13, 'FCC', '0000001003', 20000), " &
                 "(14, 'GRC', '0000006001', 4760), (15, 'GRC', '0000007001', 1000), (16, 'GRC', '0000008001', 7000)",
+                "INSERT INTO MAEEDO (IDMAEEDO, TIDO, NUDO, ENDOFI) VALUES (17, 'OCC', '4503', '76555444')",
                 "INSERT INTO MAEDDO (IDMAEDDO, IDMAEEDO, TIDO, NUDO, NULIDO, KOPRCT, TIDOPA, NUDOPA) VALUES (1, 15, 'GRC', '0000007001', '00001', 'P1', 'OCC', '4506')",
                 "INSERT INTO PRODFACTURAS (IDPRODFACTURAS, IDFACTURAS, NUDO, PRODUCTO) VALUES (1, 6, '0000001006', 'P1')",
                 "INSERT INTO REFERENCIAS (IDREFERENCIA, NUDO, LINEA, TIDO, FOLIO, RAZON) VALUES " &
@@ -34,7 +35,7 @@ Public Class ListadoFacturasTests
         GestorDTE.My.MySettings.Default.PComision = Comision
     End Sub
 
-    Private Const Verde As String = "FF008000", Naranja As String = "FFFFA500"
+    Private Const Verde As String = "FF008000", Naranja As String = "FFFFA500", Rojo As String = "FFFF0000"
 
     ''' <summary>The main window with the invoices of March 2026 listed, 5 % commission.</summary>
     Private Shared Function Lista(Optional ByVal Proveedor As String = "< Todos >", Optional ByVal PorEmision As Boolean = True) As frmPrincipal
@@ -80,6 +81,8 @@ Public Class ListadoFacturasTests
         Assert.Equal({Verde, Naranja, Verde}, Colores(Ventana).Take(3))
         Assert.Equal({"0", "0", "1"}, Filas(Ventana, "FacturaRegistrada").Take(3))
         Assert.Equal({"801-4501  ORDEN", "", ""}, Filas(Ventana, "Referencias").Take(3))
+        ' 1003 has no secondary supplier: it takes the name of its order's entity.
+        Assert.Equal("MADERAS DEL NORTE SPA", Filas(Ventana, "ProvSecundario")(2))
         Assert.Equal("0000000777", Filas(Ventana, "GIxlero").First())
         Assert.Equal("62.550", Ventana.txtTotalFacturas.Text)
         Assert.Equal("6", Ventana.txtNumeroVencimientos.Text)
@@ -89,13 +92,20 @@ Public Class ListadoFacturasTests
 
     <Fact>
     Public Sub SinGuiaBuscaLaIxleroLuegoLasDeLaOrdenYRespetaLaRandomGuardada()
+        Ejecuta("INSERT INTO FACTURAS (IDFACTURAS, NUDO, EMISION, VENCIMIENTO, TOTALFACTURA, ESTADO, OCC, RUTSECUNDARIO, GUIA, GUIAIXLERO, GUIARANDOM, RECIBIDO) VALUES " &
+                "(8, '0000001008', '2026-03-25', '2026-04-24', 9000, 'P', '4508', '76555444', '', '', '', 1)",
+                "INSERT INTO MAEEDO (IDMAEEDO, TIDO, NUDO, VABRDO) VALUES (18, 'GRC', '0000007002', 1000)",
+                "INSERT INTO MAEDDO (IDMAEDDO, IDMAEEDO, TIDO, NUDO, NULIDO, KOPRCT, TIDOPA, NUDOPA) VALUES " &
+                "(2, 18, 'GRC', '0000007002', '00001', 'P1', 'OCC', '4508'), (3, 18, 'GRC', '0000007002', '00002', 'P9', 'OCC', '4508')",
+                "INSERT INTO PRODFACTURAS (IDPRODFACTURAS, IDFACTURAS, NUDO, PRODUCTO) VALUES (2, 8, '0000001008', 'P1'), (3, 8, '0000001008', 'P2')")
         Dim Ventana As frmPrincipal = Lista()
 
         ' 1005: its Ixlero guide is within tolerance; 1006: the order's guide is far from the total
-        ' but has the invoice's products; 1007: a Random guide already stored is only checked.
-        Assert.Equal({"0000006001", "0000007001", "0000008001"}, Filas(Ventana, "GuiaRandom").Skip(3))
-        Assert.Equal({Verde, Naranja, Verde}, Colores(Ventana).Skip(3))
-        Assert.Equal({"P 0000006001 0", "P 0000007001 2", "P 8001 1"}, Guardadas().Skip(4))
+        ' but has the invoice's products; 1007: a Random guide already stored is only checked;
+        ' 1008: the order's guide lacks one of the invoice's products, so it is dropped.
+        Assert.Equal({"0000006001", "0000007001", "0000008001", ""}, Filas(Ventana, "GuiaRandom").Skip(3))
+        Assert.Equal({Verde, Naranja, Verde, Rojo}, Colores(Ventana).Skip(3))
+        Assert.Equal({"P 0000006001 0", "P 0000007001 2", "P 8001 1", "P  1"}, Guardadas().Skip(4))
         Cierra(Ventana)
     End Sub
 
