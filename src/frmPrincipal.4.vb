@@ -207,7 +207,9 @@ Partial Public Class frmPrincipal
             ' Invoiced 8 and received 6 gives 75, stored as the number 75. Invoiced 3 and received
             ' 2 gives 66.666..., stored as the text "66.67". Only fractional results become
             ' formatted strings.
-            porRecibido = (TotalPrdRec / TotalPrdFact) * 100.0
+            If TotalPrdFact <> 0 Then
+                porRecibido = (TotalPrdRec / TotalPrdFact) * 100.0
+            End If
             If porRecibido <> Int(porRecibido) Then
                 oItem.Cells("Recibido").Value = FormatNumber(porRecibido, 2)
             Else
