@@ -18,6 +18,7 @@ Partial Public Class frmPrincipal
         Cursor = Cursors.WaitCursor
         ' Starts a new Excel instance, which is not shown until the end of the export.
         Dim excel_app As New Excel.Application
+        Try
         Dim work_books As Excel.Workbook = _
             excel_app.Workbooks.Add(Type.Missing)
         Dim worksheet As Excel.Worksheet
@@ -241,13 +242,19 @@ Partial Public Class frmPrincipal
         With worksheet
             .Range("A1:M" & CStr(intFila - 1)).Font.Name = "Arial"
             .Range("A1:M" & CStr(intFila - 1)).Font.Size = 10
-            .Range("A1:M" & CStr(intFila - 1)).Font.Color = Color.Red
+            .Range("A1:M" & CStr(intFila - 1)).Font.Color = ColorTranslator.ToOle(Color.Red)
 
             .PageSetup.LeftMargin = 20
             .PageSetup.RightMargin = 20
             .PageSetup.TopMargin = 20
             .PageSetup.BottomMargin = 20
         End With
+        Catch
+            Cursor = Cursors.Default
+            excel_app.DisplayAlerts = False
+            excel_app.Quit()
+            Throw
+        End Try
 
         Cursor = Cursors.Default
         ' The message box blocks before Excel is made visible, so the sheet appears only after it

@@ -48,6 +48,9 @@ Namespace Microsoft.Office.Interop.Excel
             Next
         End Sub
 
+        ' There are no dialogs to turn off; the setting is only kept.
+        Public Property DisplayAlerts As Boolean = True
+
         ' The range last selected on the active sheet (A1 when nothing was selected).
         Public ReadOnly Property Selection As Object
             Get

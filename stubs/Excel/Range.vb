@@ -298,7 +298,7 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        ' An Excel colour number, or a System.Drawing.Color.
+        ' An Excel colour number.
         Public Property Color As Object
             Get
                 Return ExcelColor.ToNumber(_r.FirstStyle.Font.FontColor, _r.Sheet.Parent.Book)
@@ -380,7 +380,6 @@ Namespace Microsoft.Office.Interop.Excel
 
     Friend Module ExcelColor
         Function FromValue(value As Object) As XLColor
-            If TypeOf value Is System.Drawing.Color Then Return XLColor.FromColor(DirectCast(value, System.Drawing.Color))
             Dim n = CLng(value)
             Return XLColor.FromArgb(CInt(n And 255), CInt((n >> 8) And 255), CInt((n >> 16) And 255))
         End Function
