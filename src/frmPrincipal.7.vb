@@ -40,7 +40,12 @@ Partial Public Class frmPrincipal
     End Sub
 
     Private Sub AsignarGuiaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AsignarGuiaToolStripMenuItem.Click
-        Dim NumeroGuia = Ceros_Izquierda(InputBox("Introduzca el Número de Guia", "Gestor DTE").Trim, 10)
+        Dim Entrada = InputBox("Introduzca el Número de Guia", "Gestor DTE").Trim
+        If Entrada = "" Then
+            Fila = -1
+            Exit Sub
+        End If
+        Dim NumeroGuia = Ceros_Izquierda(Entrada, 10)
         Dim Tabla As New clsTablaMAEEDO
 
 
@@ -57,7 +62,7 @@ Partial Public Class frmPrincipal
             ' may still associate the number after confirming.
             Tabla.EjecutaQry("SELECT NUDO FROM MAEEDO WHERE TIDO='GRC' AND NUDO='" & Replace(NumeroGuia, "'", "''") & "'")
             If Tabla.Count = 0 Then
-                If MsgBox("¿La guia no está registrada, desea asociarla de igual forma?", vbQuestion + vbCritical + vbYesNo, "Gestor DTE") = vbYes Then
+                If MsgBox("¿La guia no está registrada, desea asociarla de igual forma?", vbQuestion + vbYesNo, "Gestor DTE") = vbYes Then
                     Tabla.EjecutaQry("UPDATE FACTURAS SET GUIA='" & Replace(NumeroGuia, "'", "''") & "' WHERE NUDO='" & TextoSql(Me.DataGridView1.Rows(Fila).Cells("Factura").Value) & "'")
                     Me.DataGridView1.Rows(Fila).Cells("Guia").Value = NumeroGuia
                 End If
@@ -70,7 +75,12 @@ Partial Public Class frmPrincipal
     End Sub
 
     Private Sub AsignarGuiaChilematToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AsignarGuiaChilematToolStripMenuItem.Click
-        Dim NumeroGuia = Ceros_Izquierda(InputBox("Introduzca el Número de Guia", "Gestor DTE").Trim, 10)
+        Dim Entrada = InputBox("Introduzca el Número de Guia", "Gestor DTE").Trim
+        If Entrada = "" Then
+            Fila = -1
+            Exit Sub
+        End If
+        Dim NumeroGuia = Ceros_Izquierda(Entrada, 10)
         Dim Tabla As New clsTablaMAEEDO
 
         Tabla.ConnectionString = sConexion
@@ -83,7 +93,7 @@ Partial Public Class frmPrincipal
         Else
             Tabla.EjecutaQry("SELECT NUDO FROM MAEEDO WHERE TIDO='GRC' AND NUDO='" & Replace(NumeroGuia, "'", "''") & "'")
             If Tabla.Count = 0 Then
-                If MsgBox("¿La guia no está registrada, desea asociarla de igual forma?", vbQuestion + vbCritical + vbYesNo, "Gestor DTE") = vbYes Then
+                If MsgBox("¿La guia no está registrada, desea asociarla de igual forma?", vbQuestion + vbYesNo, "Gestor DTE") = vbYes Then
                     Tabla.EjecutaQry("UPDATE FACTURAS SET GUIACHILEMAT='" & Replace(NumeroGuia, "'", "''") & "' WHERE NUDO='" & TextoSql(Me.DataGridView1.Rows(Fila).Cells("Factura").Value) & "'")
                     Me.DataGridView1.Rows(Fila).Cells("GChilemat").Value = NumeroGuia
                 End If
@@ -163,7 +173,12 @@ Partial Public Class frmPrincipal
 
 
     Private Sub AsignarGuiaRandomToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AsignarGuiaRandomToolStripMenuItem.Click
-        Dim NumeroGuia = Ceros_Izquierda(InputBox("Introduzca el Número de Guia", "Gestor DTE").Trim, 10)
+        Dim Entrada = InputBox("Introduzca el Número de Guia", "Gestor DTE").Trim
+        If Entrada = "" Then
+            Fila = -1
+            Exit Sub
+        End If
+        Dim NumeroGuia = Ceros_Izquierda(Entrada, 10)
         Dim Tabla As New clsTablaMAEEDO
 
 
@@ -180,7 +195,7 @@ Partial Public Class frmPrincipal
         Else
             Tabla.EjecutaQry("SELECT NUDO FROM MAEEDO WHERE TIDO='GRC' AND NUDO='" & Replace(NumeroGuia, "'", "''") & "'")
             If Tabla.Count = 0 Then
-                If MsgBox("¿La guia no está registrada, desea asociarla de igual forma?", vbQuestion + vbCritical + vbYesNo, "Gestor DTE") = vbYes Then
+                If MsgBox("¿La guia no está registrada, desea asociarla de igual forma?", vbQuestion + vbYesNo, "Gestor DTE") = vbYes Then
                     Tabla.EjecutaQry("UPDATE FACTURAS SET GUIARANDOM='" & Replace(NumeroGuia, "'", "''") & "' WHERE NUDO='" & TextoSql(Me.DataGridView1.Rows(Fila).Cells("Factura").Value) & "'")
                     Me.DataGridView1.Rows(Fila).Cells("GuiaRandom").Value = NumeroGuia
                     Me.DataGridView1.Rows(Fila).Cells("RegG").Value = ImageList1.Images(1)

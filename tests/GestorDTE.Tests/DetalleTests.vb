@@ -140,6 +140,8 @@ Public Class DetalleTests
         Dim Ventana As frmPrincipal = Listada()
         Responde(New Action(Of Form)(Sub(Buscar) CType(Buscar, FrmBuscarProveedor).btnCancelar.PerformClick()))
         Menu(Ventana, Ventana.AsignarProveedorSecundarioToolStripMenuItem)
+        Responde("")
+        Menu(Ventana, Ventana.AsignarGuiaToolStripMenuItem)
         Responde("999", DialogResult.No)
         Menu(Ventana, Ventana.AsignarGuiaToolStripMenuItem)
 
