@@ -98,7 +98,11 @@ Public Class clsTablaFACTURAS
         Dim Proximo As Long = 1
 
         dAd.SelectCommand.CommandText = "SELECT TOP 1 IDFACTURAS FROM FACTURAS ORDER BY IDFACTURAS DESC"
-        dAd.Fill(dtaux)
+        Try
+            dAd.Fill(dtaux)
+        Finally
+            oCon.Close()
+        End Try
         If dtaux.Rows.Count > 0 Then
             Proximo = dtaux.Rows(0).Item(0) + 1
         End If
@@ -133,14 +137,12 @@ Public Class clsTablaFACTURAS
         LimpiaDatos()
     End Sub
     ''' <summary>
-    ''' The fields are reloaded from the current row before Datos is emptied. Afterwards Count
-    ''' is 0 until RecargaDatosTabla runs again, while the fields keep the reloaded record.
+    ''' The fields are reloaded from the current row, and Datos keeps its loaded rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
     Public ReadOnly Property Count() As Integer
         Get
@@ -511,8 +513,8 @@ Public Class clsTablaFACTURAS
         End Get
     End Property
     ''' <summary>
-    ''' The string is rebuilt from only Provider and DataSource, so any other keys in the
-    ''' previous connection string are dropped.
+    ''' The string is rebuilt from DataSource alone, as SqlConnection takes no Provider key, so any
+    ''' other keys in the previous connection string are dropped.
     ''' </summary>
     Public Property ProveedorDeDatos() As String
         Get
@@ -524,11 +526,10 @@ Public Class clsTablaFACTURAS
             Dim sbOLE As New OleDb.OleDbConnectionStringBuilder
             sbOLE.DataSource = lcl_DireccionDatos
             sbOLE.Provider = lcl_ProveedorDeDatos
+            sbOLE.Remove("Provider")
             lcl_ConnectionString = sbOLE.ConnectionString
 
-            Dim sbSQL As New SqlConnectionStringBuilder
-            sbSQL.DataSource = lcl_DireccionDatos
-            oCon.ConnectionString = sbSQL.ConnectionString
+            oCon.ConnectionString = lcl_ConnectionString
 
         End Set
     End Property
@@ -542,6 +543,7 @@ Public Class clsTablaFACTURAS
             Dim sbOLE As New OleDb.OleDbConnectionStringBuilder
             sbOLE.DataSource = lcl_DireccionDatos
             sbOLE.Provider = lcl_ProveedorDeDatos
+            sbOLE.Remove("Provider")
             lcl_ConnectionString = sbOLE.ConnectionString
 
             oCon.ConnectionString = lcl_ConnectionString
@@ -744,9 +746,11 @@ Public Class clsTablaFACTURAS
 
         End With
         oCon.Close()
-        ' This requires the record to be in Datos; with no match, drAux(0) throws.
+        If Guardar = 0 Then Exit Function
+        ' Without the record in Datos only the database is updated.
         ' AcceptChanges marks the row as unchanged, so it does not show as pending.
         drAux = Datos.Select("IDFACTURAS = " & lcl_IDFACTURAS.ToString)
+        If drAux.Length = 0 Then Exit Function
         drAux(0).BeginEdit()
 
         drAux(0).Item("IDFACTURAS") = lcl_IDFACTURAS
@@ -777,9 +781,8 @@ Public Class clsTablaFACTURAS
     End Function
 
     ''' <summary>
-    ''' The local row is removed after the database delete, whatever the delete returned. If no
-    ''' row matches, the error is swallowed. lcl_Indice and the fields are not changed, so they
-    ''' still hold the deleted record.
+    ''' The local row is removed only when the database delete succeeded and the row is in
+    ''' Datos. lcl_Indice and the fields are not changed, so they still hold the deleted record.
     ''' </summary>
     Public Function Eliminar() As Integer
         Dim drAux() As DataRow
@@ -804,7 +807,7 @@ Public Class clsTablaFACTURAS
 
         Try
             drAux = Datos.Select("IDFACTURAS = '" & lcl_IDFACTURAS & "'")
-            Datos.Rows.Remove(drAux(0))
+            If Eliminar > 0 AndAlso drAux.Length > 0 Then Datos.Rows.Remove(drAux(0))
         Catch ex As Exception
 
         End Try
@@ -826,10 +829,9 @@ Public Class clsTablaFACTURAS
         oCon.Open()
         Dim dAd As New SqlClient.SqlDataAdapter("", oCon)
         Dim Parametro As SqlParameter
-        ' Parametros only goes on the SelectCommand; the insert, update and delete commands
-        ' below are built fresh without them. SqlClient does not let one SqlParameter object
-        ' sit in two commands' collections at once, so the same objects can't simply be passed
-        ' again to a later call.
+        ' Parametros only goes on the SelectCommand, which the insert, update and delete
+        ' branches below reuse. SqlClient does not let one SqlParameter object sit in two
+        ' commands' collections at once, so they are removed again before this call returns.
         For Each Parametro In lcl_Parametros
             dAd.SelectCommand.Parameters.Add(Parametro)
         Next
@@ -851,21 +853,24 @@ Public Class clsTablaFACTURAS
                 End Try
 
             Case Is = "insert"
-                dAd.InsertCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                dAd.InsertCommand = dAd.SelectCommand
+                dAd.InsertCommand.CommandText = StringQry
                 Try
                     EjecutaQry = dAd.InsertCommand.ExecuteNonQuery()
                 Catch EX As Exception
                     MsgBox(EX.Message)
                 End Try
             Case "update"
-                dAd.UpdateCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                dAd.UpdateCommand = dAd.SelectCommand
+                dAd.UpdateCommand.CommandText = StringQry
                 Try
                     EjecutaQry = dAd.UpdateCommand.ExecuteNonQuery()
                 Catch EX As Exception
                     MsgBox(EX.Message)
                 End Try
             Case Is = "delete"
-                dAd.DeleteCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                dAd.DeleteCommand = dAd.SelectCommand
+                dAd.DeleteCommand.CommandText = StringQry
                 Try
                     EjecutaQry = dAd.DeleteCommand.ExecuteNonQuery()
                 Catch EX As Exception
@@ -881,6 +886,7 @@ Public Class clsTablaFACTURAS
                 End Try
 
         End Select
+        dAd.SelectCommand.Parameters.Clear()
         dAd.Dispose()
         oCon.Close()
     End Function
