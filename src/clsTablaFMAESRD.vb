@@ -46,15 +46,12 @@ Public Class clsTablaFMAESRD
         LimpiaDatos()
     End Sub
     ''' <summary>
-    ''' The fields are reloaded from the current index before Datos is emptied. Afterwards
-    ''' navigation finds no rows until RecargaDatosTabla runs, and the next Agregar takes its reload
-    ''' path.
+    ''' The fields are reloaded from the current index, and Datos keeps its loaded rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()                                                           ' Esto asegura una recarga
     End Sub
 
 #Region "===========================================================      CÓDIGO DATA STORE / TOMADO DE FUERA, ORIGINAL"
@@ -599,7 +596,7 @@ Public Class clsTablaFMAESRD
     ''' <remarks>
     ''' </remarks>
     Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
-        Dim xDR() As DataRow = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")        ' Primera tabla
+        Dim xDR() As DataRow = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")        ' Primera tabla
         ' Returns the first row with "sValorClave" 
         Dim xRetorno As Integer = xDR.Count                                                                    ' Busco el tama˝o del DR para el retorno
         If xRetorno > 0 Then CargaDatos(Datos.Rows.IndexOf(xDR(0)))                                      ' Carga datos del primer dataRowx encontrado
