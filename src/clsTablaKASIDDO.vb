@@ -1577,13 +1577,14 @@ Public Class clsTablaKASIDDO
             ProveedorDeDatos = lcl_ProveedorDeDatos
         End Get
         Set(ByVal value As String)
-            ' Rebuilds the whole connection string from Data Source and Provider only. Every other
+            ' Rebuilds the whole connection string from Data Source only. Every other
             ' keyword from a string set earlier through ConnectionString, such as a catalog or
             ' credentials, is dropped. Set ConnectionString after these two when both are needed.
             lcl_ProveedorDeDatos = value
             Dim acn As OleDb.OleDbConnectionStringBuilder = New OleDb.OleDbConnectionStringBuilder
             acn.DataSource = lcl_DireccionDatos
             acn.Provider = lcl_ProveedorDeDatos
+            acn.Remove("Provider")
             lcl_ConnectionString = acn.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -1594,12 +1595,13 @@ Public Class clsTablaKASIDDO
             DireccionDatos = lcl_DireccionDatos
         End Get
         Set(ByVal value As String)
-            ' Same rebuild as ProveedorDeDatos: only Data Source and Provider survive, and oCon
+            ' Same rebuild as ProveedorDeDatos: only Data Source survives, and oCon
             ' gets the new string at once, so this must not run while oCon is open.
             lcl_DireccionDatos = value
             Dim acn As OleDb.OleDbConnectionStringBuilder = New OleDb.OleDbConnectionStringBuilder
             acn.DataSource = lcl_DireccionDatos
             acn.Provider = lcl_ProveedorDeDatos
+            acn.Remove("Provider")
             lcl_ConnectionString = acn.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -1633,9 +1635,9 @@ Public Class clsTablaKASIDDO
     ' Función Buscar(), busca un Valor en un campo dado
     Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
         Dim itemfound As DataRow()
-        ' The field name goes between brackets and the value between apostrophes. A value
-        ' containing an apostrophe ends the literal early and makes the filter expression fail.
-        itemfound = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        ' The field name goes between brackets and the value between apostrophes, with any
+        ' apostrophe in the value doubled.
+        itemfound = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         Buscar = itemfound.Count
         If Buscar > 0 Then CargaDatos(Datos.Rows.IndexOf(itemfound(0)))
     End Function
@@ -1807,8 +1809,8 @@ Public Class clsTablaKASIDDO
         End With
 
         Dim nCant As Integer
-        ' A failed insert shows the message and leaves nCant at 0, but execution continues: the
-        ' read-back still runs, or the local row is still added below.
+        ' A failed insert shows the message and leaves nCant at 0. The read-back below still
+        ' runs, but no local row is added.
         Try
             nCant = DAdapter.InsertCommand.ExecuteNonQuery() 'Número de Filas afectadas
         Catch ex As Exception
@@ -1834,6 +1836,7 @@ Public Class clsTablaKASIDDO
 
         DAdapter.Dispose()
         oCon.Close()
+        If nCant = 0 Then Return nCant
 
         ' The local row mirrors the values just sent, so Datos can be browsed without reloading
         ' the table. CantidadRegistros is not raised here, so call CuentaRegistros before using
@@ -1963,8 +1966,9 @@ Public Class clsTablaKASIDDO
             .EndEdit()
             Datos.Rows.Add(drNew)
         End With
-        ' Only reached when Datos already had rows; the early return above leaves lcl_Nuevo as it
-        ' was. The new row is not accepted, so its RowState stays Added.
+        ' Only reached when Datos already had rows and the insert succeeded; the early returns
+        ' above leave lcl_Nuevo as it was. The new row is not accepted, so its RowState stays
+        ' Added.
         lcl_Nuevo = False
         Return nCant
     End Function
@@ -2125,9 +2129,9 @@ Public Class clsTablaKASIDDO
 
         ' Actualizamos la fila correspondiente en Datos.
         Dim dr As DataRow() = Datos.Select("IDMAEDDO = '" & lcl_IDMAEDDO & "'")
-        ' Datos must hold a row with the current IDMAEDDO. Select returns an empty array when none
-        ' matches, and dr(0) then throws after the database has already been updated. This
-        ' happens, for example, when Datos was refilled by a SELECT that did not bring this row.
+        ' When Datos holds no row with the current IDMAEDDO, as after a SELECT that did not bring
+        ' this row, only the database is updated.
+        If dr.Length = 0 Then Return nCant
         ' The key is written in quotes, and the expression engine converts the text to the
         ' column's numeric type before comparing, so '15' matches 15.
         With dr(0)
@@ -2328,9 +2332,8 @@ Public Class clsTablaKASIDDO
         Dim oPara As SqlClient.SqlParameter
         ' Every item in Parametros must be a SqlParameter, or the loop throws an
         ' InvalidCastException while oCon is already open. The parameters go onto the
-        ' SelectCommand only. The insert, update and delete branches build fresh commands without
-        ' them, so @ placeholders work only in SELECT text. The collection is not emptied here and
-        ' is reused by every later call.
+        ' SelectCommand, which the insert, update and delete branches reuse, and are taken off it
+        ' again at the end. The collection is not emptied here and is reused by every later call.
         For Each oPara In lcl_Parametros
             DAdapter.SelectCommand.Parameters.Add(oPara)
         Next
@@ -2356,24 +2359,27 @@ Public Class clsTablaKASIDDO
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
-            ' Insert, update and delete each run their own command without Parametros and return
+            ' Insert, update and delete run through the SelectCommand with Parametros and return
             ' the rows affected. A failure shows the message and returns 0.
             Case "insert"
-                DAdapter.InsertCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                DAdapter.InsertCommand = DAdapter.SelectCommand
+                DAdapter.InsertCommand.CommandText = StringQry
                 Try
                     nCant = DAdapter.InsertCommand.ExecuteNonQuery() 'Número de Filas afectadas
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
             Case "update"
-                DAdapter.UpdateCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                DAdapter.UpdateCommand = DAdapter.SelectCommand
+                DAdapter.UpdateCommand.CommandText = StringQry
                 Try
                     nCant = DAdapter.UpdateCommand.ExecuteNonQuery() 'Número de Filas afectadas
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
             Case "delete"
-                DAdapter.DeleteCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                DAdapter.DeleteCommand = DAdapter.SelectCommand
+                DAdapter.DeleteCommand.CommandText = StringQry
                 Try
                     nCant = DAdapter.DeleteCommand.ExecuteNonQuery() 'Número de Filas afectadas
                 Catch ex As Exception
