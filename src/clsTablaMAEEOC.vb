@@ -59,14 +59,12 @@ Public Class clsTablaMAEEOC
         LimpiaDatos()
     End Sub
     ''' <summary>
-    ''' CargaDatos reloads the row at lcl_Indice, then Datos.Clear empties the rows. The fields keep
-    ''' that row's values while Count becomes 0, until RecargaDatosTabla is called.
+    ''' CargaDatos reloads the row at lcl_Indice, and Datos keeps its loaded rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
 
@@ -463,7 +461,7 @@ Public Class clsTablaMAEEOC
         Dim myDR() As System.Data.DataRow
 
         ' The brackets let field names contain spaces. A ] in sCampo ends the name early.
-        myDR = Datos.Select("[" + sCampo + "] = '" + sValorClave + "'")
+        myDR = Datos.Select("[" + sCampo + "] = '" + Replace(sValorClave, "'", "''") + "'")
         iCant = myDR.Count
 
         If iCant > 0 Then
@@ -637,9 +635,10 @@ Public Class clsTablaMAEEOC
         oComm.Dispose()
         oCon.Close()
 
-        ' The current key must already be in Datos, or aFilas(0) raises. The integer column is
+        ' If the current key is not in Datos, only the database row is updated. The integer column is
         ' compared with a quoted literal, e.g. NroOrdenCompra = '15'.
         aFilas = Datos.Select("NroOrdenCompra = '" & lcl_NroOrdenCompra & "'")
+        If aFilas.Length = 0 Then Return (Retorno)
         aFilas(0).BeginEdit()
         aFilas(0).Item("NroOrdenCompra") = lcl_NroOrdenCompra
         aFilas(0).Item("Sucursal") = lcl_Sucursal
@@ -716,9 +715,8 @@ Public Class clsTablaMAEEOC
         ' fill in below.
         oSqlCmd = New SqlClient.SqlDataAdapter("", oCon)
 
-        ' Only the SELECT path and the fallback path see these parameters. They are added to
-        ' SelectCommand, and the INSERT, UPDATE and DELETE branches build new commands that do not
-        ' have them.
+        ' The parameters are added to SelectCommand, which the INSERT, UPDATE and DELETE branches
+        ' also use.
         For Each Parametro As SqlClient.SqlParameter In lcl_Parametros
             oSqlCmd.SelectCommand.Parameters.Add(Parametro)
 
@@ -738,7 +736,8 @@ Public Class clsTablaMAEEOC
                     MsgBox(ex.Message())
                 End Try
             Case "insert"
-                oSqlCmd.InsertCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                oSqlCmd.InsertCommand = oSqlCmd.SelectCommand
+                oSqlCmd.InsertCommand.CommandText = StringQry
 
                 Try
                     iRet = oSqlCmd.InsertCommand.ExecuteNonQuery
@@ -746,7 +745,8 @@ Public Class clsTablaMAEEOC
                     MsgBox(ex.Message())
                 End Try
             Case "update"
-                oSqlCmd.UpdateCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                oSqlCmd.UpdateCommand = oSqlCmd.SelectCommand
+                oSqlCmd.UpdateCommand.CommandText = StringQry
 
                 Try
                     iRet = oSqlCmd.UpdateCommand.ExecuteNonQuery
@@ -754,7 +754,8 @@ Public Class clsTablaMAEEOC
                     MsgBox(ex.Message())
                 End Try
             Case "delete"
-                oSqlCmd.DeleteCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                oSqlCmd.DeleteCommand = oSqlCmd.SelectCommand
+                oSqlCmd.DeleteCommand.CommandText = StringQry
 
                 Try
                     iRet = oSqlCmd.DeleteCommand.ExecuteNonQuery
