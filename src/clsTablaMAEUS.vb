@@ -18,8 +18,8 @@ Public Class clsTablaMAEUS
     Private lcl_BOF As Boolean
     Private lcl_EOF As Boolean
     ''' <summary>
-    ''' The SqlParameter objects in this collection are attached only to the select command in
-    ''' EjecutaQry. Insert, update and delete statements run there without them.
+    ''' The SqlParameter objects in this collection are attached to the select command in
+    ''' EjecutaQry, which also runs the insert, update and delete statements.
     ''' </summary>
     Private lcl_Parametros As New Collection
     Private lcl_CampoClave As String = "KOUS"
@@ -55,14 +55,12 @@ Public Class clsTablaMAEUS
         LimpiaDatos()
     End Sub
     ''' <summary>
-    ''' The current row is copied into the fields before Datos is emptied, so the values survive.
-    ''' Navigation finds no rows afterwards until RecargaDatosTabla runs again.
+    ''' The current row is copied back into the fields, and Datos keeps its loaded rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
     ''' <summary>
     ''' Count is live. CantidadRegistros changes only in RecargaDatosTabla and CuentaRegistros.
@@ -97,9 +95,9 @@ Public Class clsTablaMAEUS
 
     Public Sub CargaDatos(ByVal vIndice As Integer)
         LimpiaDatos()
-        ' Fields are cleared first, so an empty table or an index at or past the last row leaves
+        ' Fields are cleared first, so an empty table or an index outside the rows leaves
         ' them blank or zero.
-        If Datos.Rows.Count = 0 Or vIndice >= Datos.Rows.Count Then Exit Sub
+        If Datos.Rows.Count = 0 Or vIndice < 0 Or vIndice >= Datos.Rows.Count Then Exit Sub
         ' EjecutaQry can fill Datos with only some columns. A missing column keeps its cleared
         ' value, and DBNull becomes "" or 0.
         If Datos.Columns.Contains("EMPRESA") Then
@@ -267,11 +265,12 @@ Public Class clsTablaMAEUS
         End Get
         Set(ByVal value As String)
             lcl_ProveedorDeDatos = value
-            ' The connection string is rebuilt from only Data Source and Provider, so any other
+            ' The connection string is rebuilt from only Data Source, so any other
             ' keys set earlier are dropped.
             Dim aStringDeConexion As New OleDb.OleDbConnectionStringBuilder
             aStringDeConexion.DataSource = lcl_DireccionDatos
             aStringDeConexion.Provider = lcl_ProveedorDeDatos
+            aStringDeConexion.Remove("Provider")
             lcl_ConnectionString = aStringDeConexion.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -285,6 +284,7 @@ Public Class clsTablaMAEUS
             Dim aStringDeConexion As New OleDb.OleDbConnectionStringBuilder
             aStringDeConexion.DataSource = lcl_DireccionDatos
             aStringDeConexion.Provider = lcl_ProveedorDeDatos
+            aStringDeConexion.Remove("Provider")
             lcl_ConnectionString = aStringDeConexion.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -428,10 +428,11 @@ Public Class clsTablaMAEUS
         End Try
         aDataAdapter.Dispose()
         oCon.Close()
-        ' A row with this KOUS must already be in Datos, or aDatos(0) throws. AcceptChanges leaves
+        ' Without a row with this KOUS in Datos only the server is updated. AcceptChanges leaves
         ' the row unchanged so it is not seen as a pending edit.
         If aRet > 0 Then
             Dim aDatos() As DataRow = Datos.Select("KOUS = '" & Replace(lcl_KOUS, "'", "''") & "'")
+            If aDatos.Length = 0 Then Return aRet
             aDatos(0).BeginEdit()
             aDatos(0).Item("EMPRESA") = lcl_EMPRESA
             aDatos(0).Item("KOUS") = lcl_KOUS
@@ -460,10 +461,10 @@ Public Class clsTablaMAEUS
         End Try
         aDataAdapter.Dispose()
         oCon.Close()
-        ' The local row is removed only when the server deleted it, and it must exist in Datos.
+        ' The local row is removed only when the server deleted it and it exists in Datos.
         If aRet > 0 Then
             Dim aDatos() As DataRow = Datos.Select("KOUS = '" & Replace(lcl_KOUS, "'", "''") & "'")
-            Datos.Rows.Remove(aDatos(0))
+            If aDatos.Length > 0 Then Datos.Rows.Remove(aDatos(0))
         End If
         Return aRet
     End Function
@@ -496,21 +497,24 @@ Public Class clsTablaMAEUS
                     MsgBox(ex.Message)
                 End Try
             Case "insert"
-                aAdaptador.InsertCommand = New SqlCommand(StringQry, oCon)
+                aAdaptador.InsertCommand = aAdaptador.SelectCommand
+                aAdaptador.InsertCommand.CommandText = StringQry
                 Try
                     aRet = aAdaptador.InsertCommand.ExecuteNonQuery
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
             Case "update"
-                aAdaptador.UpdateCommand = New SqlCommand(StringQry, oCon)
+                aAdaptador.UpdateCommand = aAdaptador.SelectCommand
+                aAdaptador.UpdateCommand.CommandText = StringQry
                 Try
                     aRet = aAdaptador.UpdateCommand.ExecuteNonQuery
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
             Case "delete"
-                aAdaptador.DeleteCommand = New SqlCommand(StringQry, oCon)
+                aAdaptador.DeleteCommand = aAdaptador.SelectCommand
+                aAdaptador.DeleteCommand.CommandText = StringQry
                 Try
                     aRet = aAdaptador.DeleteCommand.ExecuteNonQuery
                 Catch ex As Exception
