@@ -319,6 +319,7 @@ Public Class clsTablaMAEVEN
             Dim ocsb As New OleDbConnectionStringBuilder()
             ocsb.DataSource = lcl_DireccionDatos
             ocsb.Provider = lcl_ProveedorDeDatos
+            ocsb.Remove("Provider")
             lcl_ConnectionString = ocsb.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -355,7 +356,7 @@ Public Class clsTablaMAEVEN
         Dim num As Integer
         ' The field name is bracketed so names with spaces or reserved words still work. The value
         ' is compared as quoted text.
-        FilasAreglo = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        FilasAreglo = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         num = FilasAreglo.Count
         If num > 0 Then
             CargaDatos(Datos.Rows.IndexOf(FilasAreglo(0)))
@@ -487,10 +488,11 @@ Public Class clsTablaMAEVEN
         If Guardar = 0 Then Exit Function
         'Recargar los datos del registro editado
         Dim FilasAreglo() As DataRow
-        ' The local row is found by the current key, so a row with that IDMAEVEN must already be
-        ' in Datos or index 0 throws. The quoted value is converted by the DataTable to the column
+        ' The local row is found by the current key. Without a row with that IDMAEVEN in Datos
+        ' only the server is updated. The quoted value is converted by the DataTable to the column
         ' type.
         FilasAreglo = Datos.Select("IDMAEVEN = '" & lcl_IDMAEVEN & "'")
+        If FilasAreglo.Length = 0 Then Exit Function
         FilasAreglo(0).BeginEdit()
         FilasAreglo(0).Item("IDMAEVEN") = lcl_IDMAEVEN
         FilasAreglo(0).Item("IDMAEEDO") = lcl_IDMAEEDO
@@ -521,10 +523,10 @@ Public Class clsTablaMAEVEN
         End With
         ' Eliminamos el Registro y Cerramos la Conexion
         Dim FilasAreglo() As DataRow
-        ' As in Guardar, a row with the current IDMAEVEN must be loaded in Datos for index 0 to
-        ' exist.
+        ' The row with the current IDMAEVEN leaves Datos only when the delete succeeded and the
+        ' row is loaded.
         FilasAreglo = Datos.Select("IDMAEVEN = '" & lcl_IDMAEVEN & "'")
-        If Eliminar > 0 Then Datos.Rows.Remove(FilasAreglo(0))
+        If Eliminar > 0 AndAlso FilasAreglo.Length > 0 Then Datos.Rows.Remove(FilasAreglo(0))
 
 
         oDA.Dispose()
@@ -561,21 +563,24 @@ Public Class clsTablaMAEVEN
                     MsgBox(ex.Message)
                 End Try
             Case "insert"
-                oDA.InsertCommand = New SqlCommand(StringQry, oCon)
+                oDA.InsertCommand = oDA.SelectCommand
+                oDA.InsertCommand.CommandText = StringQry
                 Try
                     NuevosDatos = oDA.InsertCommand.ExecuteNonQuery
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
             Case "update"
-                oDA.UpdateCommand = New SqlCommand(StringQry, oCon)
+                oDA.UpdateCommand = oDA.SelectCommand
+                oDA.UpdateCommand.CommandText = StringQry
                 Try
                     NuevosDatos = oDA.UpdateCommand.ExecuteNonQuery
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
             Case "delete"
-                oDA.DeleteCommand = New SqlCommand(StringQry, oCon)
+                oDA.DeleteCommand = oDA.SelectCommand
+                oDA.DeleteCommand.CommandText = StringQry
                 Try
                     NuevosDatos = oDA.DeleteCommand.ExecuteNonQuery
                 Catch ex As Exception
