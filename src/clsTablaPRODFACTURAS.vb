@@ -18,7 +18,7 @@ Public Class clsTablaPRODFACTURAS
    Private lcl_BOF As Boolean        'Beginning Of File
    Private lcl_EOF As Boolean        'End Of File
    ''' <summary>
-   ''' The SqlParameter objects are passed only to the SELECT command in EjecutaQry.
+   ''' The SqlParameter objects are passed to the SELECT command in EjecutaQry, which all branches use.
    ''' </summary>
    Private lcl_Parametros As Collection = New Collection()
    Private lcl_CampoClave As String = "IDPRODFACTURAS"
@@ -72,7 +72,11 @@ Public Function ProximoID() As Long
    Dim ProxId As Long = 1
 
    Adap.SelectCommand.CommandText = "SELECT TOP 1 IDPRODFACTURAS FROM PRODFACTURAS ORDER BY IDPRODFACTURAS DESC"
-   Adap.Fill(tbl)
+   Try
+      Adap.Fill(tbl)
+   Finally
+      oCon.Close()
+   End Try
    If tbl.Rows.Count > 0 Then
       ' The value arrives as Object and is converted by the addition.
       ProxId = tbl.Rows(0).Item(0) + 1
@@ -122,14 +126,12 @@ End Function
    End Sub
 
    ''' <summary>
-   ''' Datos is left empty after this, so the fields stay cleared until RecargaDatosTabla or
-   ''' EjecutaQry fills it again.
+   ''' The fields are reloaded from the row at lcl_Indice, and Datos keeps its loaded rows.
    ''' </summary>
    Public Sub Cancelar()
       lcl_Nuevo = False
       LimpiaDatos()
       CargaDatos(lcl_Indice)
-      Datos.Clear()
    End Sub
 
 
@@ -499,11 +501,12 @@ End Function
       End Get
       Set(ByVal value As String)
          lcl_ProveedorDeDatos = value
-         ' The string is rebuilt from provider and data source alone. Any other keys previously
+         ' The string is rebuilt from data source alone. Any other keys previously
          ' held in lcl_ConnectionString are dropped.
          Dim oTemp As OleDbConnectionStringBuilder = New System.Data.OleDb.OleDbConnectionStringBuilder
          oTemp.DataSource = lcl_DireccionDatos
          oTemp.Provider = lcl_ProveedorDeDatos
+         oTemp.Remove("Provider")
          lcl_ConnectionString = oTemp.ConnectionString
          oCon.ConnectionString = lcl_ConnectionString
       End Set
@@ -514,11 +517,12 @@ End Function
       End Get
       Set(ByVal value As String)
          lcl_DireccionDatos = value
-         ' The string is rebuilt from data source and provider alone. Any other keys previously
+         ' The string is rebuilt from data source alone. Any other keys previously
          ' held in lcl_ConnectionString are dropped.
          Dim oTemp As OleDbConnectionStringBuilder = New System.Data.OleDb.OleDbConnectionStringBuilder
          oTemp.DataSource = lcl_DireccionDatos
          oTemp.Provider = lcl_ProveedorDeDatos
+         oTemp.Remove("Provider")
          lcl_ConnectionString = oTemp.ConnectionString
          oCon.ConnectionString = lcl_ConnectionString
       End Set
@@ -558,7 +562,7 @@ End Function
    '-------------------------------------------------------------------------------------------------------------------
    Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
       ' Brackets let column names with spaces or reserved words be used in the filter.
-      Dim rowArray As DataRow() = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+      Dim rowArray As DataRow() = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
       Buscar = rowArray.Count
       If Buscar > 0 Then
          CargaDatos(Datos.Rows.IndexOf(rowArray(0)))
@@ -857,9 +861,8 @@ End Function
       oCon.Open()
       Dim EjecOK As New SqlDataAdapter("", oCon)
 
-      ' A SqlParameter object can sit in only one parameter collection at a time, and these are
-      ' added only to the SELECT command. INSERT, UPDATE and DELETE text run through commands
-      ' created below that never receive them.
+      ' A SqlParameter object can sit in only one parameter collection at a time, so these are
+      ' added only to the SELECT command, which INSERT, UPDATE and DELETE text reuse below.
       For Each param As SqlParameter In lcl_Parametros
          EjecOK.SelectCommand.Parameters.Add(param)
       Next
@@ -884,7 +887,8 @@ End Function
 
 
          Case "insert"
-            EjecOK.InsertCommand = New SqlCommand(StringQry, oCon)
+            EjecOK.InsertCommand = EjecOK.SelectCommand
+            EjecOK.InsertCommand.CommandText = StringQry
             Try
                EjecutaQry = EjecOK.InsertCommand.ExecuteNonQuery()
             Catch ex As Exception
@@ -892,7 +896,8 @@ End Function
             End Try
 
          Case "update"
-            EjecOK.UpdateCommand = New SqlCommand(StringQry, oCon)
+            EjecOK.UpdateCommand = EjecOK.SelectCommand
+            EjecOK.UpdateCommand.CommandText = StringQry
             Try
                EjecutaQry = EjecOK.UpdateCommand.ExecuteNonQuery()
             Catch ex As Exception
@@ -900,7 +905,8 @@ End Function
             End Try
 
          Case "delete"
-            EjecOK.DeleteCommand = New SqlCommand(StringQry, oCon)
+            EjecOK.DeleteCommand = EjecOK.SelectCommand
+            EjecOK.DeleteCommand.CommandText = StringQry
             Try
                EjecutaQry = EjecOK.DeleteCommand.ExecuteNonQuery()
             Catch ex As Exception
