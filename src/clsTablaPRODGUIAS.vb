@@ -29,7 +29,11 @@ Public Class clsTablaPRODGUIAS
         Dim oTB As New DataTable
         ProximoID = 1
         oDA.SelectCommand.CommandText = "SELECT TOP 1 ID FROM PRODGUIAS ORDER BY ID DESC"
-        oDA.Fill(oTB)
+        Try
+            oDA.Fill(oTB)
+        Finally
+            oCon.Close()
+        End Try
         If oTB.Rows.Count > 0 Then
             ProximoID = oTB.Rows(0).Item(0) + 1
         End If
@@ -61,14 +65,12 @@ Public Class clsTablaPRODGUIAS
         Call LimpiaDatos()
     End Sub
     ''' <summary>
-    ''' Reloads the current record and then empties Datos, so Count is 0 afterwards.
-    ''' RecargaDatosTabla is needed before moving through records again.
+    ''' Reloads the current record from Datos, which keeps its loaded rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         Call LimpiaDatos()
         Call CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
     Public ReadOnly Property Count() As Int32
         Get
@@ -375,7 +377,7 @@ Public Class clsTablaPRODGUIAS
     End Function
     Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Int32
 
-        Dim fila_encontrada() As DataRow = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        Dim fila_encontrada() As DataRow = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         Buscar = fila_encontrada.Count
         If Buscar > 0 Then Call CargaDatos(Datos.Rows.IndexOf(fila_encontrada(0)))
 
@@ -494,9 +496,10 @@ Public Class clsTablaPRODGUIAS
         If Guardar = 0 Then Exit Function
 
         ' Copies the saved values into the matching row of Datos so the in-memory table matches
-        ' the server without reloading. A row with lcl_ID must already be in Datos. AcceptChanges
-        ' leaves the row marked as unchanged.
+        ' the server without reloading. Without a row with lcl_ID in Datos only the server is
+        ' updated. AcceptChanges leaves the row marked as unchanged.
         Linea = Datos.Select("ID = " & lcl_ID)
+        If Linea.Length = 0 Then Exit Function
 
         Linea(0).BeginEdit()
         Linea(0)("ID") = lcl_ID
@@ -553,7 +556,7 @@ Public Class clsTablaPRODGUIAS
         Next
         ' The statement kind is chosen from its first six characters, lowercased. Any other start,
         ' such as leading spaces or EXEC, runs nothing and returns 0. The entries in Parametros
-        ' are added only to SelectCommand, so only SELECT statements use them.
+        ' are added only to SelectCommand, which the other statement kinds reuse.
         Select Case LCase(Left(StringQry, 6))
             Case Is = "select"
                 oDa.SelectCommand.CommandText = StringQry
@@ -567,21 +570,24 @@ Public Class clsTablaPRODGUIAS
                 End Try
 
             Case Is = "insert"
-                oDa.InsertCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                oDa.InsertCommand = oDa.SelectCommand
+                oDa.InsertCommand.CommandText = StringQry
                 Try
                     EjecutaQry = oDa.InsertCommand.ExecuteNonQuery
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
             Case Is = "update"
-                oDa.UpdateCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                oDa.UpdateCommand = oDa.SelectCommand
+                oDa.UpdateCommand.CommandText = StringQry
                 Try
                     EjecutaQry = oDa.UpdateCommand.ExecuteNonQuery
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
             Case Is = "delete"
-                oDa.DeleteCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                oDa.DeleteCommand = oDa.SelectCommand
+                oDa.DeleteCommand.CommandText = StringQry
                 Try
                     EjecutaQry = oDa.DeleteCommand.ExecuteNonQuery
                 Catch ex As Exception
