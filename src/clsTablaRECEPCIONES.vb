@@ -60,14 +60,12 @@ Public Class clsTablaRECEPCIONES
         LimpiaDatos()
     End Sub
     ''' <summary>
-    ''' Fields are reloaded from lcl_Indice before Datos is emptied, so afterwards Count is 0 while
-    ''' the properties still hold that row.
+    ''' Fields are reloaded from the row at lcl_Indice, and Datos keeps its loaded rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
 
     End Sub
     ''' <summary>
@@ -477,7 +475,7 @@ Public Class clsTablaRECEPCIONES
     ''' </remarks>
     Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
         Dim iRes As Integer
-        Dim regs() As DataRow = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        Dim regs() As DataRow = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         iRes = regs.Count
         If iRes > 0 Then
             CargaDatos(Datos.Rows.IndexOf(regs(0)))
