@@ -56,7 +56,11 @@ Public Class clsTablaREFERENCIAS
         Dim dt As New DataTable
         Dim Lp_maxi As Long = 1
         da.SelectCommand.CommandText = "SELECT TOP 1 IDREFERENCIA FROM REFERENCIAS ORDER BY IDREFERENCIA DESC"
-        da.Fill(dt)
+        Try
+            da.Fill(dt)
+        Finally
+            oCon.Close()
+        End Try
         If dt.Rows.Count > 0 Then
             Lp_maxi = dt.Rows(0).Item(0) + 1
         End If
@@ -337,6 +341,7 @@ Public Class clsTablaREFERENCIAS
             Dim cb As New OleDbConnectionStringBuilder
             cb.DataSource = lcl_DireccionDatos
             cb.Provider = lcl_ProveedorDeDatos 'Asigna el nuevo proveedor de datos
+            cb.Remove("Provider")
             lcl_ConnectionString = cb.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -352,6 +357,7 @@ Public Class clsTablaREFERENCIAS
             Dim cb As New OleDbConnectionStringBuilder
             cb.DataSource = lcl_DireccionDatos 'Asigna la direccion de los datos
             cb.Provider = lcl_ProveedorDeDatos
+            cb.Remove("Provider")
             lcl_ConnectionString = cb.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -508,10 +514,10 @@ Public Class clsTablaREFERENCIAS
         da.Dispose()
         oCon.Close()
 
-        ' A row with this IDREFERENCIA must already be in Datos. If there is none, rws(0) throws
-        ' after the database has already been updated.
+        ' Without a row with this IDREFERENCIA in Datos only the database is updated.
         If resultado = 0 Then Return resultado
         Dim rws() As DataRow = Datos.Select("IDREFERENCIA = '" & lcl_IDREFERENCIA & "'")
+        If rws.Length = 0 Then Return resultado
         rws(0).BeginEdit()
         rws(0).Item("IDREFERENCIA") = lcl_IDREFERENCIA
         rws(0).Item("NUDO") = lcl_NUDO
@@ -558,9 +564,9 @@ Public Class clsTablaREFERENCIAS
 
         oCon.Open()
         Dim da As New SqlDataAdapter("", oCon)
-        ' Only the select command gets these parameters. The insert, update and delete commands
-        ' below are built new without them. A SqlParameter can belong to only one command at a
-        ' time, so they are removed from the select command again before this call returns.
+        ' Only the select command gets these parameters; the insert, update and delete branches
+        ' below reuse it. A SqlParameter can belong to only one command at a time, so they are
+        ' removed from the select command again before this call returns.
         For Each parametro As SqlParameter In lcl_Parametros
             da.SelectCommand.Parameters.Add(parametro)
         Next
@@ -579,7 +585,8 @@ Public Class clsTablaREFERENCIAS
                 End Try
 
             Case "insert"
-                da.InsertCommand = New SqlCommand(StringQry, oCon)
+                da.InsertCommand = da.SelectCommand
+                da.InsertCommand.CommandText = StringQry
                 Try
                     resultado = da.InsertCommand.ExecuteNonQuery()
                 Catch ex As Exception
@@ -587,14 +594,16 @@ Public Class clsTablaREFERENCIAS
                 End Try
 
             Case "update"
-                da.UpdateCommand = New SqlCommand(StringQry, oCon)
+                da.UpdateCommand = da.SelectCommand
+                da.UpdateCommand.CommandText = StringQry
                 Try
                     resultado = da.UpdateCommand.ExecuteNonQuery()
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
             Case "delete"
-                da.DeleteCommand = New SqlCommand(StringQry, oCon)
+                da.DeleteCommand = da.SelectCommand
+                da.DeleteCommand.CommandText = StringQry
                 Try
                     resultado = da.DeleteCommand.ExecuteNonQuery()
                 Catch ex As Exception
