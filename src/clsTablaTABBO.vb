@@ -89,10 +89,8 @@ Public Class clsTablaTABBO
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
-        ' The fields are reloaded from the current row before the table is emptied. Afterwards
-        ' Count is 0 and the move methods find no rows until Datos is filled again.
+        ' The fields are reloaded from the current row, and Datos keeps its loaded rows.
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
     ''' <summary>
     ''' Counts the rows now in Datos, unlike CantidadRegistros, which keeps the value from the last
@@ -492,13 +490,14 @@ Public Class clsTablaTABBO
             Return lcl_DireccionDatos
         End Get
         Set(ByVal Valor As String)
-            ' Rebuilds the whole connection string from the data source and the cached provider.
-            ' Every other key is dropped.
+            ' Rebuilds the whole connection string from the data source alone; the provider is
+            ' only stored. Every other key is dropped.
             Dim DatosConexion As System.Data.OleDb.OleDbConnectionStringBuilder
             lcl_DireccionDatos = Valor
             DatosConexion = New System.Data.OleDb.OleDbConnectionStringBuilder
             DatosConexion.DataSource = lcl_DireccionDatos
             DatosConexion.Provider = lcl_ProveedorDeDatos
+            DatosConexion.Remove("Provider")
             lcl_ConnectionString = DatosConexion.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
