@@ -38,7 +38,11 @@ Public Class clsTablaGDOCS
         Dim dtTemporal As New DataTable
         Dim Proximo As Long = 1
         oDataAdapter.SelectCommand.CommandText = "SELECT TOP 1 ID FROM GDOCS ORDER BY ID DESC"
-        oDataAdapter.Fill(dtTemporal)
+        Try
+            oDataAdapter.Fill(dtTemporal)
+        Finally
+            oCon.Close()
+        End Try
         If dtTemporal.Rows.Count > 0 Then
             Proximo = dtTemporal.Rows(0).Item(0) + 1
         End If
@@ -78,10 +82,7 @@ Public Class clsTablaGDOCS
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
-        ' CargaDatos must run before Datos.Clear. In the other order it would find no rows and
-        ' leave every field blank.
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
     'Aquí tenemos las propiedades de la clase
 
@@ -123,12 +124,12 @@ Public Class clsTablaGDOCS
 
     ''' <summary>
     ''' Clears the fields first, so columns missing from Datos (for example after a narrower SELECT
-    ''' through EjecutaQry) keep their defaults. DBNull becomes "" or 0. An index past the last row
-    ''' leaves every field cleared.
+    ''' through EjecutaQry) keep their defaults. DBNull becomes "" or 0. An index below 0 or past
+    ''' the last row leaves every field cleared.
     ''' </summary>
     Public Sub CargaDatos(ByVal vIndice As Integer)
         LimpiaDatos()
-        If Datos.Rows.Count = 0 Or vIndice >= Datos.Rows.Count Then Exit Sub
+        If Datos.Rows.Count = 0 Or vIndice < 0 Or vIndice >= Datos.Rows.Count Then Exit Sub
         If Datos.Columns.Contains("ID") Then lcl_ID = IIf(IsDBNull(Datos.Rows(vIndice).Item("ID")), 0, Datos.Rows(vIndice).Item("ID"))
         If Datos.Columns.Contains("NUDO") Then lcl_NUDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("NUDO")), "", Datos.Rows(vIndice).Item("NUDO"))
         If Datos.Columns.Contains("EMISION") Then lcl_EMISION = IIf(IsDBNull(Datos.Rows(vIndice).Item("EMISION")), "", Datos.Rows(vIndice).Item("EMISION"))
@@ -415,7 +416,7 @@ Public Class clsTablaGDOCS
         Buscar = 0
         ' The brackets allow column names that contain spaces. The value is compared as quoted
         ' text.
-        rowsFound = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        rowsFound = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
 
         Buscar = rowsFound.Count
 
@@ -507,7 +508,7 @@ Public Class clsTablaGDOCS
         If Datos.Rows.Count = 0 Then
             RecargaDatosTabla()
             MoveFirst()
-        Else
+        ElseIf cantidad > 0 Then
             nuevaFila = Datos.NewRow
             nuevaFila.BeginEdit()
             nuevaFila.Item("ID") = lcl_ID
@@ -546,10 +547,11 @@ Public Class clsTablaGDOCS
         End Try
         oDataAdapter.Dispose()
         oCon.Close()
-        ' The row with lcl_ID must already be in Datos, because rowsFound(0) is read without
-        ' checking. AcceptChanges leaves the local row Unchanged so that it matches what was
-        ' written.
+        If cantidad = 0 Then Return cantidad
+        ' Without a row with lcl_ID in Datos only the database is updated. AcceptChanges leaves
+        ' the local row Unchanged so that it matches what was written.
         Dim rowsFound() As DataRow = Datos.Select("ID = '" & lcl_ID & "'")
+        If rowsFound.Length = 0 Then Return cantidad
         rowsFound(0).BeginEdit()
         rowsFound(0).Item("ID") = lcl_ID
         rowsFound(0).Item("NUDO") = lcl_NUDO
@@ -602,9 +604,9 @@ Public Class clsTablaGDOCS
 
         ' Eliminamos el row de esta tabla
         Dim rowsFound() As DataRow = Datos.Select("ID = '" & lcl_ID & "'")
-        ' lcl_Indice and the fields still hold the deleted record until the next move or
-        ' CargaDatos.
-        Datos.Rows.Remove(rowsFound(0))
+        ' It is removed only after a successful delete. lcl_Indice and the fields still hold the
+        ' deleted record until the next move or CargaDatos.
+        If Cantidad > 0 AndAlso rowsFound.Length > 0 Then Datos.Rows.Remove(rowsFound(0))
         oDataAdapter.Dispose()
 
         oCon.Close()
@@ -634,8 +636,8 @@ Public Class clsTablaGDOCS
         oCon.Open()
 
         Dim oDataAdapter As New SqlClient.SqlDataAdapter("", oCon)
-        ' Parameters are attached only to the select command, which Fill uses. The insert, update
-        ' and delete commands are built separately.
+        ' Parameters are attached only to the select command, which Fill uses and the insert,
+        ' update and delete branches reuse. They are removed again before the call returns.
         For Each lcl_Valor In lcl_Parametros
             oDataAdapter.SelectCommand.Parameters.Add(lcl_Valor)
         Next
@@ -654,7 +656,8 @@ Public Class clsTablaGDOCS
                 End Try
 
             Case "insert"
-                oDataAdapter.InsertCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                oDataAdapter.InsertCommand = oDataAdapter.SelectCommand
+                oDataAdapter.InsertCommand.CommandText = StringQry
                 Try
 
                     iCantidad = oDataAdapter.InsertCommand.ExecuteNonQuery
@@ -664,7 +667,8 @@ Public Class clsTablaGDOCS
 
             Case "update"
 
-                oDataAdapter.UpdateCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                oDataAdapter.UpdateCommand = oDataAdapter.SelectCommand
+                oDataAdapter.UpdateCommand.CommandText = StringQry
                 Try
                     iCantidad = oDataAdapter.UpdateCommand.ExecuteNonQuery
                 Catch ex As Exception
@@ -674,7 +678,8 @@ Public Class clsTablaGDOCS
 
             Case "delete"
 
-                oDataAdapter.DeleteCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                oDataAdapter.DeleteCommand = oDataAdapter.SelectCommand
+                oDataAdapter.DeleteCommand.CommandText = StringQry
                 Try
 
                     iCantidad = oDataAdapter.DeleteCommand.ExecuteNonQuery
@@ -692,6 +697,7 @@ Public Class clsTablaGDOCS
                 End Try
 
         End Select
+        oDataAdapter.SelectCommand.Parameters.Clear()
         oDataAdapter.Dispose()
 
         oCon.Close()
