@@ -188,12 +188,9 @@ Public Class ClsTablaMAEDDO
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
-        ' CargaDatos runs before Datos.Clear, so the fields end up holding the row at lcl_Indice
-        ' while Datos has no rows. Count becomes 0, and MoveFirst and MoveLast report BOF and EOF
-        ' until the table is loaded again. Datos.Clear keeps the columns, and lcl_Indice is not
-        ' changed.
+        ' The fields end up holding the row at lcl_Indice, and Datos keeps its rows; lcl_Indice
+        ' is not changed.
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
     ''' <summary>
     ''' Live row count of Datos, which can differ from CantidadRegistros.
@@ -235,10 +232,10 @@ Public Class ClsTablaMAEDDO
         ' Clearing first means a column missing from Datos, as after a narrow EjecutaQry select,
         ' yields the default instead of a value left over from the last row.
         LimpiaDatos()
-        ' Expects a vIndice of 0 or more. The check covers only an empty table or an index at or
-        ' past the end; in those cases the fields are left cleared rather than holding the
-        ' previous row. VB's Or evaluates both sides, which does no harm here.
-        If Datos.Rows.Count = 0 Or vIndice >= Datos.Rows.Count Then Exit Sub
+        ' The check covers an empty table and an index below 0 or at or past the end; in those
+        ' cases the fields are left cleared rather than holding the previous row. VB's Or
+        ' evaluates both sides, which does no harm here.
+        If Datos.Rows.Count = 0 Or vIndice < 0 Or vIndice >= Datos.Rows.Count Then Exit Sub
         'cargamos los datos
         If Datos.Columns.Contains("IDMAEDDO") Then lcl_IDMAEDDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("IDMAEDDO")), 0, Datos.Rows(vIndice).Item("IDMAEDDO"))
         If Datos.Columns.Contains("IDMAEEDO") Then lcl_IDMAEEDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("IDMAEEDO")), 0, Datos.Rows(vIndice).Item("IDMAEEDO"))
@@ -1641,13 +1638,14 @@ Public Class ClsTablaMAEDDO
             ProveedorDeDatos = lcl_ProveedorDeDatos
         End Get
         Set(ByVal vNewValue As String)
-            ' Rebuilds the string from Provider and Data Source alone, so any other key set
-            ' through ConnectionString is dropped. SqlConnection does not accept a Provider
-            ' keyword, so oCon takes the result only while the provider is empty.
+            ' Rebuilds the string from Data Source alone, so any other key set through
+            ' ConnectionString is dropped. SqlConnection does not accept a Provider keyword, so
+            ' that key is removed.
             lcl_ProveedorDeDatos = vNewValue
             Dim cn As New System.Data.OleDb.OleDbConnectionStringBuilder
             cn.DataSource = lcl_DireccionDatos
             cn.Provider = lcl_ProveedorDeDatos
+            cn.Remove("Provider")
             lcl_ConnectionString = cn.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -1657,11 +1655,12 @@ Public Class ClsTablaMAEDDO
             DireccionDatos = lcl_DireccionDatos
         End Get
         Set(ByVal vNewValue As String)
-            ' Same rebuild as ProveedorDeDatos, from the new Data Source and the current provider.
+            ' Same rebuild as ProveedorDeDatos, from the new Data Source.
             lcl_DireccionDatos = vNewValue
             Dim cn As New System.Data.OleDb.OleDbConnectionStringBuilder
             cn.DataSource = lcl_DireccionDatos
             cn.Provider = lcl_ProveedorDeDatos
+            cn.Remove("Provider")
             lcl_ConnectionString = cn.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -1776,7 +1775,7 @@ Public Class ClsTablaMAEDDO
         If Datos.Rows.Count = 0 Then
             RecargaDatosTabla()
             MoveFirst()
-        Else
+        ElseIf Respuesta > 0 Then
             ' Datos already has rows here, so it has a schema. Each column named below must be in
             ' it, or .Item throws ArgumentException; this happens when Datos came from an
             ' EjecutaQry select of only some columns.
@@ -1903,8 +1902,7 @@ Public Class ClsTablaMAEDDO
                 .Item("FEERLIMODI") = lcl_FEERLIMODI
                 .EndEdit()
             End With
-            ' The row is added whatever Respuesta holds, so a 0 return from a failed INSERT still
-            ' leaves it in Datos; callers go by the return value. Fill sets no primary key on
+            ' The row is added only when the INSERT succeeded. Fill sets no primary key on
             ' Datos, so a repeated IDMAEDDO is accepted here, and Guardar and Eliminar then act on
             ' the first match. The row stays in the Added state. lcl_Indice does not move to it,
             ' and lcl_CantidadRegistros is not updated until CuentaRegistros runs.
@@ -1947,7 +1945,7 @@ Public Class ClsTablaMAEDDO
                                              "MAEDDO.BOSULIDO = '" & EscapaTexto(lcl_BOSULIDO) & "', " & _
                                              "MAEDDO.KOFULIDO = '" & EscapaTexto(lcl_KOFULIDO) & "', " & _
                                              "MAEDDO.NULILG = '" & EscapaTexto(lcl_NULILG) & "', " & _
-                                             "MAEDDO.PRCT = " & lcl_PRCT & ", " & _
+                                             "MAEDDO.PRCT = " & CInt(lcl_PRCT).ToString & ", " & _
                                              "MAEDDO.TICT = '" & EscapaTexto(lcl_TICT) & "', " & _
                                              "MAEDDO.TIPR = '" & EscapaTexto(lcl_TIPR) & "', " & _
                                              "MAEDDO.NUSEPR = '" & EscapaTexto(lcl_NUSEPR) & "', " & _
@@ -1990,8 +1988,8 @@ Public Class ClsTablaMAEDDO
                                              "MAEDDO.ENDOPA = '" & EscapaTexto(lcl_ENDOPA) & "', " & _
                                              "MAEDDO.NULIDOPA = '" & EscapaTexto(lcl_NULIDOPA) & "', " & _
                                              "MAEDDO.LLEVADESP = " & CorrigeDecimal(lcl_LLEVADESP) & ", " & _
-                                             "MAEDDO.FEEMLI = #" & lcl_FEEMLI.ToString("HH:mm") & "#, " & _
-                                             "MAEDDO.FEERLI = #" & lcl_FEERLI.ToString("HH:mm") & "#, " & _
+                                             "MAEDDO.FEEMLI = '" & lcl_FEEMLI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', " & _
+                                             "MAEDDO.FEERLI = '" & lcl_FEERLI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', " & _
                                              "MAEDDO.PPPRPM = " & CorrigeDecimal(lcl_PPPRPM) & ", " & _
                                              "MAEDDO.OPERACION = '" & EscapaTexto(lcl_OPERACION) & "', " & _
                                              "MAEDDO.CODMAQ = '" & EscapaTexto(lcl_CODMAQ) & "', " & _
@@ -2004,17 +2002,17 @@ Public Class ClsTablaMAEDDO
                                              "MAEDDO.CAFAEX = " & CorrigeDecimal(lcl_CAFAEX) & ", " & _
                                              "MAEDDO.CMLIDO = " & CorrigeDecimal(lcl_CMLIDO) & ", " & _
                                              "MAEDDO.NULOTE = '" & EscapaTexto(lcl_NULOTE) & "', " & _
-                                             "MAEDDO.FVENLOTE = #" & lcl_FVENLOTE.ToString("HH:mm") & "#, " & _
+                                             "MAEDDO.FVENLOTE = '" & lcl_FVENLOTE.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', " & _
                                              "MAEDDO.ARPROD = '" & EscapaTexto(lcl_ARPROD) & "', " & _
                                              "MAEDDO.NULIPROD = '" & EscapaTexto(lcl_NULIPROD) & "', " & _
                                              "MAEDDO.NUCOCO = '" & EscapaTexto(lcl_NUCOCO) & "', " & _
                                              "MAEDDO.NULICO = '" & EscapaTexto(lcl_NULICO) & "', " & _
                                              "MAEDDO.PERIODO = '" & EscapaTexto(lcl_PERIODO) & "', " & _
-                                             "MAEDDO.FCRELOTE = #" & lcl_FCRELOTE.ToString("HH:mm") & "#, " & _
+                                             "MAEDDO.FCRELOTE = '" & lcl_FCRELOTE.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', " & _
                                              "MAEDDO.SUBLOTE = '" & EscapaTexto(lcl_SUBLOTE) & "', " & _
                                              "MAEDDO.NOKOPR = '" & EscapaTexto(lcl_NOKOPR) & "', " & _
                                              "MAEDDO.ALTERNAT = '" & EscapaTexto(lcl_ALTERNAT) & "', " & _
-                                             "MAEDDO.PRENDIDO = " & lcl_PRENDIDO & ", " & _
+                                             "MAEDDO.PRENDIDO = " & CInt(lcl_PRENDIDO).ToString & ", " & _
                                              "MAEDDO.OBSERVA = '" & EscapaTexto(lcl_OBSERVA) & "', " & _
                                              "MAEDDO.KOFUAULIDO = '" & EscapaTexto(lcl_KOFUAULIDO) & "', " & _
                                              "MAEDDO.KOOPLIDO = '" & EscapaTexto(lcl_KOOPLIDO) & "', " & _
@@ -2034,7 +2032,7 @@ Public Class ClsTablaMAEDDO
                                              "MAEDDO.HUMEDAD = " & CorrigeDecimal(lcl_HUMEDAD) & ", " & _
                                              "MAEDDO.IDTABITPRE = " & lcl_IDTABITPRE & ", " & _
                                              "MAEDDO.IDODDGDV = " & lcl_IDODDGDV & ", " & _
-                                             "MAEDDO.LINCONDESP = " & lcl_LINCONDESP & ", " & _
+                                             "MAEDDO.LINCONDESP = " & CInt(lcl_LINCONDESP).ToString & ", " & _
                                              "MAEDDO.PODEIVLI = " & CorrigeDecimal(lcl_PODEIVLI) & ", " & _
                                              "MAEDDO.VADEIVLI = " & CorrigeDecimal(lcl_VADEIVLI) & ", " & _
                                              "MAEDDO.PRIIDETIQ = " & lcl_PRIIDETIQ & ", " & _
@@ -2047,7 +2045,7 @@ Public Class ClsTablaMAEDDO
                                              "MAEDDO.SUENDOFI = '" & EscapaTexto(lcl_SUENDOFI) & "', " & _
                                              "MAEDDO.COMISION = " & CorrigeDecimal(lcl_COMISION) & ", " & _
                                              "MAEDDO.FLUVTCALZA = '" & EscapaTexto(lcl_FLUVTCALZA) & "', " & _
-                                             "MAEDDO.FEERLIMODI = #" & lcl_FEERLIMODI.ToString("HH:mm") & "# " & _
+                                             "MAEDDO.FEERLIMODI = '" & lcl_FEERLIMODI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' " & _
                                              "WHERE MAEDDO.IDMAEDDO = " & lcl_IDMAEDDO & "", oCon)
             Try
                 Respuesta = .UpdateCommand.ExecuteNonQuery()
@@ -2058,12 +2056,12 @@ Public Class ClsTablaMAEDDO
             .Dispose()
         End With
         oCon.Close()
+        If Respuesta = 0 Then Return Respuesta
         Dim fila2() As DataRow
-        ' The row must still be in Datos. When Cancelar has cleared Datos, fila2 is empty and
-        ' fila2(0) throws IndexOutOfRangeException after the UPDATE has already run. The key is
-        ' written in quotes, and the expression converts it to the column's type for the
-        ' comparison.
+        ' Without the row in Datos only the database is updated. The key is written in quotes,
+        ' and the expression converts it to the column's type for the comparison.
         fila2 = Datos.Select("IDMAEDDO = '" & lcl_IDMAEDDO & "'")
+        If fila2.Length = 0 Then Return Respuesta
         With fila2(0)
             .BeginEdit()
             .Item("IDMAEDDO") = lcl_IDMAEDDO
@@ -2209,14 +2207,13 @@ Public Class ClsTablaMAEDDO
                 Respuesta = 0
             End Try
             Dim fila2() As DataRow
-            ' The row is looked up and removed even when the DELETE failed and Respuesta is 0.
-            ' Without a match, fila2(0) throws IndexOutOfRangeException.
+            ' The row is removed only when the DELETE succeeded and Datos holds a row with the key.
             fila2 = Datos.Select("IDMAEDDO = '" & lcl_IDMAEDDO & "'")
             ' Rows.Remove drops the row outright instead of marking it Deleted, and lcl_Indice is
             ' not adjusted. With 3 rows and lcl_Indice 2, 2 rows remain and index 2 is past the
             ' end, where CargaDatos only clears the fields. The fields keep the deleted row's
             ' values until the next move.
-            Datos.Rows.Remove(fila2(0))
+            If Respuesta > 0 AndAlso fila2.Length > 0 Then Datos.Rows.Remove(fila2(0))
             .Dispose()
         End With
         oCon.Close()
@@ -2242,11 +2239,10 @@ Public Class ClsTablaMAEDDO
         oCon.Open()
 
         Dim adapterMaeEDO As New Data.SqlClient.SqlDataAdapter("", oCon)
-        ' Parametros only reach the SelectCommand; the INSERT, UPDATE and DELETE commands below
-        ' are new SqlCommand objects without them. Each item is cast to SqlParameter, so any other
-        ' object in the collection throws InvalidCastException. A SqlParameter already held by
-        ' another command's collection is refused with ArgumentException, and nothing here takes
-        ' them out again.
+        ' Parametros only reach the SelectCommand, which the INSERT, UPDATE and DELETE branches
+        ' below reuse. Each item is cast to SqlParameter, so any other object in the collection
+        ' throws InvalidCastException. A SqlParameter already held by another command's
+        ' collection is refused with ArgumentException, so they are taken out again at the end.
         For Each param As SqlClient.SqlParameter In lcl_Parametros
             adapterMaeEDO.SelectCommand.Parameters.Add(param)
         Next
@@ -2271,7 +2267,8 @@ Public Class ClsTablaMAEDDO
                     MsgBox(ex.Message)
                 End Try
             Case "insert"
-                adapterMaeEDO.InsertCommand = New SqlCommand(StringQry, oCon)
+                adapterMaeEDO.InsertCommand = adapterMaeEDO.SelectCommand
+                adapterMaeEDO.InsertCommand.CommandText = StringQry
                 Try
                     ' Respuesta is the number of rows affected, and stays 0 after an error.
                     Respuesta = adapterMaeEDO.InsertCommand.ExecuteNonQuery()
@@ -2279,14 +2276,16 @@ Public Class ClsTablaMAEDDO
                     MsgBox(ex.Message)
                 End Try
             Case "update"
-                adapterMaeEDO.UpdateCommand = New SqlCommand(StringQry, oCon)
+                adapterMaeEDO.UpdateCommand = adapterMaeEDO.SelectCommand
+                adapterMaeEDO.UpdateCommand.CommandText = StringQry
                 Try
                     Respuesta = adapterMaeEDO.UpdateCommand.ExecuteNonQuery()
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
             Case "delete"
-                adapterMaeEDO.DeleteCommand = New SqlCommand(StringQry, oCon)
+                adapterMaeEDO.DeleteCommand = adapterMaeEDO.SelectCommand
+                adapterMaeEDO.DeleteCommand.CommandText = StringQry
                 Try
                     Respuesta = adapterMaeEDO.DeleteCommand.ExecuteNonQuery()
                 Catch ex As Exception
@@ -2301,6 +2300,7 @@ Public Class ClsTablaMAEDDO
                     MsgBox(ex.Message)
                 End Try
         End Select
+        adapterMaeEDO.SelectCommand.Parameters.Clear()
         adapterMaeEDO.Dispose()
         oCon.Close()
         Return Respuesta
