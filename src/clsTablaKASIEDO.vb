@@ -91,10 +91,6 @@ Public Class clsTablaKASIEDO
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        ' The fields were just reloaded from the row at lcl_Indice, and now every row is cleared
-        ' from Datos. Afterwards Count is 0 while the fields still hold that row, so Datos must be
-        ' loaded again before moving.
-        Datos.Clear()
     End Sub
 
     ''' <summary>
@@ -1271,11 +1267,12 @@ Public Class clsTablaKASIEDO
         End Get
         Set(ByVal value As String)
             lcl_ProveedorDeDatos = value
-            ' The string is rebuilt from provider and data source alone, so every other key set
+            ' The string is rebuilt from the data source alone, so every other key set
             ' earlier through ConnectionString is dropped from both lcl_ConnectionString and oCon.
             Dim oStr As New OleDb.OleDbConnectionStringBuilder
             oStr.DataSource = lcl_DireccionDatos
             oStr.Provider = lcl_ProveedorDeDatos
+            oStr.Remove("Provider")
             lcl_ConnectionString = oStr.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -1287,11 +1284,12 @@ Public Class clsTablaKASIEDO
         End Get
         Set(ByVal value As String)
             lcl_DireccionDatos = value
-            ' Same rebuild as ProveedorDeDatos: only provider and data source survive, in both
+            ' Same rebuild as ProveedorDeDatos: only the data source survives, in both
             ' lcl_ConnectionString and oCon.
             Dim oStr As New OleDb.OleDbConnectionStringBuilder
             oStr.DataSource = lcl_DireccionDatos
             oStr.Provider = lcl_ProveedorDeDatos
+            oStr.Remove("Provider")
             lcl_ConnectionString = oStr.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -1327,7 +1325,7 @@ Public Class clsTablaKASIEDO
     Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
         '- Buesca y deja posicionado en el registro que cumple con la condicion
         Dim sResultado As DataRow() = _
-           Datos.Select("[" + sCampo + "] = '" + sValorClave + "'")
+           Datos.Select("[" + sCampo + "] = '" + Replace(sValorClave, "'", "''") + "'")
 
 
         ' The column name goes in brackets so names with spaces or reserved words work in the
@@ -1526,18 +1524,18 @@ Public Class clsTablaKASIEDO
                 Resultado = 0
             End Try
 
-            ' This branch runs whether or not the insert succeeded. Resultado is 0 after a
-            ' failure, but Datos is still read back or extended.
+            ' Resultado is 0 after a failure. An empty Datos is still read back, but a filled
+            ' one is not extended.
             If Datos.Rows.Count = 0 Then
                 ' When Datos has no rows it may also have no columns, so the inserted record is
-                ' read back by TIDO, NUDO and KOFUDO instead of being built locally. Fill then
-                ' creates the columns and loads the row. EMPRESA is fixed to '01' here, not taken
-                ' from lcl_EMPRESA. TOP 1 has no ORDER BY, so with several matching rows any one
-                ' of them may come back.
-                .SelectCommand.CommandText = "SELECT TOP 1 * FROM KASIEDO WHERE TIDO = @TIDO AND NUDO = @NUDO AND KOFUDO=@KOFUDO AND EMPRESA = '01'"
+                ' read back by EMPRESA, TIDO, NUDO and KOFUDO instead of being built locally. Fill
+                ' then creates the columns and loads the row. TOP 1 has no ORDER BY, so with
+                ' several matching rows any one of them may come back.
+                .SelectCommand.CommandText = "SELECT TOP 1 * FROM KASIEDO WHERE TIDO = @TIDO AND NUDO = @NUDO AND KOFUDO=@KOFUDO AND EMPRESA = @EMPRESA"
                 AgregaParametro(.SelectCommand, "@TIDO", lcl_TIDO)
                 AgregaParametro(.SelectCommand, "@NUDO", lcl_NUDO)
                 AgregaParametro(.SelectCommand, "@KOFUDO", lcl_KOFUDO)
+                AgregaParametro(.SelectCommand, "@EMPRESA", lcl_EMPRESA)
                 ' The connection is already open, so Fill leaves it open, and it is closed
                 ' explicitly right after.
                 iFilas = .Fill(Datos)
@@ -1549,6 +1547,7 @@ Public Class clsTablaKASIEDO
             Else
                 .Dispose()
                 oCon.Close()
+                If Resultado = 0 Then Return Resultado
                 ' Each column is written by name with no check, so Datos must hold every column
                 ' listed, as it does after RecargaDatosTabla. After a narrower EjecutaQry result
                 ' these lines throw.
@@ -1879,11 +1878,12 @@ Public Class clsTablaKASIEDO
             End Try
             .Dispose()
             oCon.Close()
+            If Resultado = 0 Then Return Resultado
 
-            ' The local row is updated even when Resultado is 0. The filter compares against a
-            ' quoted value, and the DataTable converts it to the column type. A row with this
-            ' IDMAEEDO must be in Datos, because oRow(0) is read without a check.
+            ' The local row is updated only when it is in Datos. The filter compares against a
+            ' quoted value, and the DataTable converts it to the column type.
             oRow = Datos.Select("IDMAEEDO = '" & lcl_IDMAEEDO & "'")
+            If oRow.Length = 0 Then Return Resultado
             oRow(0).BeginEdit()
             oRow(0)("IDMAEEDO") = lcl_IDMAEEDO
             oRow(0)("EMPRESA") = lcl_EMPRESA
@@ -2005,14 +2005,13 @@ Public Class clsTablaKASIEDO
                 iFilas = 0
             End Try
 
-            ' The local row is removed whether or not the DELETE succeeded. A row with this
-            ' IDMAEEDO must be in Datos, otherwise oRow(0) throws while the connection is still
-            ' open, since Close comes after.
+            ' The local row is removed only when the DELETE succeeded and a row with this
+            ' IDMAEEDO is in Datos.
             oRow = Datos.Select("IDMAEEDO = '" & lcl_IDMAEEDO & "'")
             ' Remove drops the row outright instead of marking it Deleted. lcl_Indice and the
             ' fields are not changed. The index then points at the next row, or one past the end
             ' if the last row was removed, while the fields still hold the removed record.
-            Datos.Rows.Remove(oRow(0))
+            If iFilas > 0 AndAlso oRow.Length > 0 Then Datos.Rows.Remove(oRow(0))
             .Dispose()
             oCon.Close()
         End With
@@ -2040,8 +2039,8 @@ Public Class clsTablaKASIEDO
         oCon.Open()
         Dim iFilas As Int32 = 0
         oAdapter = New SqlDataAdapter("", oCon)
-        ' Items in Parametros must be SqlParameter objects. They are attached only to the
-        ' SelectCommand.
+        ' Items in Parametros must be SqlParameter objects. They are attached to the SelectCommand,
+        ' which insert, update and delete reuse, and detached again at the end.
         For Each oParametro In lcl_Parametros
             oAdapter.SelectCommand.Parameters.Add(oParametro)
         Next
@@ -2065,9 +2064,10 @@ Public Class clsTablaKASIEDO
                     MsgBox(ex.Message)
                 End Try
             Case "insert"
-                ' Insert, update and delete strings run on new commands, so the Parametros
-                ' attached above never reach them.
-                oAdapter.InsertCommand = New SqlCommand(StringQry, oCon)
+                ' Insert, update and delete strings run on the SelectCommand, so the Parametros
+                ' attached above reach them.
+                oAdapter.InsertCommand = oAdapter.SelectCommand
+                oAdapter.InsertCommand.CommandText = StringQry
                 Try
                     iFilas = oAdapter.InsertCommand.ExecuteNonQuery
                 Catch ex As Exception
@@ -2075,7 +2075,8 @@ Public Class clsTablaKASIEDO
                 End Try
 
             Case "update"
-                oAdapter.UpdateCommand = New SqlCommand(StringQry, oCon)
+                oAdapter.UpdateCommand = oAdapter.SelectCommand
+                oAdapter.UpdateCommand.CommandText = StringQry
                 Try
                     iFilas = oAdapter.UpdateCommand.ExecuteNonQuery()
                 Catch ex As Exception
@@ -2083,13 +2084,15 @@ Public Class clsTablaKASIEDO
                 End Try
 
             Case "delete"
-                oAdapter.DeleteCommand = New SqlCommand(StringQry, oCon)
+                oAdapter.DeleteCommand = oAdapter.SelectCommand
+                oAdapter.DeleteCommand.CommandText = StringQry
                 Try
                     iFilas = oAdapter.DeleteCommand.ExecuteNonQuery()
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
         End Select
+        oAdapter.SelectCommand.Parameters.Clear()
         oAdapter.Dispose()
         oCon.Close()
 
@@ -2137,8 +2140,8 @@ Public Class clsTablaKASIEDO
         End If
     End Sub
     ''' <summary>
-    ''' Call after Datos changes outside RecargaDatosTabla, for example through EjecutaQry, Agregar,
-    ''' Eliminar or Cancelar, so the bounds check in Indice matches the rows.
+    ''' Call after Datos changes outside RecargaDatosTabla, for example through EjecutaQry, Agregar
+    ''' or Eliminar, so the bounds check in Indice matches the rows.
     ''' </summary>
     Public Sub CuentaRegistros()
         lcl_CantidadRegistros = Datos.Rows.Count
