@@ -22,7 +22,6 @@ Public Class clsTablaMAEEDO
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
     Public ReadOnly Property Count() As Integer
@@ -1286,6 +1285,7 @@ Public Class clsTablaMAEEDO
             Dim auxConnectionString As New OleDbConnectionStringBuilder
             auxConnectionString.DataSource = lcl_DireccionDatos
             auxConnectionString.Provider = lcl_ProveedorDeDatos
+            auxConnectionString.Remove("Provider")
             lcl_ConnectionString = auxConnectionString.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -1300,6 +1300,7 @@ Public Class clsTablaMAEEDO
             Dim auxConnectionString As New OleDbConnectionStringBuilder
             auxConnectionString.DataSource = lcl_DireccionDatos
             auxConnectionString.Provider = lcl_ProveedorDeDatos
+            auxConnectionString.Remove("Provider")
             lcl_ConnectionString = auxConnectionString.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -1324,7 +1325,7 @@ Public Class clsTablaMAEEDO
     End Function
 
     Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
-        Dim vDatos() As DataRow = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        Dim vDatos() As DataRow = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         Buscar = vDatos.Count
         If Buscar > 0 Then
             CargaDatos(Datos.Rows.IndexOf(vDatos(0)))
@@ -1382,7 +1383,7 @@ Public Class clsTablaMAEEDO
         If Datos.Rows.Count = 0 Then
             RecargaDatosTabla()
             MoveFirst()
-        Else
+        ElseIf Agregar > 0 Then
             Dim aFila As DataRow = Datos.NewRow
             With aFila
                 .BeginEdit()
@@ -1491,7 +1492,7 @@ Public Class clsTablaMAEEDO
         oCon.Open()
         With New SqlDataAdapter("", oCon)
             .UpdateCommand = New SqlCommand("UPDATE MAEEDO " & _
-                            "SET MAEEDO.IDMAEEDO = " & lcl_IDMAEEDO & ", MAEEDO.EMPRESA = '" & lcl_EMPRESA & "', MAEEDO.TIDO = '" & lcl_TIDO & "', MAEEDO.NUDO = '" & lcl_NUDO & "', MAEEDO.ENDO = '" & lcl_ENDO & "', MAEEDO.SUENDO = '" & lcl_SUENDO & "', MAEEDO.ENDOFI = '" & lcl_ENDOFI & "', MAEEDO.TIGEDO = '" & lcl_TIGEDO & "', MAEEDO.SUDO = '" & lcl_SUDO & "', MAEEDO.LUVTDO = '" & lcl_LUVTDO & "', MAEEDO.FEEMDO = #" & lcl_FEEMDO.ToString("HH:mm") & "#, MAEEDO.KOFUDO = '" & lcl_KOFUDO & "', MAEEDO.ESDO = '" & lcl_ESDO & "', MAEEDO.ESPGDO = '" & lcl_ESPGDO & "', MAEEDO.CAPRCO = " & CorrigeDecimal(lcl_CAPRCO) & ", MAEEDO.CAPRAD = " & CorrigeDecimal(lcl_CAPRAD) & ", MAEEDO.CAPREX = " & CorrigeDecimal(lcl_CAPREX) & ", MAEEDO.CAPRNC = " & CorrigeDecimal(lcl_CAPRNC) & ", MAEEDO.MEARDO = '" & lcl_MEARDO & "', MAEEDO.MODO = '" & lcl_MODO & "', MAEEDO.TIMODO = '" & lcl_TIMODO & "', MAEEDO.TAMODO = " & CorrigeDecimal(lcl_TAMODO) & ", MAEEDO.NUCTAP = " & CorrigeDecimal(lcl_NUCTAP) & ", MAEEDO.VACTDTNEDO = " & CorrigeDecimal(lcl_VACTDTNEDO) & ", MAEEDO.VACTDTBRDO = " & CorrigeDecimal(lcl_VACTDTBRDO) & ", MAEEDO.NUIVDO = " & CorrigeDecimal(lcl_NUIVDO) & ", MAEEDO.POIVDO = " & CorrigeDecimal(lcl_POIVDO) & ", MAEEDO.VAIVDO = " & CorrigeDecimal(lcl_VAIVDO) & ", MAEEDO.NUIMDO = " & CorrigeDecimal(lcl_NUIMDO) & ", MAEEDO.VAIMDO = " & CorrigeDecimal(lcl_VAIMDO) & ", MAEEDO.VANEDO = " & CorrigeDecimal(lcl_VANEDO) & ", MAEEDO.VABRDO = " & CorrigeDecimal(lcl_VABRDO) & ", MAEEDO.POPIDO = " & CorrigeDecimal(lcl_POPIDO) & ", MAEEDO.VAPIDO = " & CorrigeDecimal(lcl_VAPIDO) & ", MAEEDO.FE01VEDO = #" & lcl_FE01VEDO.ToString("HH:mm") & "#, MAEEDO.FEULVEDO = #" & lcl_FEULVEDO.ToString("HH:mm") & "#, MAEEDO.NUVEDO = " & CorrigeDecimal(lcl_NUVEDO) & ", MAEEDO.VAABDO = " & CorrigeDecimal(lcl_VAABDO) & ", MAEEDO.MARCA = '" & lcl_MARCA & "', MAEEDO.FEER = #" & lcl_FEER.ToString("HH:mm") & "#, MAEEDO.NUTRANSMI = '" & lcl_NUTRANSMI & "', MAEEDO.NUCOCO = '" & lcl_NUCOCO & "', MAEEDO.KOTU = '" & lcl_KOTU & "', MAEEDO.LIBRO = '" & lcl_LIBRO & "', MAEEDO.LCLV = #" & lcl_LCLV.ToString("HH:mm") & "#, MAEEDO.ESFADO = '" & lcl_ESFADO & "', MAEEDO.KOTRPCVH = '" & lcl_KOTRPCVH & "', MAEEDO.NULICO = '" & lcl_NULICO & "', MAEEDO.PERIODO = '" & lcl_PERIODO & "', MAEEDO.NUDONODEFI = " & lcl_NUDONODEFI & ", MAEEDO.TRANSMASI = '" & lcl_TRANSMASI & "', MAEEDO.POIVARET = " & CorrigeDecimal(lcl_POIVARET) & ", MAEEDO.VAIVARET = " & CorrigeDecimal(lcl_VAIVARET) & ", MAEEDO.RESUMEN = '" & lcl_RESUMEN & "', MAEEDO.LAHORA = #" & lcl_LAHORA.ToString("HH:mm") & "#, MAEEDO.KOFUAUDO = '" & lcl_KOFUAUDO & "', MAEEDO.KOOPDO = '" & lcl_KOOPDO & "', MAEEDO.ESPRODDO = '" & lcl_ESPRODDO & "', MAEEDO.DESPACHO = " & lcl_DESPACHO & ", MAEEDO.HORAGRAB = " & lcl_HORAGRAB & ", MAEEDO.RUTCONTACT = '" & lcl_RUTCONTACT & "', MAEEDO.SUBTIDO = '" & lcl_SUBTIDO & "', MAEEDO.TIDOELEC = " & lcl_TIDOELEC & ", MAEEDO.ESDOIMP = '" & lcl_ESDOIMP & "', MAEEDO.CUOGASDIF = " & lcl_CUOGASDIF & ", MAEEDO.BODESTI = '" & lcl_BODESTI & "', MAEEDO.PROYECTO = '" & lcl_PROYECTO & "', MAEEDO.FECHATRIB = #" & lcl_FECHATRIB.ToString("HH:mm") & "#, MAEEDO.NUMOPERVEN = " & lcl_NUMOPERVEN & ", MAEEDO.BLOQUEAPAG = '" & lcl_BLOQUEAPAG & "', MAEEDO.VALORRET = " & CorrigeDecimal(lcl_VALORRET) & ", MAEEDO.FLIQUIFCV = #" & lcl_FLIQUIFCV.ToString("HH:mm") & "#, MAEEDO.VADEIVDO = " & CorrigeDecimal(lcl_VADEIVDO) & ", MAEEDO.KOCANAL = '" & lcl_KOCANAL & "', MAEEDO.KOCRYPT = '" & lcl_KOCRYPT & "', MAEEDO.LEYZONA = '" & lcl_LEYZONA & "', MAEEDO.KOSIFIC = '" & lcl_KOSIFIC & "', MAEEDO.LISACTIVA = '" & lcl_LISACTIVA & "', MAEEDO.KOFUAUTO = '" & lcl_KOFUAUTO & "', MAEEDO.SUENDOFI = '" & lcl_SUENDOFI & "', MAEEDO.VAIVDOZF = " & CorrigeDecimal(lcl_VAIVDOZF) & ", MAEEDO.ENDOMANDA = '" & lcl_ENDOMANDA & "', MAEEDO.FLUVTCALZA = '" & lcl_FLUVTCALZA & "', MAEEDO.ARCHIXML = '" & lcl_ARCHIXML & "', MAEEDO.IDXML = " & lcl_IDXML & ", MAEEDO.SERIENUDO = '" & lcl_SERIENUDO & "', MAEEDO.VALORAJU = " & lcl_VALORAJU & ", MAEEDO.PODETRAC = " & CorrigeDecimal(lcl_PODETRAC) & ", MAEEDO.DETRACCION = " & CorrigeDecimal(lcl_DETRACCION) & ", MAEEDO.TIPOOPCOM = '" & lcl_TIPOOPCOM & "', MAEEDO.CREFIYAF = '" & lcl_CREFIYAF & "', MAEEDO.NRODETRAC = '" & lcl_NRODETRAC & "', MAEEDO.IDPDAENCA = " & lcl_IDPDAENCA & " WHERE MAEEDO.IDMAEEDO = " & lcl_IDMAEEDO & "", oCon)
+                            "SET MAEEDO.IDMAEEDO = " & lcl_IDMAEEDO & ", MAEEDO.EMPRESA = '" & lcl_EMPRESA & "', MAEEDO.TIDO = '" & lcl_TIDO & "', MAEEDO.NUDO = '" & lcl_NUDO & "', MAEEDO.ENDO = '" & lcl_ENDO & "', MAEEDO.SUENDO = '" & lcl_SUENDO & "', MAEEDO.ENDOFI = '" & lcl_ENDOFI & "', MAEEDO.TIGEDO = '" & lcl_TIGEDO & "', MAEEDO.SUDO = '" & lcl_SUDO & "', MAEEDO.LUVTDO = '" & lcl_LUVTDO & "', MAEEDO.FEEMDO = '" & lcl_FEEMDO.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEEDO.KOFUDO = '" & lcl_KOFUDO & "', MAEEDO.ESDO = '" & lcl_ESDO & "', MAEEDO.ESPGDO = '" & lcl_ESPGDO & "', MAEEDO.CAPRCO = " & CorrigeDecimal(lcl_CAPRCO) & ", MAEEDO.CAPRAD = " & CorrigeDecimal(lcl_CAPRAD) & ", MAEEDO.CAPREX = " & CorrigeDecimal(lcl_CAPREX) & ", MAEEDO.CAPRNC = " & CorrigeDecimal(lcl_CAPRNC) & ", MAEEDO.MEARDO = '" & lcl_MEARDO & "', MAEEDO.MODO = '" & lcl_MODO & "', MAEEDO.TIMODO = '" & lcl_TIMODO & "', MAEEDO.TAMODO = " & CorrigeDecimal(lcl_TAMODO) & ", MAEEDO.NUCTAP = " & CorrigeDecimal(lcl_NUCTAP) & ", MAEEDO.VACTDTNEDO = " & CorrigeDecimal(lcl_VACTDTNEDO) & ", MAEEDO.VACTDTBRDO = " & CorrigeDecimal(lcl_VACTDTBRDO) & ", MAEEDO.NUIVDO = " & CorrigeDecimal(lcl_NUIVDO) & ", MAEEDO.POIVDO = " & CorrigeDecimal(lcl_POIVDO) & ", MAEEDO.VAIVDO = " & CorrigeDecimal(lcl_VAIVDO) & ", MAEEDO.NUIMDO = " & CorrigeDecimal(lcl_NUIMDO) & ", MAEEDO.VAIMDO = " & CorrigeDecimal(lcl_VAIMDO) & ", MAEEDO.VANEDO = " & CorrigeDecimal(lcl_VANEDO) & ", MAEEDO.VABRDO = " & CorrigeDecimal(lcl_VABRDO) & ", MAEEDO.POPIDO = " & CorrigeDecimal(lcl_POPIDO) & ", MAEEDO.VAPIDO = " & CorrigeDecimal(lcl_VAPIDO) & ", MAEEDO.FE01VEDO = '" & lcl_FE01VEDO.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEEDO.FEULVEDO = '" & lcl_FEULVEDO.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEEDO.NUVEDO = " & CorrigeDecimal(lcl_NUVEDO) & ", MAEEDO.VAABDO = " & CorrigeDecimal(lcl_VAABDO) & ", MAEEDO.MARCA = '" & lcl_MARCA & "', MAEEDO.FEER = '" & lcl_FEER.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEEDO.NUTRANSMI = '" & lcl_NUTRANSMI & "', MAEEDO.NUCOCO = '" & lcl_NUCOCO & "', MAEEDO.KOTU = '" & lcl_KOTU & "', MAEEDO.LIBRO = '" & lcl_LIBRO & "', MAEEDO.LCLV = '" & lcl_LCLV.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEEDO.ESFADO = '" & lcl_ESFADO & "', MAEEDO.KOTRPCVH = '" & lcl_KOTRPCVH & "', MAEEDO.NULICO = '" & lcl_NULICO & "', MAEEDO.PERIODO = '" & lcl_PERIODO & "', MAEEDO.NUDONODEFI = " & CInt(lcl_NUDONODEFI).ToString & ", MAEEDO.TRANSMASI = '" & lcl_TRANSMASI & "', MAEEDO.POIVARET = " & CorrigeDecimal(lcl_POIVARET) & ", MAEEDO.VAIVARET = " & CorrigeDecimal(lcl_VAIVARET) & ", MAEEDO.RESUMEN = '" & lcl_RESUMEN & "', MAEEDO.LAHORA = '" & lcl_LAHORA.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEEDO.KOFUAUDO = '" & lcl_KOFUAUDO & "', MAEEDO.KOOPDO = '" & lcl_KOOPDO & "', MAEEDO.ESPRODDO = '" & lcl_ESPRODDO & "', MAEEDO.DESPACHO = " & lcl_DESPACHO & ", MAEEDO.HORAGRAB = " & lcl_HORAGRAB & ", MAEEDO.RUTCONTACT = '" & lcl_RUTCONTACT & "', MAEEDO.SUBTIDO = '" & lcl_SUBTIDO & "', MAEEDO.TIDOELEC = " & CInt(lcl_TIDOELEC).ToString & ", MAEEDO.ESDOIMP = '" & lcl_ESDOIMP & "', MAEEDO.CUOGASDIF = " & lcl_CUOGASDIF & ", MAEEDO.BODESTI = '" & lcl_BODESTI & "', MAEEDO.PROYECTO = '" & lcl_PROYECTO & "', MAEEDO.FECHATRIB = '" & lcl_FECHATRIB.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEEDO.NUMOPERVEN = " & lcl_NUMOPERVEN & ", MAEEDO.BLOQUEAPAG = '" & lcl_BLOQUEAPAG & "', MAEEDO.VALORRET = " & CorrigeDecimal(lcl_VALORRET) & ", MAEEDO.FLIQUIFCV = '" & lcl_FLIQUIFCV.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEEDO.VADEIVDO = " & CorrigeDecimal(lcl_VADEIVDO) & ", MAEEDO.KOCANAL = '" & lcl_KOCANAL & "', MAEEDO.KOCRYPT = '" & lcl_KOCRYPT & "', MAEEDO.LEYZONA = '" & lcl_LEYZONA & "', MAEEDO.KOSIFIC = '" & lcl_KOSIFIC & "', MAEEDO.LISACTIVA = '" & lcl_LISACTIVA & "', MAEEDO.KOFUAUTO = '" & lcl_KOFUAUTO & "', MAEEDO.SUENDOFI = '" & lcl_SUENDOFI & "', MAEEDO.VAIVDOZF = " & CorrigeDecimal(lcl_VAIVDOZF) & ", MAEEDO.ENDOMANDA = '" & lcl_ENDOMANDA & "', MAEEDO.FLUVTCALZA = '" & lcl_FLUVTCALZA & "', MAEEDO.ARCHIXML = '" & lcl_ARCHIXML & "', MAEEDO.IDXML = " & lcl_IDXML & ", MAEEDO.SERIENUDO = '" & lcl_SERIENUDO & "', MAEEDO.VALORAJU = " & lcl_VALORAJU & ", MAEEDO.PODETRAC = " & CorrigeDecimal(lcl_PODETRAC) & ", MAEEDO.DETRACCION = " & CorrigeDecimal(lcl_DETRACCION) & ", MAEEDO.TIPOOPCOM = '" & lcl_TIPOOPCOM & "', MAEEDO.CREFIYAF = '" & lcl_CREFIYAF & "', MAEEDO.NRODETRAC = '" & lcl_NRODETRAC & "', MAEEDO.IDPDAENCA = " & lcl_IDPDAENCA & " WHERE MAEEDO.IDMAEEDO = " & lcl_IDMAEEDO & "", oCon)
             Try
                 Guardar = .UpdateCommand.ExecuteNonQuery()
             Catch ex As Exception
@@ -1501,7 +1502,9 @@ Public Class clsTablaMAEEDO
             .Dispose()
         End With
         oCon.Close()
+        If Guardar = 0 Then Exit Function
         vDatos = Datos.Select("IDMAEEDO = '" & lcl_IDMAEEDO & "'")
+        If vDatos.Length = 0 Then Exit Function
         vDatos(0).BeginEdit()
         vDatos(0)("IDMAEEDO") = lcl_IDMAEEDO
         vDatos(0)("EMPRESA") = lcl_EMPRESA
@@ -1612,7 +1615,7 @@ Public Class clsTablaMAEEDO
                 Eliminar = 0
             End Try
             vDatos = Datos.Select("IDMAEEDO = '" & lcl_IDMAEEDO & "'")
-            Datos.Rows.Remove(vDatos(0))
+            If Eliminar > 0 AndAlso vDatos.Length > 0 Then Datos.Rows.Remove(vDatos(0))
             .Dispose()
         End With
         oCon.Close()
