@@ -9,8 +9,7 @@ Public Class LoginForm1
         Dim oFuncionarios As New clsTablaTABFU
         Dim nRegistros As Integer
 
-        ' A new table object each time: EjecutaQry attaches the parameters to its command, and a
-        ' SqlParameter can belong to one command only.
+        ' A new table object each time, so Parametros holds only this attempt's @KOFU.
         oFuncionarios.Parametros.Add(New SqlClient.SqlParameter With {.ParameterName = "@KOFU", .Value = UsernameTextBox.Text.Trim})
 
         Try

@@ -61,14 +61,12 @@ Public Class clsTablaTABFU
     End Sub
 
     ''' <summary>
-    ''' Order matters: the fields are reset and reloaded from the current index, then Datos is
-    ''' emptied. After Cancelar, Count is 0 until RecargaDatosTabla runs.
+    ''' The fields are reset and reloaded from the current index. Datos keeps its loaded rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
 
@@ -613,12 +611,13 @@ Public Class clsTablaTABFU
         End Get
         Set(ByVal value As String)
             lcl_DireccionDatos = value
-            ' The result holds only the data source and the stored provider. Any other settings
+            ' The result holds only the data source. Any other settings
             ' set earlier are dropped.
             Dim ocsb As New OleDb.OleDbConnectionStringBuilder
 
             ocsb.DataSource = lcl_DireccionDatos
             ocsb.Provider = lcl_ProveedorDeDatos
+            ocsb.Remove("Provider")
             lcl_ConnectionString = ocsb.ConnectionString
 
             ' Siempre actualizar la conexión
@@ -717,13 +716,13 @@ Public Class clsTablaTABFU
         ' Text fields go in as parameters. Numbers, booleans and the date are concatenated into
         ' the statement text. FECHEXPI is written as an ODBC date escape in yyyy-MM-dd form, so
         ' its time part is dropped.
-        Dim TextoQry As String = "INSERT INTO TABFU (IDTABFU,KOFU,NOKOFU,TIFU,RTFU,CIFU,CMFU,DIFU,FOFU,PWFU,PLANO,KOFUAUTO,KOOP,TEMA,OTORGA,NUDO,MODALIDAD,INACTIVO,KOTABLA,KOCARAC,EMAIL,PARAFIRMA,CODEXTERN,PERCONTACT,EMAILSUP,NROCOMU,REGACTIV,CLAVEEXPI,DIASEXPI,FECHEXPI,MONTOMAX)VALUES(" & lcl_IDTABFU.ToString & ",@KOFU,@NOKOFU,@TIFU,@RTFU,@CIFU,@CMFU,@DIFU,@FOFU,@PWFU,@PLANO,@KOFUAUTO,@KOOP,@TEMA,@OTORGA,@NUDO,@MODALIDAD," & lcl_INACTIVO.ToString & ",@KOTABLA,@KOCARAC,@EMAIL,@PARAFIRMA,@CODEXTERN,@PERCONTACT,@EMAILSUP," & lcl_NROCOMU.ToString & "," & lcl_REGACTIV.ToString & "," & lcl_CLAVEEXPI.ToString & "," & lcl_DIASEXPI.ToString & ",{d '" & Format(lcl_FECHEXPI, "yyyy-MM-dd") & "'}," & CorrigeDecimal(lcl_MONTOMAX) & ")"
+        Dim TextoQry As String = "INSERT INTO TABFU (IDTABFU,KOFU,NOKOFU,TIFU,RTFU,CIFU,CMFU,DIFU,FOFU,PWFU,PLANO,KOFUAUTO,KOOP,TEMA,OTORGA,NUDO,MODALIDAD,INACTIVO,KOTABLA,KOCARAC,EMAIL,PARAFIRMA,CODEXTERN,PERCONTACT,EMAILSUP,NROCOMU,REGACTIV,CLAVEEXPI,DIASEXPI,FECHEXPI,MONTOMAX)VALUES(" & lcl_IDTABFU.ToString & ",@KOFU,@NOKOFU,@TIFU,@RTFU,@CIFU,@CMFU,@DIFU,@FOFU,@PWFU,@PLANO,@KOFUAUTO,@KOOP,@TEMA,@OTORGA,@NUDO,@MODALIDAD," & CInt(lcl_INACTIVO).ToString & ",@KOTABLA,@KOCARAC,@EMAIL,@PARAFIRMA,@CODEXTERN,@PERCONTACT,@EMAILSUP," & lcl_NROCOMU.ToString & "," & CInt(lcl_REGACTIV).ToString & "," & CInt(lcl_CLAVEEXPI).ToString & "," & lcl_DIASEXPI.ToString & ",{d '" & Format(lcl_FECHEXPI, "yyyy-MM-dd") & "'}," & CorrigeDecimal(lcl_MONTOMAX) & ")"
 
         sqlDat.InsertCommand = New SqlClient.SqlCommand(TextoQry, oCon)
         AgregaParametrosTexto(sqlDat.InsertCommand)
 
-        ' On failure the message is shown and 0 is returned, but the local copy below is still
-        ' updated. Callers must check the return value before trusting Datos.
+        ' On failure the message is shown and 0 is returned, and the local copy below is not
+        ' updated.
         Try
             iResult = sqlDat.InsertCommand.ExecuteNonQuery()
         Catch ex As Exception
@@ -742,7 +741,7 @@ Public Class clsTablaTABFU
             ' fail. Reloading from the database brings both the schema and the row just inserted.
             RecargaDatosTabla()
             MoveFirst()
-        Else
+        ElseIf iResult > 0 Then
 
             Dim drNew As DataRow = Datos.NewRow
             drNew.BeginEdit()
@@ -800,7 +799,7 @@ Public Class clsTablaTABFU
         ' The WHERE clause reuses @KOFU, the same parameter that sets the new value, so Guardar
         ' can never change a row's KOFU. The row is located by the key currently held in lcl_KOFU,
         ' and every row with that key in the database is overwritten.
-        sqlDat.UpdateCommand = New SqlClient.SqlCommand("UPDATE TABFU SET TABFU.IDTABFU = " & lcl_IDTABFU.ToString & ", TABFU.KOFU = @KOFU, TABFU.NOKOFU = @NOKOFU, TABFU.TIFU = @TIFU, TABFU.RTFU = @RTFU, TABFU.CIFU = @CIFU, TABFU.CMFU = @CMFU, TABFU.DIFU = @DIFU, TABFU.FOFU = @FOFU, TABFU.PWFU = @PWFU, TABFU.PLANO = @PLANO, TABFU.KOFUAUTO = @KOFUAUTO, TABFU.KOOP = @KOOP, TABFU.TEMA = @TEMA, TABFU.OTORGA = @OTORGA, TABFU.NUDO = @NUDO, TABFU.MODALIDAD = @MODALIDAD, TABFU.INACTIVO = " & lcl_INACTIVO.ToString & ", TABFU.KOTABLA = @KOTABLA, TABFU.KOCARAC = @KOCARAC, TABFU.EMAIL = @EMAIL, TABFU.PARAFIRMA = @PARAFIRMA, TABFU.CODEXTERN = @CODEXTERN, TABFU.PERCONTACT = @PERCONTACT, TABFU.EMAILSUP = @EMAILSUP, TABFU.NROCOMU = " & lcl_NROCOMU.ToString & ", TABFU.REGACTIV = " & lcl_REGACTIV.ToString & ", TABFU.CLAVEEXPI = " & lcl_CLAVEEXPI.ToString & ", TABFU.DIASEXPI = " & lcl_DIASEXPI.ToString & ", TABFU.FECHEXPI = #" & lcl_FECHEXPI.ToString("HH:mm") & "#, TABFU.MONTOMAX = " & CorrigeDecimal(lcl_MONTOMAX) & " WHERE TABFU.KOFU = @KOFU", oCon)
+        sqlDat.UpdateCommand = New SqlClient.SqlCommand("UPDATE TABFU SET TABFU.IDTABFU = " & lcl_IDTABFU.ToString & ", TABFU.KOFU = @KOFU, TABFU.NOKOFU = @NOKOFU, TABFU.TIFU = @TIFU, TABFU.RTFU = @RTFU, TABFU.CIFU = @CIFU, TABFU.CMFU = @CMFU, TABFU.DIFU = @DIFU, TABFU.FOFU = @FOFU, TABFU.PWFU = @PWFU, TABFU.PLANO = @PLANO, TABFU.KOFUAUTO = @KOFUAUTO, TABFU.KOOP = @KOOP, TABFU.TEMA = @TEMA, TABFU.OTORGA = @OTORGA, TABFU.NUDO = @NUDO, TABFU.MODALIDAD = @MODALIDAD, TABFU.INACTIVO = " & CInt(lcl_INACTIVO).ToString & ", TABFU.KOTABLA = @KOTABLA, TABFU.KOCARAC = @KOCARAC, TABFU.EMAIL = @EMAIL, TABFU.PARAFIRMA = @PARAFIRMA, TABFU.CODEXTERN = @CODEXTERN, TABFU.PERCONTACT = @PERCONTACT, TABFU.EMAILSUP = @EMAILSUP, TABFU.NROCOMU = " & lcl_NROCOMU.ToString & ", TABFU.REGACTIV = " & CInt(lcl_REGACTIV).ToString & ", TABFU.CLAVEEXPI = " & CInt(lcl_CLAVEEXPI).ToString & ", TABFU.DIASEXPI = " & lcl_DIASEXPI.ToString & ", TABFU.FECHEXPI = '" & lcl_FECHEXPI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', TABFU.MONTOMAX = " & CorrigeDecimal(lcl_MONTOMAX) & " WHERE TABFU.KOFU = @KOFU", oCon)
         AgregaParametrosTexto(sqlDat.UpdateCommand)
 
         Try
@@ -812,11 +811,12 @@ Public Class clsTablaTABFU
 
         sqlDat.Dispose()
         oCon.Close()
+        If iResult = 0 Then Return iResult
 
         ' Actualizar la tabla interna
         drArr = Datos.Select("KOFU = '" & TextoFiltro(lcl_KOFU) & "'")
-        ' Precondition: a row with this KOFU must already exist in Datos. With zero matches,
-        ' drArr(0) throws after the database has already been updated.
+        ' With zero matches in Datos only the database is updated.
+        If drArr.Length = 0 Then Return iResult
         drArr(0).BeginEdit()
         drArr(0)("IDTABFU") = lcl_IDTABFU
         drArr(0)("KOFU") = lcl_KOFU
@@ -911,8 +911,8 @@ Public Class clsTablaTABFU
         ' Actualizar la tabla interna
         drArr = Datos.Select("KOFU = '" & TextoFiltro(lcl_KOFU) & "'")
         ' The database deletes every row with this KOFU, but only the first local match is
-        ' removed. If there is no local match, drArr(0) throws after the delete has run.
-        Datos.Rows.Remove(drArr(0))
+        ' removed, and only when the delete succeeded.
+        If iResult > 0 AndAlso drArr.Length > 0 Then Datos.Rows.Remove(drArr(0))
 
         sqlDat.Dispose()
         oCon.Close()
@@ -940,8 +940,8 @@ Public Class clsTablaTABFU
         oCon.Open()
         Dim sqlDat As New SqlClient.SqlDataAdapter("", oCon)
 
-        ' Parameters are attached only to the select command. The insert, update and delete
-        ' branches build new commands without them. Items in Parametros must be SqlParameter, or
+        ' Parameters are attached to the select command, which the insert, update and delete
+        ' branches also use. Items in Parametros must be SqlParameter, or
         ' the loop throws on conversion.
         For Each Parametro As SqlClient.SqlParameter In lcl_Parametros
             sqlDat.SelectCommand.Parameters.Add(Parametro)
@@ -968,7 +968,8 @@ Public Class clsTablaTABFU
 
             Case "insert"
 
-                sqlDat.InsertCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                sqlDat.InsertCommand = sqlDat.SelectCommand
+                sqlDat.InsertCommand.CommandText = StringQry
                 Try
                     iResult = sqlDat.InsertCommand.ExecuteNonQuery()
                 Catch ex As Exception
@@ -979,7 +980,8 @@ Public Class clsTablaTABFU
             Case "update"
 
 
-                sqlDat.UpdateCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                sqlDat.UpdateCommand = sqlDat.SelectCommand
+                sqlDat.UpdateCommand.CommandText = StringQry
                 Try
                     iResult = sqlDat.UpdateCommand.ExecuteNonQuery()
 
@@ -990,7 +992,8 @@ Public Class clsTablaTABFU
 
             Case "delete"
 
-                sqlDat.DeleteCommand = New SqlClient.SqlCommand(StringQry, oCon)
+                sqlDat.DeleteCommand = sqlDat.SelectCommand
+                sqlDat.DeleteCommand.CommandText = StringQry
                 Try
                     iResult = sqlDat.DeleteCommand.ExecuteNonQuery()
                 Catch ex As Exception
@@ -1000,6 +1003,7 @@ Public Class clsTablaTABFU
 
         End Select
 
+        sqlDat.SelectCommand.Parameters.Clear()
         sqlDat.Dispose()
         oCon.Close()
 
