@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 10, 11, 13 and 14: from the listed invoice grid, the invoice's and a guide's detail windows
+''' From the listed invoice grid, the invoice's and a guide's detail windows
 ''' (double-click) and the context menu that assigns a secondary supplier or a guide.
 ''' </summary>
 Public Class DetalleTests

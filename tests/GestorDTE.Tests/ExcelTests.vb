@@ -1,7 +1,7 @@
 Imports ClosedXML.Excel
 
 ''' <summary>
-''' Jobs 8, 9 and 21: the invoice and guide lists exported to a workbook, and the due-date workbook
+''' The invoice and guide lists exported to a workbook, and the due-date workbook
 ''' updated against the ERP.
 ''' </summary>
 Public Class ExcelTests

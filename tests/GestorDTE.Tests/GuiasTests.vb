@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 4, 7, 12 and 16: the guide list, verifying reception of the listed invoices, a guide's
+''' The guide list, verifying reception of the listed invoices, a guide's
 ''' detail from the list and sorting a list by a column.
 ''' </summary>
 Public Class GuiasTests

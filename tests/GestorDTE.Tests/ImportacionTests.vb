@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 17, 18 and 19: received DTE XML of FMAESRE/FMAESRD imported as invoices and guides
+''' Received DTE XML of FMAESRE/FMAESRD imported as invoices and guides
 ''' through FrmImportacion, and the OC XML files' dates adjusted.
 ''' </summary>
 Public Class ImportacionTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 3, 5, 6 and 15: listing the invoices of a date range against the ERP's guides, finding an
+''' Listing the invoices of a date range against the ERP's guides, finding an
 ''' invoice or a guide, marking all, and showing or hiding rows.
 ''' </summary>
 Public Class ListadoFacturasTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 20: the listed invoices checked in the main window, registered into KASIEDO/KASIDDO from
+''' The listed invoices checked in the main window, registered into KASIEDO/KASIDDO from
 ''' their Random guide through FrmRegistroFacturas.
 ''' </summary>
 Public Class RegistroTests

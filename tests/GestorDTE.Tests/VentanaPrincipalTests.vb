@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 1 and 2: the login in front of the main window, and what the main window loads at start.
+''' The login in front of the main window, and what the main window loads at start.
 ''' </summary>
 Public Class VentanaPrincipalTests
 
