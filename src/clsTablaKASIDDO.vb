@@ -2477,7 +2477,7 @@ Public Class clsTablaKASIDDO
             vDevuelve = vOriginal
         End If
 
-        Return CType(vDevuelve, String)
+        Return vDevuelve
 
     End Function
     ''' <summary>
@@ -2498,7 +2498,7 @@ Public Class clsTablaKASIDDO
             vDevuelve = CType(vOriginal, String)
         End If
 
-        Return CType(vDevuelve, String)
+        Return vDevuelve
 
     End Function
     ''' <summary>
@@ -2522,7 +2522,7 @@ Public Class clsTablaKASIDDO
             vDevuelve = CType(vOriginal, String)
         End If
 
-        Return CType(vDevuelve, String)
+        Return vDevuelve
 
     End Function
 

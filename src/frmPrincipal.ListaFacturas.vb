@@ -117,7 +117,7 @@ Partial Public Class frmPrincipal
             ' This is the number of days between issue and due date. An invoice issued on day 1
             ' and due on day 31 of the same month gives 30.
             nPlazo = DateDiff(DateInterval.Day, oFacturas.EMISION, oFacturas.VENCIMIENTO)
-            If CType(nPlazo / 10, Double) <> nPlazo \ 10 Then
+            If nPlazo / 10 <> nPlazo \ 10 Then
                 nPlazo = Math.Round(nPlazo, 0, MidpointRounding.AwayFromZero)
             End If
 
