@@ -1907,7 +1907,7 @@ Public Class clsTablaMAEPR
     End Property
 
     Public Function Buscar(ByVal sValorClave As String) As Integer
-        Dim rows() As DataRow = Datos.Select("KOPR = '" & sValorClave & "'")
+        Dim rows() As DataRow = Datos.Select("KOPR = '" & Replace(sValorClave, "'", "''") & "'")
         Dim CantidadFilasEncontradas As Integer = rows.Count
 
         If CantidadFilasEncontradas > 0 Then
@@ -1972,6 +1972,53 @@ Public Class clsTablaMAEPR
         NuevoIndice = Datos.Rows(Datos.Rows.Count - 1).Item(0) + 1
     End Function
 
+    Private Sub AgregaParametrosTexto(ByVal cmd As SqlCommand)
+        cmd.Parameters.AddWithValue("@TIPR", If(lcl_TIPR, ""))
+        cmd.Parameters.AddWithValue("@KOPR", If(lcl_KOPR, ""))
+        cmd.Parameters.AddWithValue("@NOKOPR", If(lcl_NOKOPR, ""))
+        cmd.Parameters.AddWithValue("@KOPRRA", If(lcl_KOPRRA, ""))
+        cmd.Parameters.AddWithValue("@NOKOPRRA", If(lcl_NOKOPRRA, ""))
+        cmd.Parameters.AddWithValue("@KOPRTE", If(lcl_KOPRTE, ""))
+        cmd.Parameters.AddWithValue("@KOGE", If(lcl_KOGE, ""))
+        cmd.Parameters.AddWithValue("@NMARCA", If(lcl_NMARCA, ""))
+        cmd.Parameters.AddWithValue("@UD01PR", If(lcl_UD01PR, ""))
+        cmd.Parameters.AddWithValue("@UD02PR", If(lcl_UD02PR, ""))
+        cmd.Parameters.AddWithValue("@RGPR", If(lcl_RGPR, ""))
+        cmd.Parameters.AddWithValue("@MRPR", If(lcl_MRPR, ""))
+        cmd.Parameters.AddWithValue("@ATPR", If(lcl_ATPR, ""))
+        cmd.Parameters.AddWithValue("@RUPR", If(lcl_RUPR, ""))
+        cmd.Parameters.AddWithValue("@MOUL", If(lcl_MOUL, ""))
+        cmd.Parameters.AddWithValue("@TIMOUL", If(lcl_TIMOUL, ""))
+        cmd.Parameters.AddWithValue("@FMPR", If(lcl_FMPR, ""))
+        cmd.Parameters.AddWithValue("@PFPR", If(lcl_PFPR, ""))
+        cmd.Parameters.AddWithValue("@HFPR", If(lcl_HFPR, ""))
+        cmd.Parameters.AddWithValue("@NIPRRG", If(lcl_NIPRRG, ""))
+        cmd.Parameters.AddWithValue("@NFPRRG", If(lcl_NFPRRG, ""))
+        cmd.Parameters.AddWithValue("@PLANO", If(lcl_PLANO, ""))
+        cmd.Parameters.AddWithValue("@METRCO", If(lcl_METRCO, ""))
+        cmd.Parameters.AddWithValue("@DIVISIBLE", If(lcl_DIVISIBLE, ""))
+        cmd.Parameters.AddWithValue("@KOMODE", If(lcl_KOMODE, ""))
+        cmd.Parameters.AddWithValue("@LISCOSTO", If(lcl_LISCOSTO, ""))
+        cmd.Parameters.AddWithValue("@CLALIBPR", If(lcl_CLALIBPR, ""))
+        cmd.Parameters.AddWithValue("@KOFUPR", If(lcl_KOFUPR, ""))
+        cmd.Parameters.AddWithValue("@KOPRDIM", If(lcl_KOPRDIM, ""))
+        cmd.Parameters.AddWithValue("@NODIM1", If(lcl_NODIM1, ""))
+        cmd.Parameters.AddWithValue("@NODIM2", If(lcl_NODIM2, ""))
+        cmd.Parameters.AddWithValue("@NODIM3", If(lcl_NODIM3, ""))
+        cmd.Parameters.AddWithValue("@BLOQUEAPR", If(lcl_BLOQUEAPR, ""))
+        cmd.Parameters.AddWithValue("@ZONAPR", If(lcl_ZONAPR, ""))
+        cmd.Parameters.AddWithValue("@FUNCLOTE", If(lcl_FUNCLOTE, ""))
+        cmd.Parameters.AddWithValue("@COLEGPR", If(lcl_COLEGPR, ""))
+        cmd.Parameters.AddWithValue("@MORGPR", If(lcl_MORGPR, ""))
+        cmd.Parameters.AddWithValue("@DIVISIBLE2", If(lcl_DIVISIBLE2, ""))
+        cmd.Parameters.AddWithValue("@REPUESTO", If(lcl_REPUESTO, ""))
+        cmd.Parameters.AddWithValue("@KOENPR", If(lcl_KOENPR, ""))
+        cmd.Parameters.AddWithValue("@MIKOPR", If(lcl_MIKOPR, ""))
+        cmd.Parameters.AddWithValue("@MOULOC", If(lcl_MOULOC, ""))
+        cmd.Parameters.AddWithValue("@TIMOULOC", If(lcl_TIMOULOC, ""))
+        cmd.Parameters.AddWithValue("@NOKOPRAMP", If(lcl_NOKOPRAMP, ""))
+    End Sub
+
     Public Function Agregar() As Integer
         oCon.Open()
 
@@ -1980,13 +2027,14 @@ Public Class clsTablaMAEPR
 
         With unAdapter
             .InsertCommand = New SqlCommand("INSERT INTO MAEPR (TIPR,KOPR,NOKOPR,KOPRRA,NOKOPRRA,KOPRTE,KOGE,NMARCA,UD01PR,UD02PR,RLUD,POIVPR,NUIMPR,RGPR,STMIPR,STMAPR,MRPR,ATPR,RUPR,STFI1,STDV1,STOCNV1,STFI2,STDV2,STOCNV2,PPUL01,PPUL02,MOUL,TIMOUL,TAUL,FEUL,PM,FEPM,FMPR,PFPR,HFPR,VALI,FEVALI,TTREPR,PRRG,NIPRRG,NFPRRG,PMIN,CAMICO,CAMIFA,LOMIFA,PLANO,STDV1C,STOCNV1C,STDV2C,STOCNV2C,METRCO,DESPNOFAC1,DESPNOFAC2,RECENOFAC1,RECENOFAC2,TRATALOTE,DIVISIBLE,MUDEFA,EXENTO,KOMODE,PRDESRES,LISCOSTO,STOCKASEG,ESACTFI,CLALIBPR,KOFUPR,KOPRDIM,NODIM1,NODIM2,NODIM3,BLOQUEAPR,ZONAPR,CONUBIC,LTSUBIC,PESOUBIC,FUNCLOTE,LOMAFA,COLEGPR,MORGPR,FECRPR,FEMOPR,LOTECAJA,STTR1,STTR2,PODEIVPR,DIVISIBLE2,MOVETIQ,REPUESTO,VIDAMEDIA,TRATVMEDIA,PRESALCLI1,PRESALCLI2,PRESDEPRO1,PRESDEPRO2,CONSALCLI1,CONSALCLI2,CONSDEPRO1,CONSDEPRO2,DEVENGNCV1,DEVENGNCV2,DEVENGNCC1,DEVENGNCC2,DEVSINNCV1,DEVSINNCV2,DEVSINNCC1,DEVSINNCC2,STENFAB1,STENFAB2,STREQFAB1,STREQFAB2,PMME,FEPMME,VALUNFLEKM,ANALIZABLE,TOLELOTE,PMIFRS,FEPMIFRS,KOENPR,MIKOPR,CONTROLADO,CAMBIOSUJ,PPUL01OC,PPUL02OC,MOULOC,TIMOULOC,TAULOC,FEULOC,NOKOPRAMP)" + _
-            "VALUES('" & lcl_TIPR & "','" & lcl_KOPR & "','" & lcl_NOKOPR & "','" & lcl_KOPRRA & "','" & lcl_NOKOPRRA & "','" & lcl_KOPRTE & "','" & lcl_KOGE & "','" & lcl_NMARCA & "','" & lcl_UD01PR & "','" & lcl_UD02PR & "'," & _
-                CorrigeDecimal(lcl_RLUD) & "," & CorrigeDecimal(lcl_POIVPR) & "," & CorrigeDecimal(lcl_NUIMPR) & ",'" & lcl_RGPR & "'," & CorrigeDecimal(lcl_STMIPR) & "," & CorrigeDecimal(lcl_STMAPR) & ",'" & lcl_MRPR & "','" & lcl_ATPR & "','" & lcl_RUPR & "'," & CorrigeDecimal(lcl_STFI1) & "," & _
-                CorrigeDecimal(lcl_STDV1) & "," & CorrigeDecimal(lcl_STOCNV1) & "," & CorrigeDecimal(lcl_STFI2) & "," & CorrigeDecimal(lcl_STDV2) & "," & CorrigeDecimal(lcl_STOCNV2) & "," & CorrigeDecimal(lcl_PPUL01) & "," & CorrigeDecimal(lcl_PPUL02) & ",'" & lcl_MOUL & "','" & lcl_TIMOUL & "'," & CorrigeDecimal(lcl_TAUL) & "#" & lcl_FEUL.ToString("HH:mm") & "#," & CorrigeDecimal(lcl_PM) & "#" & lcl_FEPM.ToString("HH:mm") & "#,'" & lcl_FMPR & "','" & lcl_PFPR & "','" & lcl_HFPR & "'," & CorrigeDecimal(lcl_VALI) & "#" & lcl_FEVALI.ToString("HH:mm") & "#," & CorrigeDecimal(lcl_TTREPR) & "," & CStr(lcl_PRRG) & ",'" & lcl_NIPRRG & "','" & lcl_NFPRRG & "'," & CorrigeDecimal(lcl_PMIN) & "," & CorrigeDecimal(lcl_CAMICO) & "," & CorrigeDecimal(lcl_CAMIFA) & "," & CorrigeDecimal(lcl_LOMIFA) & ",'" & lcl_PLANO & "'," & _
-                     CorrigeDecimal(lcl_STDV1C) & "," & CorrigeDecimal(lcl_STOCNV1C) & "," & CorrigeDecimal(lcl_STDV2C) & "," & CorrigeDecimal(lcl_STOCNV2C) & ",'" & lcl_METRCO & "'," & CorrigeDecimal(lcl_DESPNOFAC1) & "," & CorrigeDecimal(lcl_DESPNOFAC2) & "," & CorrigeDecimal(lcl_RECENOFAC1) & "," & CorrigeDecimal(lcl_RECENOFAC2) & "," & CStr(lcl_TRATALOTE) & ",'" & lcl_DIVISIBLE & "'," & CorrigeDecimal(lcl_MUDEFA) & "," & CStr(lcl_EXENTO) & ",'" & lcl_KOMODE & "'," & CStr(lcl_PRDESRES) & ",'" & lcl_LISCOSTO & "'," & CStr(lcl_STOCKASEG) & "," & CStr(lcl_ESACTFI) & ",'" & lcl_CLALIBPR & "','" & lcl_KOFUPR & "','" & _
-                     lcl_KOPRDIM & "','" & lcl_NODIM1 & "','" & lcl_NODIM2 & "','" & lcl_NODIM3 & "','" & lcl_BLOQUEAPR & "','" & lcl_ZONAPR & "'," & CStr(lcl_CONUBIC) & "," & CorrigeDecimal(lcl_LTSUBIC) & "," & CorrigeDecimal(lcl_PESOUBIC) & ",'" & lcl_FUNCLOTE & "'," & CorrigeDecimal(lcl_LOMAFA) & ",'" & lcl_COLEGPR & "','" & lcl_MORGPR & "'#" & lcl_FECRPR.ToString("HH:mm") & "##" & lcl_FEMOPR.ToString("HH:mm") & "#," & CStr(lcl_LOTECAJA) & "," & CorrigeDecimal(lcl_STTR1) & "," & CorrigeDecimal(lcl_STTR2) & "," & CorrigeDecimal(lcl_PODEIVPR) & ",'" & lcl_DIVISIBLE2 & "'," & CStr(lcl_MOVETIQ) & ",'" & lcl_REPUESTO & "'," & _
-                     CorrigeDecimal(lcl_VIDAMEDIA) & "," & CStr(lcl_TRATVMEDIA) & "," & CorrigeDecimal(lcl_PRESALCLI1) & "," & CorrigeDecimal(lcl_PRESALCLI2) & "," & CorrigeDecimal(lcl_PRESDEPRO1) & "," & CorrigeDecimal(lcl_PRESDEPRO2) & "," & CorrigeDecimal(lcl_CONSALCLI1) & "," & CorrigeDecimal(lcl_CONSALCLI2) & "," & CorrigeDecimal(lcl_CONSDEPRO1) & "," & CorrigeDecimal(lcl_CONSDEPRO2) & "," & CorrigeDecimal(lcl_DEVENGNCV1) & "," & CorrigeDecimal(lcl_DEVENGNCV2) & "," & CorrigeDecimal(lcl_DEVENGNCC1) & "," & CorrigeDecimal(lcl_DEVENGNCC2) & "," & CorrigeDecimal(lcl_DEVSINNCV1) & "," & CorrigeDecimal(lcl_DEVSINNCV2) & "," & CorrigeDecimal(lcl_DEVSINNCC1) & "," & CorrigeDecimal(lcl_DEVSINNCC2) & "," & CorrigeDecimal(lcl_STENFAB1) & "," & CorrigeDecimal(lcl_STENFAB2) & "," & CorrigeDecimal(lcl_STREQFAB1) & "," & CorrigeDecimal(lcl_STREQFAB2) & "," & CorrigeDecimal(lcl_PMME) & "#" & lcl_FEPMME.ToString("HH:mm") & "#," & _
-                     CorrigeDecimal(lcl_VALUNFLEKM) & "," & CStr(lcl_ANALIZABLE) & "," & CorrigeDecimal(lcl_TOLELOTE) & "," & CorrigeDecimal(lcl_PMIFRS) & "#" & lcl_FEPMIFRS.ToString("HH:mm") & "#,'" & lcl_KOENPR & "','" & lcl_MIKOPR & "'," & CStr(lcl_CONTROLADO) & "," & CStr(lcl_CAMBIOSUJ) & "," & CorrigeDecimal(lcl_PPUL01OC) & "," & CorrigeDecimal(lcl_PPUL02OC) & ",'" & lcl_MOULOC & "','" & lcl_TIMOULOC & "'," & CorrigeDecimal(lcl_TAULOC) & "#" & lcl_FEULOC.ToString("HH:mm") & "#,'" & lcl_NOKOPRAMP & "')", oCon)
+            "VALUES(@TIPR,@KOPR,@NOKOPR,@KOPRRA,@NOKOPRRA,@KOPRTE,@KOGE,@NMARCA,@UD01PR,@UD02PR," & _
+                CorrigeDecimal(lcl_RLUD) & "," & CorrigeDecimal(lcl_POIVPR) & "," & CorrigeDecimal(lcl_NUIMPR) & ",@RGPR," & CorrigeDecimal(lcl_STMIPR) & "," & CorrigeDecimal(lcl_STMAPR) & ",@MRPR,@ATPR,@RUPR," & CorrigeDecimal(lcl_STFI1) & "," & _
+                CorrigeDecimal(lcl_STDV1) & "," & CorrigeDecimal(lcl_STOCNV1) & "," & CorrigeDecimal(lcl_STFI2) & "," & CorrigeDecimal(lcl_STDV2) & "," & CorrigeDecimal(lcl_STOCNV2) & "," & CorrigeDecimal(lcl_PPUL01) & "," & CorrigeDecimal(lcl_PPUL02) & ",@MOUL,@TIMOUL," & CorrigeDecimal(lcl_TAUL) & ",'" & lcl_FEUL.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'," & CorrigeDecimal(lcl_PM) & ",'" & lcl_FEPM.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',@FMPR,@PFPR,@HFPR," & CorrigeDecimal(lcl_VALI) & ",'" & lcl_FEVALI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'," & CorrigeDecimal(lcl_TTREPR) & "," & CInt(lcl_PRRG).ToString & ",@NIPRRG,@NFPRRG," & CorrigeDecimal(lcl_PMIN) & "," & CorrigeDecimal(lcl_CAMICO) & "," & CorrigeDecimal(lcl_CAMIFA) & "," & CorrigeDecimal(lcl_LOMIFA) & ",@PLANO," & _
+                     CorrigeDecimal(lcl_STDV1C) & "," & CorrigeDecimal(lcl_STOCNV1C) & "," & CorrigeDecimal(lcl_STDV2C) & "," & CorrigeDecimal(lcl_STOCNV2C) & ",@METRCO," & CorrigeDecimal(lcl_DESPNOFAC1) & "," & CorrigeDecimal(lcl_DESPNOFAC2) & "," & CorrigeDecimal(lcl_RECENOFAC1) & "," & CorrigeDecimal(lcl_RECENOFAC2) & "," & CInt(lcl_TRATALOTE).ToString & ",@DIVISIBLE," & CorrigeDecimal(lcl_MUDEFA) & "," & CInt(lcl_EXENTO).ToString & ",@KOMODE," & CInt(lcl_PRDESRES).ToString & ",@LISCOSTO," & CInt(lcl_STOCKASEG).ToString & "," & CInt(lcl_ESACTFI).ToString & ",@CLALIBPR,@KOFUPR," & _
+                     "@KOPRDIM,@NODIM1,@NODIM2,@NODIM3,@BLOQUEAPR,@ZONAPR," & CInt(lcl_CONUBIC).ToString & "," & CorrigeDecimal(lcl_LTSUBIC) & "," & CorrigeDecimal(lcl_PESOUBIC) & ",@FUNCLOTE," & CorrigeDecimal(lcl_LOMAFA) & ",@COLEGPR,@MORGPR,'" & lcl_FECRPR.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & lcl_FEMOPR.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'," & CInt(lcl_LOTECAJA).ToString & "," & CorrigeDecimal(lcl_STTR1) & "," & CorrigeDecimal(lcl_STTR2) & "," & CorrigeDecimal(lcl_PODEIVPR) & ",@DIVISIBLE2," & CInt(lcl_MOVETIQ).ToString & ",@REPUESTO," & _
+                     CorrigeDecimal(lcl_VIDAMEDIA) & "," & CInt(lcl_TRATVMEDIA).ToString & "," & CorrigeDecimal(lcl_PRESALCLI1) & "," & CorrigeDecimal(lcl_PRESALCLI2) & "," & CorrigeDecimal(lcl_PRESDEPRO1) & "," & CorrigeDecimal(lcl_PRESDEPRO2) & "," & CorrigeDecimal(lcl_CONSALCLI1) & "," & CorrigeDecimal(lcl_CONSALCLI2) & "," & CorrigeDecimal(lcl_CONSDEPRO1) & "," & CorrigeDecimal(lcl_CONSDEPRO2) & "," & CorrigeDecimal(lcl_DEVENGNCV1) & "," & CorrigeDecimal(lcl_DEVENGNCV2) & "," & CorrigeDecimal(lcl_DEVENGNCC1) & "," & CorrigeDecimal(lcl_DEVENGNCC2) & "," & CorrigeDecimal(lcl_DEVSINNCV1) & "," & CorrigeDecimal(lcl_DEVSINNCV2) & "," & CorrigeDecimal(lcl_DEVSINNCC1) & "," & CorrigeDecimal(lcl_DEVSINNCC2) & "," & CorrigeDecimal(lcl_STENFAB1) & "," & CorrigeDecimal(lcl_STENFAB2) & "," & CorrigeDecimal(lcl_STREQFAB1) & "," & CorrigeDecimal(lcl_STREQFAB2) & "," & CorrigeDecimal(lcl_PMME) & ",'" & lcl_FEPMME.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'," & _
+                     CorrigeDecimal(lcl_VALUNFLEKM) & "," & CInt(lcl_ANALIZABLE).ToString & "," & CorrigeDecimal(lcl_TOLELOTE) & "," & CorrigeDecimal(lcl_PMIFRS) & ",'" & lcl_FEPMIFRS.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',@KOENPR,@MIKOPR," & CInt(lcl_CONTROLADO).ToString & "," & CInt(lcl_CAMBIOSUJ).ToString & "," & CorrigeDecimal(lcl_PPUL01OC) & "," & CorrigeDecimal(lcl_PPUL02OC) & ",@MOULOC,@TIMOULOC," & CorrigeDecimal(lcl_TAULOC) & ",'" & lcl_FEULOC.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',@NOKOPRAMP)", oCon)
+            AgregaParametrosTexto(.InsertCommand)
 
             Try
                 Agregar = .InsertCommand.ExecuteNonQuery()
@@ -2008,135 +2056,135 @@ Public Class clsTablaMAEPR
 
             With unDataRow
                 .BeginEdit()
-                .Item("TIPR") = lcl_TIPR
-                .Item("KOPR") = lcl_KOPR
-                .Item("NOKOPR") = lcl_NOKOPR
-                .Item("KOPRRA") = lcl_KOPRRA
-                .Item("NOKOPRRA") = lcl_NOKOPRRA
-                .Item("KOPRTE") = lcl_KOPRTE
-                .Item("KOGE") = lcl_KOGE
-                .Item("NMARCA") = lcl_NMARCA
-                .Item("UD01PR") = lcl_UD01PR
-                .Item("UD02PR") = lcl_UD02PR
-                .Item("RLUD") = lcl_RLUD
-                .Item("POIVPR") = lcl_POIVPR
-                .Item("NUIMPR") = lcl_NUIMPR
-                .Item("RGPR") = lcl_RGPR
-                .Item("STMIPR") = lcl_STMIPR
-                .Item("STMAPR") = lcl_STMAPR
-                .Item("MRPR") = lcl_MRPR
-                .Item("ATPR") = lcl_ATPR
-                .Item("RUPR") = lcl_RUPR
-                .Item("STFI1") = lcl_STFI1
-                .Item("STDV1") = lcl_STDV1
-                .Item("STOCNV1") = lcl_STOCNV1
-                .Item("STFI2") = lcl_STFI2
-                .Item("STDV2") = lcl_STDV2
-                .Item("STOCNV2") = lcl_STOCNV2
-                .Item("PPUL01") = lcl_PPUL01
-                .Item("PPUL02") = lcl_PPUL02
-                .Item("MOUL") = lcl_MOUL
-                .Item("TIMOUL") = lcl_TIMOUL
-                .Item("TAUL") = lcl_TAUL
-                .Item("FEUL") = lcl_FEUL
-                .Item("PM") = lcl_PM
-                .Item("FEPM") = lcl_FEPM
-                .Item("FMPR") = lcl_FMPR
-                .Item("PFPR") = lcl_PFPR
-                .Item("HFPR") = lcl_HFPR
-                .Item("VALI") = lcl_VALI
-                .Item("FEVALI") = lcl_FEVALI
-                .Item("TTREPR") = lcl_TTREPR
-                .Item("PRRG") = lcl_PRRG
-                .Item("NIPRRG") = lcl_NIPRRG
-                .Item("NFPRRG") = lcl_NFPRRG
-                .Item("PMIN") = lcl_PMIN
-                .Item("CAMICO") = lcl_CAMICO
-                .Item("CAMIFA") = lcl_CAMIFA
-                .Item("LOMIFA") = lcl_LOMIFA
-                .Item("PLANO") = lcl_PLANO
-                .Item("STDV1C") = lcl_STDV1C
-                .Item("STOCNV1C") = lcl_STOCNV1C
-                .Item("STDV2C") = lcl_STDV2C
-                .Item("STOCNV2C") = lcl_STOCNV2C
-                .Item("METRCO") = lcl_METRCO
-                .Item("DESPNOFAC1") = lcl_DESPNOFAC1
-                .Item("DESPNOFAC2") = lcl_DESPNOFAC2
-                .Item("RECENOFAC1") = lcl_RECENOFAC1
-                .Item("RECENOFAC2") = lcl_RECENOFAC2
-                .Item("TRATALOTE") = lcl_TRATALOTE
-                .Item("DIVISIBLE") = lcl_DIVISIBLE
-                .Item("MUDEFA") = lcl_MUDEFA
-                .Item("EXENTO") = lcl_EXENTO
-                .Item("KOMODE") = lcl_KOMODE
-                .Item("PRDESRES") = lcl_PRDESRES
-                .Item("LISCOSTO") = lcl_LISCOSTO
-                .Item("STOCKASEG") = lcl_STOCKASEG
-                .Item("ESACTFI") = lcl_ESACTFI
-                .Item("CLALIBPR") = lcl_CLALIBPR
-                .Item("KOFUPR") = lcl_KOFUPR
-                .Item("KOPRDIM") = lcl_KOPRDIM
-                .Item("NODIM1") = lcl_NODIM1
-                .Item("NODIM2") = lcl_NODIM2
-                .Item("NODIM3") = lcl_NODIM3
-                .Item("BLOQUEAPR") = lcl_BLOQUEAPR
-                .Item("ZONAPR") = lcl_ZONAPR
-                .Item("CONUBIC") = lcl_CONUBIC
-                .Item("LTSUBIC") = lcl_LTSUBIC
-                .Item("PESOUBIC") = lcl_PESOUBIC
-                .Item("FUNCLOTE") = lcl_FUNCLOTE
-                .Item("LOMAFA") = lcl_LOMAFA
-                .Item("COLEGPR") = lcl_COLEGPR
-                .Item("MORGPR") = lcl_MORGPR
-                .Item("FECRPR") = lcl_FECRPR
-                .Item("FEMOPR") = lcl_FEMOPR
-                .Item("LOTECAJA") = lcl_LOTECAJA
-                .Item("STTR1") = lcl_STTR1
-                .Item("STTR2") = lcl_STTR2
-                .Item("PODEIVPR") = lcl_PODEIVPR
-                .Item("DIVISIBLE2") = lcl_DIVISIBLE2
-                .Item("MOVETIQ") = lcl_MOVETIQ
-                .Item("REPUESTO") = lcl_REPUESTO
-                .Item("VIDAMEDIA") = lcl_VIDAMEDIA
-                .Item("TRATVMEDIA") = lcl_TRATVMEDIA
-                .Item("PRESALCLI1") = lcl_PRESALCLI1
-                .Item("PRESALCLI2") = lcl_PRESALCLI2
-                .Item("PRESDEPRO1") = lcl_PRESDEPRO1
-                .Item("PRESDEPRO2") = lcl_PRESDEPRO2
-                .Item("CONSALCLI1") = lcl_CONSALCLI1
-                .Item("CONSALCLI2") = lcl_CONSALCLI2
-                .Item("CONSDEPRO1") = lcl_CONSDEPRO1
-                .Item("CONSDEPRO2") = lcl_CONSDEPRO2
-                .Item("DEVENGNCV1") = lcl_DEVENGNCV1
-                .Item("DEVENGNCV2") = lcl_DEVENGNCV2
-                .Item("DEVENGNCC1") = lcl_DEVENGNCC1
-                .Item("DEVENGNCC2") = lcl_DEVENGNCC2
-                .Item("DEVSINNCV1") = lcl_DEVSINNCV1
-                .Item("DEVSINNCV2") = lcl_DEVSINNCV2
-                .Item("DEVSINNCC1") = lcl_DEVSINNCC1
-                .Item("DEVSINNCC2") = lcl_DEVSINNCC2
-                .Item("STENFAB1") = lcl_STENFAB1
-                .Item("STENFAB2") = lcl_STENFAB2
-                .Item("STREQFAB1") = lcl_STREQFAB1
-                .Item("STREQFAB2") = lcl_STREQFAB2
-                .Item("PMME") = lcl_PMME
-                .Item("FEPMME") = lcl_FEPMME
-                .Item("VALUNFLEKM") = lcl_VALUNFLEKM
-                .Item("ANALIZABLE") = lcl_ANALIZABLE
-                .Item("TOLELOTE") = lcl_TOLELOTE
-                .Item("PMIFRS") = lcl_PMIFRS
-                .Item("FEPMIFRS") = lcl_FEPMIFRS
-                .Item("KOENPR") = lcl_KOENPR
-                .Item("MIKOPR") = lcl_MIKOPR
-                .Item("CONTROLADO") = lcl_CONTROLADO
-                .Item("CAMBIOSUJ") = lcl_CAMBIOSUJ
-                .Item("PPUL01OC") = lcl_PPUL01OC
-                .Item("PPUL02OC") = lcl_PPUL02OC
-                .Item("MOULOC") = lcl_MOULOC
-                .Item("TIMOULOC") = lcl_TIMOULOC
-                .Item("TAULOC") = lcl_TAULOC
-                .Item("FEULOC") = lcl_FEULOC
-                .Item("NOKOPRAMP") = lcl_NOKOPRAMP
+                If Datos.Columns.Contains("TIPR") Then .Item("TIPR") = lcl_TIPR
+                If Datos.Columns.Contains("KOPR") Then .Item("KOPR") = lcl_KOPR
+                If Datos.Columns.Contains("NOKOPR") Then .Item("NOKOPR") = lcl_NOKOPR
+                If Datos.Columns.Contains("KOPRRA") Then .Item("KOPRRA") = lcl_KOPRRA
+                If Datos.Columns.Contains("NOKOPRRA") Then .Item("NOKOPRRA") = lcl_NOKOPRRA
+                If Datos.Columns.Contains("KOPRTE") Then .Item("KOPRTE") = lcl_KOPRTE
+                If Datos.Columns.Contains("KOGE") Then .Item("KOGE") = lcl_KOGE
+                If Datos.Columns.Contains("NMARCA") Then .Item("NMARCA") = lcl_NMARCA
+                If Datos.Columns.Contains("UD01PR") Then .Item("UD01PR") = lcl_UD01PR
+                If Datos.Columns.Contains("UD02PR") Then .Item("UD02PR") = lcl_UD02PR
+                If Datos.Columns.Contains("RLUD") Then .Item("RLUD") = lcl_RLUD
+                If Datos.Columns.Contains("POIVPR") Then .Item("POIVPR") = lcl_POIVPR
+                If Datos.Columns.Contains("NUIMPR") Then .Item("NUIMPR") = lcl_NUIMPR
+                If Datos.Columns.Contains("RGPR") Then .Item("RGPR") = lcl_RGPR
+                If Datos.Columns.Contains("STMIPR") Then .Item("STMIPR") = lcl_STMIPR
+                If Datos.Columns.Contains("STMAPR") Then .Item("STMAPR") = lcl_STMAPR
+                If Datos.Columns.Contains("MRPR") Then .Item("MRPR") = lcl_MRPR
+                If Datos.Columns.Contains("ATPR") Then .Item("ATPR") = lcl_ATPR
+                If Datos.Columns.Contains("RUPR") Then .Item("RUPR") = lcl_RUPR
+                If Datos.Columns.Contains("STFI1") Then .Item("STFI1") = lcl_STFI1
+                If Datos.Columns.Contains("STDV1") Then .Item("STDV1") = lcl_STDV1
+                If Datos.Columns.Contains("STOCNV1") Then .Item("STOCNV1") = lcl_STOCNV1
+                If Datos.Columns.Contains("STFI2") Then .Item("STFI2") = lcl_STFI2
+                If Datos.Columns.Contains("STDV2") Then .Item("STDV2") = lcl_STDV2
+                If Datos.Columns.Contains("STOCNV2") Then .Item("STOCNV2") = lcl_STOCNV2
+                If Datos.Columns.Contains("PPUL01") Then .Item("PPUL01") = lcl_PPUL01
+                If Datos.Columns.Contains("PPUL02") Then .Item("PPUL02") = lcl_PPUL02
+                If Datos.Columns.Contains("MOUL") Then .Item("MOUL") = lcl_MOUL
+                If Datos.Columns.Contains("TIMOUL") Then .Item("TIMOUL") = lcl_TIMOUL
+                If Datos.Columns.Contains("TAUL") Then .Item("TAUL") = lcl_TAUL
+                If Datos.Columns.Contains("FEUL") Then .Item("FEUL") = lcl_FEUL
+                If Datos.Columns.Contains("PM") Then .Item("PM") = lcl_PM
+                If Datos.Columns.Contains("FEPM") Then .Item("FEPM") = lcl_FEPM
+                If Datos.Columns.Contains("FMPR") Then .Item("FMPR") = lcl_FMPR
+                If Datos.Columns.Contains("PFPR") Then .Item("PFPR") = lcl_PFPR
+                If Datos.Columns.Contains("HFPR") Then .Item("HFPR") = lcl_HFPR
+                If Datos.Columns.Contains("VALI") Then .Item("VALI") = lcl_VALI
+                If Datos.Columns.Contains("FEVALI") Then .Item("FEVALI") = lcl_FEVALI
+                If Datos.Columns.Contains("TTREPR") Then .Item("TTREPR") = lcl_TTREPR
+                If Datos.Columns.Contains("PRRG") Then .Item("PRRG") = lcl_PRRG
+                If Datos.Columns.Contains("NIPRRG") Then .Item("NIPRRG") = lcl_NIPRRG
+                If Datos.Columns.Contains("NFPRRG") Then .Item("NFPRRG") = lcl_NFPRRG
+                If Datos.Columns.Contains("PMIN") Then .Item("PMIN") = lcl_PMIN
+                If Datos.Columns.Contains("CAMICO") Then .Item("CAMICO") = lcl_CAMICO
+                If Datos.Columns.Contains("CAMIFA") Then .Item("CAMIFA") = lcl_CAMIFA
+                If Datos.Columns.Contains("LOMIFA") Then .Item("LOMIFA") = lcl_LOMIFA
+                If Datos.Columns.Contains("PLANO") Then .Item("PLANO") = lcl_PLANO
+                If Datos.Columns.Contains("STDV1C") Then .Item("STDV1C") = lcl_STDV1C
+                If Datos.Columns.Contains("STOCNV1C") Then .Item("STOCNV1C") = lcl_STOCNV1C
+                If Datos.Columns.Contains("STDV2C") Then .Item("STDV2C") = lcl_STDV2C
+                If Datos.Columns.Contains("STOCNV2C") Then .Item("STOCNV2C") = lcl_STOCNV2C
+                If Datos.Columns.Contains("METRCO") Then .Item("METRCO") = lcl_METRCO
+                If Datos.Columns.Contains("DESPNOFAC1") Then .Item("DESPNOFAC1") = lcl_DESPNOFAC1
+                If Datos.Columns.Contains("DESPNOFAC2") Then .Item("DESPNOFAC2") = lcl_DESPNOFAC2
+                If Datos.Columns.Contains("RECENOFAC1") Then .Item("RECENOFAC1") = lcl_RECENOFAC1
+                If Datos.Columns.Contains("RECENOFAC2") Then .Item("RECENOFAC2") = lcl_RECENOFAC2
+                If Datos.Columns.Contains("TRATALOTE") Then .Item("TRATALOTE") = lcl_TRATALOTE
+                If Datos.Columns.Contains("DIVISIBLE") Then .Item("DIVISIBLE") = lcl_DIVISIBLE
+                If Datos.Columns.Contains("MUDEFA") Then .Item("MUDEFA") = lcl_MUDEFA
+                If Datos.Columns.Contains("EXENTO") Then .Item("EXENTO") = lcl_EXENTO
+                If Datos.Columns.Contains("KOMODE") Then .Item("KOMODE") = lcl_KOMODE
+                If Datos.Columns.Contains("PRDESRES") Then .Item("PRDESRES") = lcl_PRDESRES
+                If Datos.Columns.Contains("LISCOSTO") Then .Item("LISCOSTO") = lcl_LISCOSTO
+                If Datos.Columns.Contains("STOCKASEG") Then .Item("STOCKASEG") = lcl_STOCKASEG
+                If Datos.Columns.Contains("ESACTFI") Then .Item("ESACTFI") = lcl_ESACTFI
+                If Datos.Columns.Contains("CLALIBPR") Then .Item("CLALIBPR") = lcl_CLALIBPR
+                If Datos.Columns.Contains("KOFUPR") Then .Item("KOFUPR") = lcl_KOFUPR
+                If Datos.Columns.Contains("KOPRDIM") Then .Item("KOPRDIM") = lcl_KOPRDIM
+                If Datos.Columns.Contains("NODIM1") Then .Item("NODIM1") = lcl_NODIM1
+                If Datos.Columns.Contains("NODIM2") Then .Item("NODIM2") = lcl_NODIM2
+                If Datos.Columns.Contains("NODIM3") Then .Item("NODIM3") = lcl_NODIM3
+                If Datos.Columns.Contains("BLOQUEAPR") Then .Item("BLOQUEAPR") = lcl_BLOQUEAPR
+                If Datos.Columns.Contains("ZONAPR") Then .Item("ZONAPR") = lcl_ZONAPR
+                If Datos.Columns.Contains("CONUBIC") Then .Item("CONUBIC") = lcl_CONUBIC
+                If Datos.Columns.Contains("LTSUBIC") Then .Item("LTSUBIC") = lcl_LTSUBIC
+                If Datos.Columns.Contains("PESOUBIC") Then .Item("PESOUBIC") = lcl_PESOUBIC
+                If Datos.Columns.Contains("FUNCLOTE") Then .Item("FUNCLOTE") = lcl_FUNCLOTE
+                If Datos.Columns.Contains("LOMAFA") Then .Item("LOMAFA") = lcl_LOMAFA
+                If Datos.Columns.Contains("COLEGPR") Then .Item("COLEGPR") = lcl_COLEGPR
+                If Datos.Columns.Contains("MORGPR") Then .Item("MORGPR") = lcl_MORGPR
+                If Datos.Columns.Contains("FECRPR") Then .Item("FECRPR") = lcl_FECRPR
+                If Datos.Columns.Contains("FEMOPR") Then .Item("FEMOPR") = lcl_FEMOPR
+                If Datos.Columns.Contains("LOTECAJA") Then .Item("LOTECAJA") = lcl_LOTECAJA
+                If Datos.Columns.Contains("STTR1") Then .Item("STTR1") = lcl_STTR1
+                If Datos.Columns.Contains("STTR2") Then .Item("STTR2") = lcl_STTR2
+                If Datos.Columns.Contains("PODEIVPR") Then .Item("PODEIVPR") = lcl_PODEIVPR
+                If Datos.Columns.Contains("DIVISIBLE2") Then .Item("DIVISIBLE2") = lcl_DIVISIBLE2
+                If Datos.Columns.Contains("MOVETIQ") Then .Item("MOVETIQ") = lcl_MOVETIQ
+                If Datos.Columns.Contains("REPUESTO") Then .Item("REPUESTO") = lcl_REPUESTO
+                If Datos.Columns.Contains("VIDAMEDIA") Then .Item("VIDAMEDIA") = lcl_VIDAMEDIA
+                If Datos.Columns.Contains("TRATVMEDIA") Then .Item("TRATVMEDIA") = lcl_TRATVMEDIA
+                If Datos.Columns.Contains("PRESALCLI1") Then .Item("PRESALCLI1") = lcl_PRESALCLI1
+                If Datos.Columns.Contains("PRESALCLI2") Then .Item("PRESALCLI2") = lcl_PRESALCLI2
+                If Datos.Columns.Contains("PRESDEPRO1") Then .Item("PRESDEPRO1") = lcl_PRESDEPRO1
+                If Datos.Columns.Contains("PRESDEPRO2") Then .Item("PRESDEPRO2") = lcl_PRESDEPRO2
+                If Datos.Columns.Contains("CONSALCLI1") Then .Item("CONSALCLI1") = lcl_CONSALCLI1
+                If Datos.Columns.Contains("CONSALCLI2") Then .Item("CONSALCLI2") = lcl_CONSALCLI2
+                If Datos.Columns.Contains("CONSDEPRO1") Then .Item("CONSDEPRO1") = lcl_CONSDEPRO1
+                If Datos.Columns.Contains("CONSDEPRO2") Then .Item("CONSDEPRO2") = lcl_CONSDEPRO2
+                If Datos.Columns.Contains("DEVENGNCV1") Then .Item("DEVENGNCV1") = lcl_DEVENGNCV1
+                If Datos.Columns.Contains("DEVENGNCV2") Then .Item("DEVENGNCV2") = lcl_DEVENGNCV2
+                If Datos.Columns.Contains("DEVENGNCC1") Then .Item("DEVENGNCC1") = lcl_DEVENGNCC1
+                If Datos.Columns.Contains("DEVENGNCC2") Then .Item("DEVENGNCC2") = lcl_DEVENGNCC2
+                If Datos.Columns.Contains("DEVSINNCV1") Then .Item("DEVSINNCV1") = lcl_DEVSINNCV1
+                If Datos.Columns.Contains("DEVSINNCV2") Then .Item("DEVSINNCV2") = lcl_DEVSINNCV2
+                If Datos.Columns.Contains("DEVSINNCC1") Then .Item("DEVSINNCC1") = lcl_DEVSINNCC1
+                If Datos.Columns.Contains("DEVSINNCC2") Then .Item("DEVSINNCC2") = lcl_DEVSINNCC2
+                If Datos.Columns.Contains("STENFAB1") Then .Item("STENFAB1") = lcl_STENFAB1
+                If Datos.Columns.Contains("STENFAB2") Then .Item("STENFAB2") = lcl_STENFAB2
+                If Datos.Columns.Contains("STREQFAB1") Then .Item("STREQFAB1") = lcl_STREQFAB1
+                If Datos.Columns.Contains("STREQFAB2") Then .Item("STREQFAB2") = lcl_STREQFAB2
+                If Datos.Columns.Contains("PMME") Then .Item("PMME") = lcl_PMME
+                If Datos.Columns.Contains("FEPMME") Then .Item("FEPMME") = lcl_FEPMME
+                If Datos.Columns.Contains("VALUNFLEKM") Then .Item("VALUNFLEKM") = lcl_VALUNFLEKM
+                If Datos.Columns.Contains("ANALIZABLE") Then .Item("ANALIZABLE") = lcl_ANALIZABLE
+                If Datos.Columns.Contains("TOLELOTE") Then .Item("TOLELOTE") = lcl_TOLELOTE
+                If Datos.Columns.Contains("PMIFRS") Then .Item("PMIFRS") = lcl_PMIFRS
+                If Datos.Columns.Contains("FEPMIFRS") Then .Item("FEPMIFRS") = lcl_FEPMIFRS
+                If Datos.Columns.Contains("KOENPR") Then .Item("KOENPR") = lcl_KOENPR
+                If Datos.Columns.Contains("MIKOPR") Then .Item("MIKOPR") = lcl_MIKOPR
+                If Datos.Columns.Contains("CONTROLADO") Then .Item("CONTROLADO") = lcl_CONTROLADO
+                If Datos.Columns.Contains("CAMBIOSUJ") Then .Item("CAMBIOSUJ") = lcl_CAMBIOSUJ
+                If Datos.Columns.Contains("PPUL01OC") Then .Item("PPUL01OC") = lcl_PPUL01OC
+                If Datos.Columns.Contains("PPUL02OC") Then .Item("PPUL02OC") = lcl_PPUL02OC
+                If Datos.Columns.Contains("MOULOC") Then .Item("MOULOC") = lcl_MOULOC
+                If Datos.Columns.Contains("TIMOULOC") Then .Item("TIMOULOC") = lcl_TIMOULOC
+                If Datos.Columns.Contains("TAULOC") Then .Item("TAULOC") = lcl_TAULOC
+                If Datos.Columns.Contains("FEULOC") Then .Item("FEULOC") = lcl_FEULOC
+                If Datos.Columns.Contains("NOKOPRAMP") Then .Item("NOKOPRAMP") = lcl_NOKOPRAMP
                 .EndEdit()
             End With
 
@@ -2156,7 +2204,8 @@ Public Class clsTablaMAEPR
         Dim unAdapter As New SqlDataAdapter("", oCon)
 
         With unAdapter
-            .UpdateCommand = New SqlCommand("UPDATE MAEPR SET MAEPR.TIPR = '" & lcl_TIPR & "', MAEPR.KOPR = '" & lcl_KOPR & "', MAEPR.NOKOPR = '" & lcl_NOKOPR & "', MAEPR.KOPRRA = '" & lcl_KOPRRA & "', MAEPR.NOKOPRRA = '" & lcl_NOKOPRRA & "', MAEPR.KOPRTE = '" & lcl_KOPRTE & "', MAEPR.KOGE = '" & lcl_KOGE & "', MAEPR.NMARCA = '" & lcl_NMARCA & "', MAEPR.UD01PR = '" & lcl_UD01PR & "', MAEPR.UD02PR = '" & lcl_UD02PR & "', MAEPR.RLUD = " & CorrigeDecimal(lcl_RLUD) & ", MAEPR.POIVPR = " & CorrigeDecimal(lcl_POIVPR) & ", MAEPR.NUIMPR = " & CorrigeDecimal(lcl_NUIMPR) & ", MAEPR.RGPR = '" & lcl_RGPR & "', MAEPR.STMIPR = " & CorrigeDecimal(lcl_STMIPR) & ", MAEPR.STMAPR = " & CorrigeDecimal(lcl_STMAPR) & ", MAEPR.MRPR = '" & lcl_MRPR & "', MAEPR.ATPR = '" & lcl_ATPR & "', MAEPR.RUPR = '" & lcl_RUPR & "', MAEPR.STFI1 = " & CorrigeDecimal(lcl_STFI1) & ", MAEPR.STDV1 = " & CorrigeDecimal(lcl_STDV1) & ", MAEPR.STOCNV1 = " & CorrigeDecimal(lcl_STOCNV1) & ", MAEPR.STFI2 = " & CorrigeDecimal(lcl_STFI2) & ", MAEPR.STDV2 = " & CorrigeDecimal(lcl_STDV2) & ", MAEPR.STOCNV2 = " & CorrigeDecimal(lcl_STOCNV2) & ", MAEPR.PPUL01 = " & CorrigeDecimal(lcl_PPUL01) & ", MAEPR.PPUL02 = " & CorrigeDecimal(lcl_PPUL02) & ", MAEPR.MOUL = '" & lcl_MOUL & "', MAEPR.TIMOUL = '" & lcl_TIMOUL & "', MAEPR.TAUL = " & CorrigeDecimal(lcl_TAUL) & ", MAEPR.FEUL = '" & lcl_FEUL.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.PM = " & CorrigeDecimal(lcl_PM) & ", MAEPR.FEPM = '" & lcl_FEPM.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.FMPR = '" & lcl_FMPR & "', MAEPR.PFPR = '" & lcl_PFPR & "', MAEPR.HFPR = '" & lcl_HFPR & "', MAEPR.VALI = " & CorrigeDecimal(lcl_VALI) & ", MAEPR.FEVALI = '" & lcl_FEVALI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.TTREPR = " & CorrigeDecimal(lcl_TTREPR) & ", MAEPR.PRRG = " & CInt(lcl_PRRG).ToString & ", MAEPR.NIPRRG = '" & lcl_NIPRRG & "', MAEPR.NFPRRG = '" & lcl_NFPRRG & "', MAEPR.PMIN = " & CorrigeDecimal(lcl_PMIN) & ", MAEPR.CAMICO = " & CorrigeDecimal(lcl_CAMICO) & ", MAEPR.CAMIFA = " & CorrigeDecimal(lcl_CAMIFA) & ", MAEPR.LOMIFA = " & CorrigeDecimal(lcl_LOMIFA) & ", MAEPR.PLANO = '" & lcl_PLANO & "', MAEPR.STDV1C = " & CorrigeDecimal(lcl_STDV1C) & ", MAEPR.STOCNV1C = " & CorrigeDecimal(lcl_STOCNV1C) & ", MAEPR.STDV2C = " & CorrigeDecimal(lcl_STDV2C) & ", MAEPR.STOCNV2C = " & CorrigeDecimal(lcl_STOCNV2C) & ", MAEPR.METRCO = '" & lcl_METRCO & "', MAEPR.DESPNOFAC1 = " & CorrigeDecimal(lcl_DESPNOFAC1) & ", MAEPR.DESPNOFAC2 = " & CorrigeDecimal(lcl_DESPNOFAC2) & ", MAEPR.RECENOFAC1 = " & CorrigeDecimal(lcl_RECENOFAC1) & ", MAEPR.RECENOFAC2 = " & CorrigeDecimal(lcl_RECENOFAC2) & ", MAEPR.TRATALOTE = " & CInt(lcl_TRATALOTE).ToString & ", MAEPR.DIVISIBLE = '" & lcl_DIVISIBLE & "', MAEPR.MUDEFA = " & CorrigeDecimal(lcl_MUDEFA) & ", MAEPR.EXENTO = " & CInt(lcl_EXENTO).ToString & ", MAEPR.KOMODE = '" & lcl_KOMODE & "', MAEPR.PRDESRES = " & CInt(lcl_PRDESRES).ToString & ", MAEPR.LISCOSTO = '" & lcl_LISCOSTO & "', MAEPR.STOCKASEG = " & CInt(lcl_STOCKASEG).ToString & ", MAEPR.ESACTFI = " & CInt(lcl_ESACTFI).ToString & ", MAEPR.CLALIBPR = '" & lcl_CLALIBPR & "', MAEPR.KOFUPR = '" & lcl_KOFUPR & "', MAEPR.KOPRDIM = '" & lcl_KOPRDIM & "', MAEPR.NODIM1 = '" & lcl_NODIM1 & "', MAEPR.NODIM2 = '" & lcl_NODIM2 & "', MAEPR.NODIM3 = '" & lcl_NODIM3 & "', MAEPR.BLOQUEAPR = '" & lcl_BLOQUEAPR & "', MAEPR.ZONAPR = '" & lcl_ZONAPR & "', MAEPR.CONUBIC = " & CInt(lcl_CONUBIC).ToString & ", MAEPR.LTSUBIC = " & CorrigeDecimal(lcl_LTSUBIC) & ", MAEPR.PESOUBIC = " & CorrigeDecimal(lcl_PESOUBIC) & ", MAEPR.FUNCLOTE = '" & lcl_FUNCLOTE & "', MAEPR.LOMAFA = " & CorrigeDecimal(lcl_LOMAFA) & ", MAEPR.COLEGPR = '" & lcl_COLEGPR & "', MAEPR.MORGPR = '" & lcl_MORGPR & "', MAEPR.FECRPR = '" & lcl_FECRPR.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.FEMOPR = '" & lcl_FEMOPR.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.LOTECAJA = " & CInt(lcl_LOTECAJA).ToString & ", MAEPR.STTR1 = " & CorrigeDecimal(lcl_STTR1) & ", MAEPR.STTR2 = " & CorrigeDecimal(lcl_STTR2) & ", MAEPR.PODEIVPR = " & CorrigeDecimal(lcl_PODEIVPR) & ", MAEPR.DIVISIBLE2 = '" & lcl_DIVISIBLE2 & "', MAEPR.MOVETIQ = " & CInt(lcl_MOVETIQ).ToString & ", MAEPR.REPUESTO = '" & lcl_REPUESTO & "', MAEPR.VIDAMEDIA = " & CorrigeDecimal(lcl_VIDAMEDIA) & ", MAEPR.TRATVMEDIA = " & CInt(lcl_TRATVMEDIA).ToString & ", MAEPR.PRESALCLI1 = " & CorrigeDecimal(lcl_PRESALCLI1) & ", MAEPR.PRESALCLI2 = " & CorrigeDecimal(lcl_PRESALCLI2) & ", MAEPR.PRESDEPRO1 = " & CorrigeDecimal(lcl_PRESDEPRO1) & ", MAEPR.PRESDEPRO2 = " & CorrigeDecimal(lcl_PRESDEPRO2) & ", MAEPR.CONSALCLI1 = " & CorrigeDecimal(lcl_CONSALCLI1) & ", MAEPR.CONSALCLI2 = " & CorrigeDecimal(lcl_CONSALCLI2) & ", MAEPR.CONSDEPRO1 = " & CorrigeDecimal(lcl_CONSDEPRO1) & ", MAEPR.CONSDEPRO2 = " & CorrigeDecimal(lcl_CONSDEPRO2) & ", MAEPR.DEVENGNCV1 = " & CorrigeDecimal(lcl_DEVENGNCV1) & ", MAEPR.DEVENGNCV2 = " & CorrigeDecimal(lcl_DEVENGNCV2) & ", MAEPR.DEVENGNCC1 = " & CorrigeDecimal(lcl_DEVENGNCC1) & ", MAEPR.DEVENGNCC2 = " & CorrigeDecimal(lcl_DEVENGNCC2) & ", MAEPR.DEVSINNCV1 = " & CorrigeDecimal(lcl_DEVSINNCV1) & ", MAEPR.DEVSINNCV2 = " & CorrigeDecimal(lcl_DEVSINNCV2) & ", MAEPR.DEVSINNCC1 = " & CorrigeDecimal(lcl_DEVSINNCC1) & ", MAEPR.DEVSINNCC2 = " & CorrigeDecimal(lcl_DEVSINNCC2) & ", MAEPR.STENFAB1 = " & CorrigeDecimal(lcl_STENFAB1) & ", MAEPR.STENFAB2 = " & CorrigeDecimal(lcl_STENFAB2) & ", MAEPR.STREQFAB1 = " & CorrigeDecimal(lcl_STREQFAB1) & ", MAEPR.STREQFAB2 = " & CorrigeDecimal(lcl_STREQFAB2) & ", MAEPR.PMME = " & CorrigeDecimal(lcl_PMME) & ", MAEPR.FEPMME = '" & lcl_FEPMME.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.VALUNFLEKM = " & CorrigeDecimal(lcl_VALUNFLEKM) & ", MAEPR.ANALIZABLE = " & CInt(lcl_ANALIZABLE).ToString & ", MAEPR.TOLELOTE = " & CorrigeDecimal(lcl_TOLELOTE) & ", MAEPR.PMIFRS = " & CorrigeDecimal(lcl_PMIFRS) & ", MAEPR.FEPMIFRS = '" & lcl_FEPMIFRS.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.KOENPR = '" & lcl_KOENPR & "', MAEPR.MIKOPR = '" & lcl_MIKOPR & "', MAEPR.CONTROLADO = " & CInt(lcl_CONTROLADO).ToString & ", MAEPR.CAMBIOSUJ = " & CInt(lcl_CAMBIOSUJ).ToString & ", MAEPR.PPUL01OC = " & CorrigeDecimal(lcl_PPUL01OC) & ", MAEPR.PPUL02OC = " & CorrigeDecimal(lcl_PPUL02OC) & ", MAEPR.MOULOC = '" & lcl_MOULOC & "', MAEPR.TIMOULOC = '" & lcl_TIMOULOC & "', MAEPR.TAULOC = " & CorrigeDecimal(lcl_TAULOC) & ", MAEPR.FEULOC = '" & lcl_FEULOC.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.NOKOPRAMP = '" & lcl_NOKOPRAMP & "' WHERE MAEPR.KOPR = '" & lcl_KOPR & "'", oCon)
+            .UpdateCommand = New SqlCommand("UPDATE MAEPR SET MAEPR.TIPR = @TIPR, MAEPR.KOPR = @KOPR, MAEPR.NOKOPR = @NOKOPR, MAEPR.KOPRRA = @KOPRRA, MAEPR.NOKOPRRA = @NOKOPRRA, MAEPR.KOPRTE = @KOPRTE, MAEPR.KOGE = @KOGE, MAEPR.NMARCA = @NMARCA, MAEPR.UD01PR = @UD01PR, MAEPR.UD02PR = @UD02PR, MAEPR.RLUD = " & CorrigeDecimal(lcl_RLUD) & ", MAEPR.POIVPR = " & CorrigeDecimal(lcl_POIVPR) & ", MAEPR.NUIMPR = " & CorrigeDecimal(lcl_NUIMPR) & ", MAEPR.RGPR = @RGPR, MAEPR.STMIPR = " & CorrigeDecimal(lcl_STMIPR) & ", MAEPR.STMAPR = " & CorrigeDecimal(lcl_STMAPR) & ", MAEPR.MRPR = @MRPR, MAEPR.ATPR = @ATPR, MAEPR.RUPR = @RUPR, MAEPR.STFI1 = " & CorrigeDecimal(lcl_STFI1) & ", MAEPR.STDV1 = " & CorrigeDecimal(lcl_STDV1) & ", MAEPR.STOCNV1 = " & CorrigeDecimal(lcl_STOCNV1) & ", MAEPR.STFI2 = " & CorrigeDecimal(lcl_STFI2) & ", MAEPR.STDV2 = " & CorrigeDecimal(lcl_STDV2) & ", MAEPR.STOCNV2 = " & CorrigeDecimal(lcl_STOCNV2) & ", MAEPR.PPUL01 = " & CorrigeDecimal(lcl_PPUL01) & ", MAEPR.PPUL02 = " & CorrigeDecimal(lcl_PPUL02) & ", MAEPR.MOUL = @MOUL, MAEPR.TIMOUL = @TIMOUL, MAEPR.TAUL = " & CorrigeDecimal(lcl_TAUL) & ", MAEPR.FEUL = '" & lcl_FEUL.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.PM = " & CorrigeDecimal(lcl_PM) & ", MAEPR.FEPM = '" & lcl_FEPM.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.FMPR = @FMPR, MAEPR.PFPR = @PFPR, MAEPR.HFPR = @HFPR, MAEPR.VALI = " & CorrigeDecimal(lcl_VALI) & ", MAEPR.FEVALI = '" & lcl_FEVALI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.TTREPR = " & CorrigeDecimal(lcl_TTREPR) & ", MAEPR.PRRG = " & CInt(lcl_PRRG).ToString & ", MAEPR.NIPRRG = @NIPRRG, MAEPR.NFPRRG = @NFPRRG, MAEPR.PMIN = " & CorrigeDecimal(lcl_PMIN) & ", MAEPR.CAMICO = " & CorrigeDecimal(lcl_CAMICO) & ", MAEPR.CAMIFA = " & CorrigeDecimal(lcl_CAMIFA) & ", MAEPR.LOMIFA = " & CorrigeDecimal(lcl_LOMIFA) & ", MAEPR.PLANO = @PLANO, MAEPR.STDV1C = " & CorrigeDecimal(lcl_STDV1C) & ", MAEPR.STOCNV1C = " & CorrigeDecimal(lcl_STOCNV1C) & ", MAEPR.STDV2C = " & CorrigeDecimal(lcl_STDV2C) & ", MAEPR.STOCNV2C = " & CorrigeDecimal(lcl_STOCNV2C) & ", MAEPR.METRCO = @METRCO, MAEPR.DESPNOFAC1 = " & CorrigeDecimal(lcl_DESPNOFAC1) & ", MAEPR.DESPNOFAC2 = " & CorrigeDecimal(lcl_DESPNOFAC2) & ", MAEPR.RECENOFAC1 = " & CorrigeDecimal(lcl_RECENOFAC1) & ", MAEPR.RECENOFAC2 = " & CorrigeDecimal(lcl_RECENOFAC2) & ", MAEPR.TRATALOTE = " & CInt(lcl_TRATALOTE).ToString & ", MAEPR.DIVISIBLE = @DIVISIBLE, MAEPR.MUDEFA = " & CorrigeDecimal(lcl_MUDEFA) & ", MAEPR.EXENTO = " & CInt(lcl_EXENTO).ToString & ", MAEPR.KOMODE = @KOMODE, MAEPR.PRDESRES = " & CInt(lcl_PRDESRES).ToString & ", MAEPR.LISCOSTO = @LISCOSTO, MAEPR.STOCKASEG = " & CInt(lcl_STOCKASEG).ToString & ", MAEPR.ESACTFI = " & CInt(lcl_ESACTFI).ToString & ", MAEPR.CLALIBPR = @CLALIBPR, MAEPR.KOFUPR = @KOFUPR, MAEPR.KOPRDIM = @KOPRDIM, MAEPR.NODIM1 = @NODIM1, MAEPR.NODIM2 = @NODIM2, MAEPR.NODIM3 = @NODIM3, MAEPR.BLOQUEAPR = @BLOQUEAPR, MAEPR.ZONAPR = @ZONAPR, MAEPR.CONUBIC = " & CInt(lcl_CONUBIC).ToString & ", MAEPR.LTSUBIC = " & CorrigeDecimal(lcl_LTSUBIC) & ", MAEPR.PESOUBIC = " & CorrigeDecimal(lcl_PESOUBIC) & ", MAEPR.FUNCLOTE = @FUNCLOTE, MAEPR.LOMAFA = " & CorrigeDecimal(lcl_LOMAFA) & ", MAEPR.COLEGPR = @COLEGPR, MAEPR.MORGPR = @MORGPR, MAEPR.FECRPR = '" & lcl_FECRPR.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.FEMOPR = '" & lcl_FEMOPR.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.LOTECAJA = " & CInt(lcl_LOTECAJA).ToString & ", MAEPR.STTR1 = " & CorrigeDecimal(lcl_STTR1) & ", MAEPR.STTR2 = " & CorrigeDecimal(lcl_STTR2) & ", MAEPR.PODEIVPR = " & CorrigeDecimal(lcl_PODEIVPR) & ", MAEPR.DIVISIBLE2 = @DIVISIBLE2, MAEPR.MOVETIQ = " & CInt(lcl_MOVETIQ).ToString & ", MAEPR.REPUESTO = @REPUESTO, MAEPR.VIDAMEDIA = " & CorrigeDecimal(lcl_VIDAMEDIA) & ", MAEPR.TRATVMEDIA = " & CInt(lcl_TRATVMEDIA).ToString & ", MAEPR.PRESALCLI1 = " & CorrigeDecimal(lcl_PRESALCLI1) & ", MAEPR.PRESALCLI2 = " & CorrigeDecimal(lcl_PRESALCLI2) & ", MAEPR.PRESDEPRO1 = " & CorrigeDecimal(lcl_PRESDEPRO1) & ", MAEPR.PRESDEPRO2 = " & CorrigeDecimal(lcl_PRESDEPRO2) & ", MAEPR.CONSALCLI1 = " & CorrigeDecimal(lcl_CONSALCLI1) & ", MAEPR.CONSALCLI2 = " & CorrigeDecimal(lcl_CONSALCLI2) & ", MAEPR.CONSDEPRO1 = " & CorrigeDecimal(lcl_CONSDEPRO1) & ", MAEPR.CONSDEPRO2 = " & CorrigeDecimal(lcl_CONSDEPRO2) & ", MAEPR.DEVENGNCV1 = " & CorrigeDecimal(lcl_DEVENGNCV1) & ", MAEPR.DEVENGNCV2 = " & CorrigeDecimal(lcl_DEVENGNCV2) & ", MAEPR.DEVENGNCC1 = " & CorrigeDecimal(lcl_DEVENGNCC1) & ", MAEPR.DEVENGNCC2 = " & CorrigeDecimal(lcl_DEVENGNCC2) & ", MAEPR.DEVSINNCV1 = " & CorrigeDecimal(lcl_DEVSINNCV1) & ", MAEPR.DEVSINNCV2 = " & CorrigeDecimal(lcl_DEVSINNCV2) & ", MAEPR.DEVSINNCC1 = " & CorrigeDecimal(lcl_DEVSINNCC1) & ", MAEPR.DEVSINNCC2 = " & CorrigeDecimal(lcl_DEVSINNCC2) & ", MAEPR.STENFAB1 = " & CorrigeDecimal(lcl_STENFAB1) & ", MAEPR.STENFAB2 = " & CorrigeDecimal(lcl_STENFAB2) & ", MAEPR.STREQFAB1 = " & CorrigeDecimal(lcl_STREQFAB1) & ", MAEPR.STREQFAB2 = " & CorrigeDecimal(lcl_STREQFAB2) & ", MAEPR.PMME = " & CorrigeDecimal(lcl_PMME) & ", MAEPR.FEPMME = '" & lcl_FEPMME.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.VALUNFLEKM = " & CorrigeDecimal(lcl_VALUNFLEKM) & ", MAEPR.ANALIZABLE = " & CInt(lcl_ANALIZABLE).ToString & ", MAEPR.TOLELOTE = " & CorrigeDecimal(lcl_TOLELOTE) & ", MAEPR.PMIFRS = " & CorrigeDecimal(lcl_PMIFRS) & ", MAEPR.FEPMIFRS = '" & lcl_FEPMIFRS.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.KOENPR = @KOENPR, MAEPR.MIKOPR = @MIKOPR, MAEPR.CONTROLADO = " & CInt(lcl_CONTROLADO).ToString & ", MAEPR.CAMBIOSUJ = " & CInt(lcl_CAMBIOSUJ).ToString & ", MAEPR.PPUL01OC = " & CorrigeDecimal(lcl_PPUL01OC) & ", MAEPR.PPUL02OC = " & CorrigeDecimal(lcl_PPUL02OC) & ", MAEPR.MOULOC = @MOULOC, MAEPR.TIMOULOC = @TIMOULOC, MAEPR.TAULOC = " & CorrigeDecimal(lcl_TAULOC) & ", MAEPR.FEULOC = '" & lcl_FEULOC.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', MAEPR.NOKOPRAMP = @NOKOPRAMP WHERE MAEPR.KOPR = @KOPR", oCon)
+            AgregaParametrosTexto(.UpdateCommand)
 
             Try
                 Guardar = .UpdateCommand.ExecuteNonQuery()
@@ -2170,139 +2219,139 @@ Public Class clsTablaMAEPR
 
         oCon.Close()
 
-        rows = Datos.Select("KOPR = '" & lcl_KOPR & "'")
+        rows = Datos.Select("KOPR = '" & Replace(lcl_KOPR, "'", "''") & "'")
         If Guardar = 0 OrElse rows.Length = 0 Then Return Guardar
 
         rows(0).BeginEdit()
-        rows(0).Item("TIPR") = lcl_TIPR
-        rows(0).Item("KOPR") = lcl_KOPR
-        rows(0).Item("NOKOPR") = lcl_NOKOPR
-        rows(0).Item("KOPRRA") = lcl_KOPRRA
-        rows(0).Item("NOKOPRRA") = lcl_NOKOPRRA
-        rows(0).Item("KOPRTE") = lcl_KOPRTE
-        rows(0).Item("KOGE") = lcl_KOGE
-        rows(0).Item("NMARCA") = lcl_NMARCA
-        rows(0).Item("UD01PR") = lcl_UD01PR
-        rows(0).Item("UD02PR") = lcl_UD02PR
-        rows(0).Item("RLUD") = lcl_RLUD
-        rows(0).Item("POIVPR") = lcl_POIVPR
-        rows(0).Item("NUIMPR") = lcl_NUIMPR
-        rows(0).Item("RGPR") = lcl_RGPR
-        rows(0).Item("STMIPR") = lcl_STMIPR
-        rows(0).Item("STMAPR") = lcl_STMAPR
-        rows(0).Item("MRPR") = lcl_MRPR
-        rows(0).Item("ATPR") = lcl_ATPR
-        rows(0).Item("RUPR") = lcl_RUPR
-        rows(0).Item("STFI1") = lcl_STFI1
-        rows(0).Item("STDV1") = lcl_STDV1
-        rows(0).Item("STOCNV1") = lcl_STOCNV1
-        rows(0).Item("STFI2") = lcl_STFI2
-        rows(0).Item("STDV2") = lcl_STDV2
-        rows(0).Item("STOCNV2") = lcl_STOCNV2
-        rows(0).Item("PPUL01") = lcl_PPUL01
-        rows(0).Item("PPUL02") = lcl_PPUL02
-        rows(0).Item("MOUL") = lcl_MOUL
-        rows(0).Item("TIMOUL") = lcl_TIMOUL
-        rows(0).Item("TAUL") = lcl_TAUL
-        rows(0).Item("FEUL") = lcl_FEUL
-        rows(0).Item("PM") = lcl_PM
-        rows(0).Item("FEPM") = lcl_FEPM
-        rows(0).Item("FMPR") = lcl_FMPR
-        rows(0).Item("PFPR") = lcl_PFPR
-        rows(0).Item("HFPR") = lcl_HFPR
-        rows(0).Item("VALI") = lcl_VALI
-        rows(0).Item("FEVALI") = lcl_FEVALI
-        rows(0).Item("TTREPR") = lcl_TTREPR
-        rows(0).Item("PRRG") = lcl_PRRG
-        rows(0).Item("NIPRRG") = lcl_NIPRRG
-        rows(0).Item("NFPRRG") = lcl_NFPRRG
-        rows(0).Item("PMIN") = lcl_PMIN
-        rows(0).Item("CAMICO") = lcl_CAMICO
-        rows(0).Item("CAMIFA") = lcl_CAMIFA
-        rows(0).Item("LOMIFA") = lcl_LOMIFA
-        rows(0).Item("PLANO") = lcl_PLANO
-        rows(0).Item("STDV1C") = lcl_STDV1C
-        rows(0).Item("STOCNV1C") = lcl_STOCNV1C
-        rows(0).Item("STDV2C") = lcl_STDV2C
-        rows(0).Item("STOCNV2C") = lcl_STOCNV2C
-        rows(0).Item("METRCO") = lcl_METRCO
-        rows(0).Item("DESPNOFAC1") = lcl_DESPNOFAC1
-        rows(0).Item("DESPNOFAC2") = lcl_DESPNOFAC2
-        rows(0).Item("RECENOFAC1") = lcl_RECENOFAC1
-        rows(0).Item("RECENOFAC2") = lcl_RECENOFAC2
-        rows(0).Item("TRATALOTE") = lcl_TRATALOTE
-        rows(0).Item("DIVISIBLE") = lcl_DIVISIBLE
-        rows(0).Item("MUDEFA") = lcl_MUDEFA
-        rows(0).Item("EXENTO") = lcl_EXENTO
-        rows(0).Item("KOMODE") = lcl_KOMODE
-        rows(0).Item("PRDESRES") = lcl_PRDESRES
-        rows(0).Item("LISCOSTO") = lcl_LISCOSTO
-        rows(0).Item("STOCKASEG") = lcl_STOCKASEG
-        rows(0).Item("ESACTFI") = lcl_ESACTFI
-        rows(0).Item("CLALIBPR") = lcl_CLALIBPR
-        rows(0).Item("KOFUPR") = lcl_KOFUPR
-        rows(0).Item("KOPRDIM") = lcl_KOPRDIM
-        rows(0).Item("NODIM1") = lcl_NODIM1
-        rows(0).Item("NODIM2") = lcl_NODIM2
-        rows(0).Item("NODIM3") = lcl_NODIM3
-        rows(0).Item("BLOQUEAPR") = lcl_BLOQUEAPR
-        rows(0).Item("ZONAPR") = lcl_ZONAPR
-        rows(0).Item("CONUBIC") = lcl_CONUBIC
-        rows(0).Item("LTSUBIC") = lcl_LTSUBIC
-        rows(0).Item("PESOUBIC") = lcl_PESOUBIC
-        rows(0).Item("FUNCLOTE") = lcl_FUNCLOTE
-        rows(0).Item("LOMAFA") = lcl_LOMAFA
-        rows(0).Item("COLEGPR") = lcl_COLEGPR
-        rows(0).Item("MORGPR") = lcl_MORGPR
-        rows(0).Item("FECRPR") = lcl_FECRPR
-        rows(0).Item("FEMOPR") = lcl_FEMOPR
-        rows(0).Item("LOTECAJA") = lcl_LOTECAJA
-        rows(0).Item("STTR1") = lcl_STTR1
-        rows(0).Item("STTR2") = lcl_STTR2
-        rows(0).Item("PODEIVPR") = lcl_PODEIVPR
-        rows(0).Item("DIVISIBLE2") = lcl_DIVISIBLE2
-        rows(0).Item("MOVETIQ") = lcl_MOVETIQ
-        rows(0).Item("REPUESTO") = lcl_REPUESTO
-        rows(0).Item("VIDAMEDIA") = lcl_VIDAMEDIA
-        rows(0).Item("TRATVMEDIA") = lcl_TRATVMEDIA
-        rows(0).Item("PRESALCLI1") = lcl_PRESALCLI1
-        rows(0).Item("PRESALCLI2") = lcl_PRESALCLI2
-        rows(0).Item("PRESDEPRO1") = lcl_PRESDEPRO1
-        rows(0).Item("PRESDEPRO2") = lcl_PRESDEPRO2
-        rows(0).Item("CONSALCLI1") = lcl_CONSALCLI1
-        rows(0).Item("CONSALCLI2") = lcl_CONSALCLI2
-        rows(0).Item("CONSDEPRO1") = lcl_CONSDEPRO1
-        rows(0).Item("CONSDEPRO2") = lcl_CONSDEPRO2
-        rows(0).Item("DEVENGNCV1") = lcl_DEVENGNCV1
-        rows(0).Item("DEVENGNCV2") = lcl_DEVENGNCV2
-        rows(0).Item("DEVENGNCC1") = lcl_DEVENGNCC1
-        rows(0).Item("DEVENGNCC2") = lcl_DEVENGNCC2
-        rows(0).Item("DEVSINNCV1") = lcl_DEVSINNCV1
-        rows(0).Item("DEVSINNCV2") = lcl_DEVSINNCV2
-        rows(0).Item("DEVSINNCC1") = lcl_DEVSINNCC1
-        rows(0).Item("DEVSINNCC2") = lcl_DEVSINNCC2
-        rows(0).Item("STENFAB1") = lcl_STENFAB1
-        rows(0).Item("STENFAB2") = lcl_STENFAB2
-        rows(0).Item("STREQFAB1") = lcl_STREQFAB1
-        rows(0).Item("STREQFAB2") = lcl_STREQFAB2
-        rows(0).Item("PMME") = lcl_PMME
-        rows(0).Item("FEPMME") = lcl_FEPMME
-        rows(0).Item("VALUNFLEKM") = lcl_VALUNFLEKM
-        rows(0).Item("ANALIZABLE") = lcl_ANALIZABLE
-        rows(0).Item("TOLELOTE") = lcl_TOLELOTE
-        rows(0).Item("PMIFRS") = lcl_PMIFRS
-        rows(0).Item("FEPMIFRS") = lcl_FEPMIFRS
-        rows(0).Item("KOENPR") = lcl_KOENPR
-        rows(0).Item("MIKOPR") = lcl_MIKOPR
-        rows(0).Item("CONTROLADO") = lcl_CONTROLADO
-        rows(0).Item("CAMBIOSUJ") = lcl_CAMBIOSUJ
-        rows(0).Item("PPUL01OC") = lcl_PPUL01OC
-        rows(0).Item("PPUL02OC") = lcl_PPUL02OC
-        rows(0).Item("MOULOC") = lcl_MOULOC
-        rows(0).Item("TIMOULOC") = lcl_TIMOULOC
-        rows(0).Item("TAULOC") = lcl_TAULOC
-        rows(0).Item("FEULOC") = lcl_FEULOC
-        rows(0).Item("NOKOPRAMP") = lcl_NOKOPRAMP
+        If Datos.Columns.Contains("TIPR") Then rows(0).Item("TIPR") = lcl_TIPR
+        If Datos.Columns.Contains("KOPR") Then rows(0).Item("KOPR") = lcl_KOPR
+        If Datos.Columns.Contains("NOKOPR") Then rows(0).Item("NOKOPR") = lcl_NOKOPR
+        If Datos.Columns.Contains("KOPRRA") Then rows(0).Item("KOPRRA") = lcl_KOPRRA
+        If Datos.Columns.Contains("NOKOPRRA") Then rows(0).Item("NOKOPRRA") = lcl_NOKOPRRA
+        If Datos.Columns.Contains("KOPRTE") Then rows(0).Item("KOPRTE") = lcl_KOPRTE
+        If Datos.Columns.Contains("KOGE") Then rows(0).Item("KOGE") = lcl_KOGE
+        If Datos.Columns.Contains("NMARCA") Then rows(0).Item("NMARCA") = lcl_NMARCA
+        If Datos.Columns.Contains("UD01PR") Then rows(0).Item("UD01PR") = lcl_UD01PR
+        If Datos.Columns.Contains("UD02PR") Then rows(0).Item("UD02PR") = lcl_UD02PR
+        If Datos.Columns.Contains("RLUD") Then rows(0).Item("RLUD") = lcl_RLUD
+        If Datos.Columns.Contains("POIVPR") Then rows(0).Item("POIVPR") = lcl_POIVPR
+        If Datos.Columns.Contains("NUIMPR") Then rows(0).Item("NUIMPR") = lcl_NUIMPR
+        If Datos.Columns.Contains("RGPR") Then rows(0).Item("RGPR") = lcl_RGPR
+        If Datos.Columns.Contains("STMIPR") Then rows(0).Item("STMIPR") = lcl_STMIPR
+        If Datos.Columns.Contains("STMAPR") Then rows(0).Item("STMAPR") = lcl_STMAPR
+        If Datos.Columns.Contains("MRPR") Then rows(0).Item("MRPR") = lcl_MRPR
+        If Datos.Columns.Contains("ATPR") Then rows(0).Item("ATPR") = lcl_ATPR
+        If Datos.Columns.Contains("RUPR") Then rows(0).Item("RUPR") = lcl_RUPR
+        If Datos.Columns.Contains("STFI1") Then rows(0).Item("STFI1") = lcl_STFI1
+        If Datos.Columns.Contains("STDV1") Then rows(0).Item("STDV1") = lcl_STDV1
+        If Datos.Columns.Contains("STOCNV1") Then rows(0).Item("STOCNV1") = lcl_STOCNV1
+        If Datos.Columns.Contains("STFI2") Then rows(0).Item("STFI2") = lcl_STFI2
+        If Datos.Columns.Contains("STDV2") Then rows(0).Item("STDV2") = lcl_STDV2
+        If Datos.Columns.Contains("STOCNV2") Then rows(0).Item("STOCNV2") = lcl_STOCNV2
+        If Datos.Columns.Contains("PPUL01") Then rows(0).Item("PPUL01") = lcl_PPUL01
+        If Datos.Columns.Contains("PPUL02") Then rows(0).Item("PPUL02") = lcl_PPUL02
+        If Datos.Columns.Contains("MOUL") Then rows(0).Item("MOUL") = lcl_MOUL
+        If Datos.Columns.Contains("TIMOUL") Then rows(0).Item("TIMOUL") = lcl_TIMOUL
+        If Datos.Columns.Contains("TAUL") Then rows(0).Item("TAUL") = lcl_TAUL
+        If Datos.Columns.Contains("FEUL") Then rows(0).Item("FEUL") = lcl_FEUL
+        If Datos.Columns.Contains("PM") Then rows(0).Item("PM") = lcl_PM
+        If Datos.Columns.Contains("FEPM") Then rows(0).Item("FEPM") = lcl_FEPM
+        If Datos.Columns.Contains("FMPR") Then rows(0).Item("FMPR") = lcl_FMPR
+        If Datos.Columns.Contains("PFPR") Then rows(0).Item("PFPR") = lcl_PFPR
+        If Datos.Columns.Contains("HFPR") Then rows(0).Item("HFPR") = lcl_HFPR
+        If Datos.Columns.Contains("VALI") Then rows(0).Item("VALI") = lcl_VALI
+        If Datos.Columns.Contains("FEVALI") Then rows(0).Item("FEVALI") = lcl_FEVALI
+        If Datos.Columns.Contains("TTREPR") Then rows(0).Item("TTREPR") = lcl_TTREPR
+        If Datos.Columns.Contains("PRRG") Then rows(0).Item("PRRG") = lcl_PRRG
+        If Datos.Columns.Contains("NIPRRG") Then rows(0).Item("NIPRRG") = lcl_NIPRRG
+        If Datos.Columns.Contains("NFPRRG") Then rows(0).Item("NFPRRG") = lcl_NFPRRG
+        If Datos.Columns.Contains("PMIN") Then rows(0).Item("PMIN") = lcl_PMIN
+        If Datos.Columns.Contains("CAMICO") Then rows(0).Item("CAMICO") = lcl_CAMICO
+        If Datos.Columns.Contains("CAMIFA") Then rows(0).Item("CAMIFA") = lcl_CAMIFA
+        If Datos.Columns.Contains("LOMIFA") Then rows(0).Item("LOMIFA") = lcl_LOMIFA
+        If Datos.Columns.Contains("PLANO") Then rows(0).Item("PLANO") = lcl_PLANO
+        If Datos.Columns.Contains("STDV1C") Then rows(0).Item("STDV1C") = lcl_STDV1C
+        If Datos.Columns.Contains("STOCNV1C") Then rows(0).Item("STOCNV1C") = lcl_STOCNV1C
+        If Datos.Columns.Contains("STDV2C") Then rows(0).Item("STDV2C") = lcl_STDV2C
+        If Datos.Columns.Contains("STOCNV2C") Then rows(0).Item("STOCNV2C") = lcl_STOCNV2C
+        If Datos.Columns.Contains("METRCO") Then rows(0).Item("METRCO") = lcl_METRCO
+        If Datos.Columns.Contains("DESPNOFAC1") Then rows(0).Item("DESPNOFAC1") = lcl_DESPNOFAC1
+        If Datos.Columns.Contains("DESPNOFAC2") Then rows(0).Item("DESPNOFAC2") = lcl_DESPNOFAC2
+        If Datos.Columns.Contains("RECENOFAC1") Then rows(0).Item("RECENOFAC1") = lcl_RECENOFAC1
+        If Datos.Columns.Contains("RECENOFAC2") Then rows(0).Item("RECENOFAC2") = lcl_RECENOFAC2
+        If Datos.Columns.Contains("TRATALOTE") Then rows(0).Item("TRATALOTE") = lcl_TRATALOTE
+        If Datos.Columns.Contains("DIVISIBLE") Then rows(0).Item("DIVISIBLE") = lcl_DIVISIBLE
+        If Datos.Columns.Contains("MUDEFA") Then rows(0).Item("MUDEFA") = lcl_MUDEFA
+        If Datos.Columns.Contains("EXENTO") Then rows(0).Item("EXENTO") = lcl_EXENTO
+        If Datos.Columns.Contains("KOMODE") Then rows(0).Item("KOMODE") = lcl_KOMODE
+        If Datos.Columns.Contains("PRDESRES") Then rows(0).Item("PRDESRES") = lcl_PRDESRES
+        If Datos.Columns.Contains("LISCOSTO") Then rows(0).Item("LISCOSTO") = lcl_LISCOSTO
+        If Datos.Columns.Contains("STOCKASEG") Then rows(0).Item("STOCKASEG") = lcl_STOCKASEG
+        If Datos.Columns.Contains("ESACTFI") Then rows(0).Item("ESACTFI") = lcl_ESACTFI
+        If Datos.Columns.Contains("CLALIBPR") Then rows(0).Item("CLALIBPR") = lcl_CLALIBPR
+        If Datos.Columns.Contains("KOFUPR") Then rows(0).Item("KOFUPR") = lcl_KOFUPR
+        If Datos.Columns.Contains("KOPRDIM") Then rows(0).Item("KOPRDIM") = lcl_KOPRDIM
+        If Datos.Columns.Contains("NODIM1") Then rows(0).Item("NODIM1") = lcl_NODIM1
+        If Datos.Columns.Contains("NODIM2") Then rows(0).Item("NODIM2") = lcl_NODIM2
+        If Datos.Columns.Contains("NODIM3") Then rows(0).Item("NODIM3") = lcl_NODIM3
+        If Datos.Columns.Contains("BLOQUEAPR") Then rows(0).Item("BLOQUEAPR") = lcl_BLOQUEAPR
+        If Datos.Columns.Contains("ZONAPR") Then rows(0).Item("ZONAPR") = lcl_ZONAPR
+        If Datos.Columns.Contains("CONUBIC") Then rows(0).Item("CONUBIC") = lcl_CONUBIC
+        If Datos.Columns.Contains("LTSUBIC") Then rows(0).Item("LTSUBIC") = lcl_LTSUBIC
+        If Datos.Columns.Contains("PESOUBIC") Then rows(0).Item("PESOUBIC") = lcl_PESOUBIC
+        If Datos.Columns.Contains("FUNCLOTE") Then rows(0).Item("FUNCLOTE") = lcl_FUNCLOTE
+        If Datos.Columns.Contains("LOMAFA") Then rows(0).Item("LOMAFA") = lcl_LOMAFA
+        If Datos.Columns.Contains("COLEGPR") Then rows(0).Item("COLEGPR") = lcl_COLEGPR
+        If Datos.Columns.Contains("MORGPR") Then rows(0).Item("MORGPR") = lcl_MORGPR
+        If Datos.Columns.Contains("FECRPR") Then rows(0).Item("FECRPR") = lcl_FECRPR
+        If Datos.Columns.Contains("FEMOPR") Then rows(0).Item("FEMOPR") = lcl_FEMOPR
+        If Datos.Columns.Contains("LOTECAJA") Then rows(0).Item("LOTECAJA") = lcl_LOTECAJA
+        If Datos.Columns.Contains("STTR1") Then rows(0).Item("STTR1") = lcl_STTR1
+        If Datos.Columns.Contains("STTR2") Then rows(0).Item("STTR2") = lcl_STTR2
+        If Datos.Columns.Contains("PODEIVPR") Then rows(0).Item("PODEIVPR") = lcl_PODEIVPR
+        If Datos.Columns.Contains("DIVISIBLE2") Then rows(0).Item("DIVISIBLE2") = lcl_DIVISIBLE2
+        If Datos.Columns.Contains("MOVETIQ") Then rows(0).Item("MOVETIQ") = lcl_MOVETIQ
+        If Datos.Columns.Contains("REPUESTO") Then rows(0).Item("REPUESTO") = lcl_REPUESTO
+        If Datos.Columns.Contains("VIDAMEDIA") Then rows(0).Item("VIDAMEDIA") = lcl_VIDAMEDIA
+        If Datos.Columns.Contains("TRATVMEDIA") Then rows(0).Item("TRATVMEDIA") = lcl_TRATVMEDIA
+        If Datos.Columns.Contains("PRESALCLI1") Then rows(0).Item("PRESALCLI1") = lcl_PRESALCLI1
+        If Datos.Columns.Contains("PRESALCLI2") Then rows(0).Item("PRESALCLI2") = lcl_PRESALCLI2
+        If Datos.Columns.Contains("PRESDEPRO1") Then rows(0).Item("PRESDEPRO1") = lcl_PRESDEPRO1
+        If Datos.Columns.Contains("PRESDEPRO2") Then rows(0).Item("PRESDEPRO2") = lcl_PRESDEPRO2
+        If Datos.Columns.Contains("CONSALCLI1") Then rows(0).Item("CONSALCLI1") = lcl_CONSALCLI1
+        If Datos.Columns.Contains("CONSALCLI2") Then rows(0).Item("CONSALCLI2") = lcl_CONSALCLI2
+        If Datos.Columns.Contains("CONSDEPRO1") Then rows(0).Item("CONSDEPRO1") = lcl_CONSDEPRO1
+        If Datos.Columns.Contains("CONSDEPRO2") Then rows(0).Item("CONSDEPRO2") = lcl_CONSDEPRO2
+        If Datos.Columns.Contains("DEVENGNCV1") Then rows(0).Item("DEVENGNCV1") = lcl_DEVENGNCV1
+        If Datos.Columns.Contains("DEVENGNCV2") Then rows(0).Item("DEVENGNCV2") = lcl_DEVENGNCV2
+        If Datos.Columns.Contains("DEVENGNCC1") Then rows(0).Item("DEVENGNCC1") = lcl_DEVENGNCC1
+        If Datos.Columns.Contains("DEVENGNCC2") Then rows(0).Item("DEVENGNCC2") = lcl_DEVENGNCC2
+        If Datos.Columns.Contains("DEVSINNCV1") Then rows(0).Item("DEVSINNCV1") = lcl_DEVSINNCV1
+        If Datos.Columns.Contains("DEVSINNCV2") Then rows(0).Item("DEVSINNCV2") = lcl_DEVSINNCV2
+        If Datos.Columns.Contains("DEVSINNCC1") Then rows(0).Item("DEVSINNCC1") = lcl_DEVSINNCC1
+        If Datos.Columns.Contains("DEVSINNCC2") Then rows(0).Item("DEVSINNCC2") = lcl_DEVSINNCC2
+        If Datos.Columns.Contains("STENFAB1") Then rows(0).Item("STENFAB1") = lcl_STENFAB1
+        If Datos.Columns.Contains("STENFAB2") Then rows(0).Item("STENFAB2") = lcl_STENFAB2
+        If Datos.Columns.Contains("STREQFAB1") Then rows(0).Item("STREQFAB1") = lcl_STREQFAB1
+        If Datos.Columns.Contains("STREQFAB2") Then rows(0).Item("STREQFAB2") = lcl_STREQFAB2
+        If Datos.Columns.Contains("PMME") Then rows(0).Item("PMME") = lcl_PMME
+        If Datos.Columns.Contains("FEPMME") Then rows(0).Item("FEPMME") = lcl_FEPMME
+        If Datos.Columns.Contains("VALUNFLEKM") Then rows(0).Item("VALUNFLEKM") = lcl_VALUNFLEKM
+        If Datos.Columns.Contains("ANALIZABLE") Then rows(0).Item("ANALIZABLE") = lcl_ANALIZABLE
+        If Datos.Columns.Contains("TOLELOTE") Then rows(0).Item("TOLELOTE") = lcl_TOLELOTE
+        If Datos.Columns.Contains("PMIFRS") Then rows(0).Item("PMIFRS") = lcl_PMIFRS
+        If Datos.Columns.Contains("FEPMIFRS") Then rows(0).Item("FEPMIFRS") = lcl_FEPMIFRS
+        If Datos.Columns.Contains("KOENPR") Then rows(0).Item("KOENPR") = lcl_KOENPR
+        If Datos.Columns.Contains("MIKOPR") Then rows(0).Item("MIKOPR") = lcl_MIKOPR
+        If Datos.Columns.Contains("CONTROLADO") Then rows(0).Item("CONTROLADO") = lcl_CONTROLADO
+        If Datos.Columns.Contains("CAMBIOSUJ") Then rows(0).Item("CAMBIOSUJ") = lcl_CAMBIOSUJ
+        If Datos.Columns.Contains("PPUL01OC") Then rows(0).Item("PPUL01OC") = lcl_PPUL01OC
+        If Datos.Columns.Contains("PPUL02OC") Then rows(0).Item("PPUL02OC") = lcl_PPUL02OC
+        If Datos.Columns.Contains("MOULOC") Then rows(0).Item("MOULOC") = lcl_MOULOC
+        If Datos.Columns.Contains("TIMOULOC") Then rows(0).Item("TIMOULOC") = lcl_TIMOULOC
+        If Datos.Columns.Contains("TAULOC") Then rows(0).Item("TAULOC") = lcl_TAULOC
+        If Datos.Columns.Contains("FEULOC") Then rows(0).Item("FEULOC") = lcl_FEULOC
+        If Datos.Columns.Contains("NOKOPRAMP") Then rows(0).Item("NOKOPRAMP") = lcl_NOKOPRAMP
         rows(0).EndEdit()
 
         rows(0).AcceptChanges()
@@ -2325,7 +2374,7 @@ Public Class clsTablaMAEPR
             Eliminar = 0
         End Try
 
-        rows = Datos.Select("KOPR = '" & lcl_KOPR & "'")
+        rows = Datos.Select("KOPR = '" & Replace(lcl_KOPR, "'", "''") & "'")
         If Eliminar > 0 AndAlso rows.Length > 0 Then Datos.Rows.Remove(rows(0))
 
         unAdapter.Dispose()
