@@ -183,10 +183,11 @@ Public Module Translate
 
     Private ReadOnly DayFirst As New Regex("^(\d{1,2})[-/.](\d{1,2})[-/.](\d{4})(?:[ T]+(\d{1,2}):(\d{2})(?::(\d{2})(?:[.,](\d{1,7}))?)?)?$")
     Private ReadOnly YearFirst As New Regex("^(\d{4})[-/.](\d{1,2})[-/.](\d{1,2})(?:[ T]+(\d{1,2}):(\d{2})(?::(\d{2})(?:[.,](\d{1,7}))?)?)?$")
+    Private ReadOnly Compact As New Regex("^(\d{4})(\d{2})(\d{2}) (\d{1,2}):(\d{2}):(\d{2})$")
     Private ReadOnly TimeOnly As New Regex("^(\d{1,2}):(\d{2})(?::(\d{2})(?:[.,](\d{1,7}))?)?$")
 
     ''' <summary>Reads the date texts SQL Server takes under language Español: 15-12-2026,
-    ''' 15-12-2026 14:05:00, 2026-12-15, 2026-12-15 14:05:00(.fff), and a time alone (0:00:00) as
+    ''' 15-12-2026 14:05:00, 2026-12-15, 2026-12-15 14:05:00(.fff), 20261215 14:05:00, and a time alone (0:00:00) as
     ''' that time on 1900-01-01.</summary>
     Public Function TryParseDate(ByVal text As String, ByRef value As DateTime) As Boolean
         If text Is Nothing Then Return False
@@ -198,6 +199,7 @@ Public Module Translate
             d = CInt(m.Groups(1).Value) : mo = CInt(m.Groups(2).Value) : y = CInt(m.Groups(3).Value)
         Else
             m = YearFirst.Match(text)
+            If Not m.Success Then m = Compact.Match(text)
             If m.Success Then
                 y = CInt(m.Groups(1).Value) : mo = CInt(m.Groups(2).Value) : d = CInt(m.Groups(3).Value)
             Else
