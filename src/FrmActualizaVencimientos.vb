@@ -224,14 +224,15 @@ Public Class FrmActualizaVencimientos
                             .MergeCells = False
                         End With
 
-                        ' In this branch the amount and instalment checks run only when the F
-                        ' cell's font colour is 255; otherwise the row is just marked "F".
+                        ' As in the credit-note branch, a red row gets its font reset, and the
+                        ' amount and instalment checks run whatever the font colour.
                         If Hoja.Range(Col6 & I.ToString).Font.Color = 255 Then
                             Hoja.Rows(I.ToString & ":" & I.ToString).Select
                             With Planilla_.Selection.Font
                                 .ThemeColor = Microsoft.Office.Interop.Excel.XlThemeColor.xlThemeColorLight1
                                 .TintAndShade = 0
                             End With
+                        End If
 
                             If TablaEDOCLI.Datos.Rows(0).Item("VABRDO") > CDbl(Hoja.Range(Col4 & I.ToString).Value) + Tolerancia Or TablaEDOCLI.Datos.Rows(0).Item("VABRDO") < CDbl(Hoja.Range(Col4 & I.ToString).Value) - Tolerancia Then
                                 If TablaEDOCLI.Datos.Rows(0).Item("NUVEDO") > 1 Then
@@ -282,7 +283,6 @@ Public Class FrmActualizaVencimientos
                                     Hoja.Range(Col4 & I.ToString).Interior.Color = 255
                                 End If
                             End If
-                        End If
                     End If
                 End If
             End If

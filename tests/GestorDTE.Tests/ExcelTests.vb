@@ -159,6 +159,11 @@ Public Class ExcelTests
                                          {New Date(2026, 4, 4), 1002, 250000},
                                          {"", 1001, 119000},
                                          {New Date(2026, 4, 1), 1001, 119000})
+        ' Row 3 is not red: its amount is checked all the same.
+        Using Libro As New XLWorkbook(Archivo)
+            Libro.Worksheet(2).Row(3).Style.Font.FontColor = XLColor.Black
+            Libro.Save()
+        End Using
 
         ActualizaVencimientos(Archivo, "5", False)
 
