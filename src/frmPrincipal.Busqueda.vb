@@ -407,7 +407,7 @@ Partial Public Class frmPrincipal
                     End If
                 Next
         End Select
-        Return sAux.Split(sSeparador)
+        Return sAux.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
     Private Function FiltrarArchivosPorFecha(ByVal sDirectorio As String, ByVal vDesde As Date, ByVal vHasta As Date) As String()
@@ -427,7 +427,7 @@ Partial Public Class frmPrincipal
                 sSeparador = ","
             End If
         Next
-        Return sAux.Split(sSeparador)
+        Return sAux.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
     ''' <summary>
