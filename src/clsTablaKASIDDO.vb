@@ -1688,11 +1688,11 @@ Public Class clsTablaKASIDDO
             ' stay at the same place as its column, so a new column has to go into both lists, in
             ' the same order and with the same quoting. Text goes between apostrophes through
             ' ComillasSql. Numbers with decimals go through CorrigeDecimal, and whole numbers are
-            ' written as they are. The five date columns FEEMLI, FEERLI, FVENLOTE, FCRELOTE and
-            ' FEERLIMODI are in neither list, so the table supplies their values, while the local
-            ' row built below still carries the in-memory dates. Booleans are written as
-            ' CInt(...), which in Visual Basic gives -1 for True and 0 for False.
-            .InsertCommand = New SqlClient.SqlCommand("INSERT INTO KASIDDO (IDMAEDDO,IDMAEEDO,ARCHIRST,IDRST,EMPRESA,TIDO,NUDO,ENDO,SUENDO,ENDOFI,LILG,NULIDO,SULIDO,LUVTLIDO,BOSULIDO,KOFULIDO,NULILG,PRCT,TICT,TIPR,NUSEPR,KOPRCT,UDTRPR,RLUDPR,CAPRCO1,CAPRAD1,CAPREX1,CAPRNC1,UD01PR,CAPRCO2,CAPRAD2,CAPREX2,CAPRNC2,UD02PR,KOLTPR,MOPPPR,TIMOPPPR,TAMOPPPR,PPPRNELT,PPPRNE,PPPRBRLT,PPPRBR,NUDTLI,PODTGLLI,VADTNELI,VADTBRLI,POIVLI,VAIVLI,NUIMLI,POIMGLLI,VAIMLI,VANELI,VABRLI,TIGELI,EMPREPA,TIDOPA,NUDOPA,ENDOPA,NULIDOPA,LLEVADESP,PPPRPM,OPERACION,CODMAQ,ESLIDO,PPPRNERE1,PPPRNERE2,ESFALI,CAFACO,CAFAAD,CAFAEX,CMLIDO,NULOTE,ARPROD,NULIPROD,NUCOCO,NULICO,PERIODO,SUBLOTE,NOKOPR,ALTERNAT,PRENDIDO,OBSERVA,KOFUAULIDO,KOOPLIDO,MGLTPR,PPOPPR,TIPOMG,ESPRODLI,CAPRODCO,CAPRODAD,CAPRODEX,CAPRODRE,TASADORIG,CUOGASDIF,SEMILLA,PROYECTO,POTENCIA,HUMEDAD,IDTABITPRE,IDODDGDV,LINCONDESP,PODEIVLI,VADEIVLI,PRIIDETIQ,KOLORESCA,KOENVASE,PPPRPMSUC,PPPRPMIFRS,COSTOTRIB,COSTOIFRS,SUENDOFI,COMISION,FLUVTCALZA)" & _
+            ' written as they are. FEEMLI, FEERLI and FEERLIMODI go in as 'yyyyMMdd HH:mm:ss'. The
+            ' lot dates FVENLOTE and FCRELOTE are in neither list, so the table supplies their
+            ' values, while the local row built below still carries the in-memory dates. Booleans
+            ' are written as CInt(...), which in Visual Basic gives -1 for True and 0 for False.
+            .InsertCommand = New SqlClient.SqlCommand("INSERT INTO KASIDDO (IDMAEDDO,IDMAEEDO,ARCHIRST,IDRST,EMPRESA,TIDO,NUDO,ENDO,SUENDO,ENDOFI,LILG,NULIDO,SULIDO,LUVTLIDO,BOSULIDO,KOFULIDO,NULILG,PRCT,TICT,TIPR,NUSEPR,KOPRCT,UDTRPR,RLUDPR,CAPRCO1,CAPRAD1,CAPREX1,CAPRNC1,UD01PR,CAPRCO2,CAPRAD2,CAPREX2,CAPRNC2,UD02PR,KOLTPR,MOPPPR,TIMOPPPR,TAMOPPPR,PPPRNELT,PPPRNE,PPPRBRLT,PPPRBR,NUDTLI,PODTGLLI,VADTNELI,VADTBRLI,POIVLI,VAIVLI,NUIMLI,POIMGLLI,VAIMLI,VANELI,VABRLI,TIGELI,EMPREPA,TIDOPA,NUDOPA,ENDOPA,NULIDOPA,LLEVADESP,FEEMLI,FEERLI,PPPRPM,OPERACION,CODMAQ,ESLIDO,PPPRNERE1,PPPRNERE2,ESFALI,CAFACO,CAFAAD,CAFAEX,CMLIDO,NULOTE,ARPROD,NULIPROD,NUCOCO,NULICO,PERIODO,SUBLOTE,NOKOPR,ALTERNAT,PRENDIDO,OBSERVA,KOFUAULIDO,KOOPLIDO,MGLTPR,PPOPPR,TIPOMG,ESPRODLI,CAPRODCO,CAPRODAD,CAPRODEX,CAPRODRE,TASADORIG,CUOGASDIF,SEMILLA,PROYECTO,POTENCIA,HUMEDAD,IDTABITPRE,IDODDGDV,LINCONDESP,PODEIVLI,VADEIVLI,PRIIDETIQ,KOLORESCA,KOENVASE,PPPRPMSUC,PPPRPMIFRS,COSTOTRIB,COSTOIFRS,SUENDOFI,COMISION,FLUVTCALZA,FEERLIMODI)" & _
                                                   "VALUES(" & lcl_IDMAEDDO & "," & _
                                                   lcl_IDMAEEDO & ",'" & _
                                                   ComillasSql(lcl_ARCHIRST) & "'," & _
@@ -1752,7 +1752,9 @@ Public Class clsTablaKASIDDO
                                                   ComillasSql(lcl_NUDOPA) & "','" & _
                                                   ComillasSql(lcl_ENDOPA) & "','" & _
                                                   ComillasSql(lcl_NULIDOPA) & "'," & _
-                                                  CorrigeDecimal(lcl_LLEVADESP) & "," & _
+                                                  CorrigeDecimal(lcl_LLEVADESP) & ",'" & _
+                                                  lcl_FEEMLI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & _
+                                                  lcl_FEERLI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'," & _
                                                   CorrigeDecimal(lcl_PPPRPM) & ",'" & _
                                                   ComillasSql(lcl_OPERACION) & "','" & _
                                                   ComillasSql(lcl_CODMAQ) & "','" & _
@@ -1805,7 +1807,8 @@ Public Class clsTablaKASIDDO
                                                   CorrigeDecimal(lcl_COSTOIFRS) & ",'" & _
                                                   ComillasSql(lcl_SUENDOFI) & "'," & _
                                                   CorrigeDecimal(lcl_COMISION) & ",'" & _
-                                                  ComillasSql(lcl_FLUVTCALZA) & "')", oCon)
+                                                  ComillasSql(lcl_FLUVTCALZA) & "','" & _
+                                                  lcl_FEERLIMODI.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "')", oCon)
         End With
 
         Dim nCant As Integer

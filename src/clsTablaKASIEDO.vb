@@ -150,7 +150,7 @@ Public Class clsTablaKASIEDO
         If Datos.Columns.Contains("TIGEDO") Then lcl_TIGEDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("TIGEDO")), "", Datos.Rows(vIndice).Item("TIGEDO"))
         If Datos.Columns.Contains("SUDO") Then lcl_SUDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("SUDO")), "", Datos.Rows(vIndice).Item("SUDO"))
         If Datos.Columns.Contains("LUVTDO") Then lcl_LUVTDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("LUVTDO")), "", Datos.Rows(vIndice).Item("LUVTDO"))
-        If Datos.Columns.Contains("FEEMDO") Then lcl_FEEMDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("FEEMDO")), "#12:00:00#", Datos.Rows(vIndice).Item("FEEMDO"))
+        If Datos.Columns.Contains("FEEMDO") Then lcl_FEEMDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("FEEMDO")), "#01/01/1900#", Datos.Rows(vIndice).Item("FEEMDO"))
         If Datos.Columns.Contains("KOFUDO") Then lcl_KOFUDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("KOFUDO")), "", Datos.Rows(vIndice).Item("KOFUDO"))
         If Datos.Columns.Contains("ESDO") Then lcl_ESDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("ESDO")), "", Datos.Rows(vIndice).Item("ESDO"))
         If Datos.Columns.Contains("ESPGDO") Then lcl_ESPGDO = IIf(IsDBNull(Datos.Rows(vIndice).Item("ESPGDO")), "", Datos.Rows(vIndice).Item("ESPGDO"))
@@ -1405,21 +1405,20 @@ Public Class clsTablaKASIEDO
 
         oCon.Open()
         With oAdapter
-            ' IDMAEEDO, FEER, LCLV and FECHATRIB are not in this column list, so the insert never
-            ' writes them. The local row built below still receives the in-memory values of all
-            ' four.
+            ' IDMAEEDO is not in this column list, so the insert never writes it. The local row
+            ' built below still receives its in-memory value.
             vSql = "INSERT INTO KASIEDO (" _
                     & "EMPRESA,TIDO,NUDO,ENDO,SUENDO,ENDOFI,TIGEDO,SUDO,LUVTDO,FEEMDO,KOFUDO,ESDO,ESPGDO,CAPRCO,CAPRAD,CAPREX,CAPRNC," _
                     & "MEARDO,MODO,TIMODO,TAMODO,NUCTAP,VACTDTNEDO,VACTDTBRDO,NUIVDO,POIVDO,VAIVDO,NUIMDO,VAIMDO,VANEDO,VABRDO,POPIDO,VAPIDO,FE01VEDO," _
-                    & "FEULVEDO,NUVEDO,VAABDO,MARCA,NUTRANSMI,NUCOCO,KOTU,LIBRO,ESFADO,KOTRPCVH,NULICO,PERIODO,NUDONODEFI,TRANSMASI,POIVARET,VAIVARET," _
-                    & "RESUMEN,LAHORA,KOFUAUDO,KOOPDO,ESPRODDO,DESPACHO,HORAGRAB,RUTCONTACT,SUBTIDO,TIDOELEC,ESDOIMP,CUOGASDIF,BODESTI,PROYECTO,NUMOPERVEN," _
+                    & "FEULVEDO,NUVEDO,VAABDO,MARCA,FEER,NUTRANSMI,NUCOCO,KOTU,LIBRO,LCLV,ESFADO,KOTRPCVH,NULICO,PERIODO,NUDONODEFI,TRANSMASI,POIVARET,VAIVARET," _
+                    & "RESUMEN,LAHORA,KOFUAUDO,KOOPDO,ESPRODDO,DESPACHO,HORAGRAB,RUTCONTACT,SUBTIDO,TIDOELEC,ESDOIMP,CUOGASDIF,BODESTI,PROYECTO,FECHATRIB,NUMOPERVEN," _
                     & "BLOQUEAPAG,VALORRET,FLIQUIFCV,VADEIVDO,KOCANAL,KOCRYPT,LEYZONA,KOSIFIC,LISACTIVA,KOFUAUTO,SUENDOFI,VAIVDOZF,ENDOMANDA," _
                     & "FLUVTCALZA,ARCHIXML,IDXML,SERIENUDO,VALORAJU,PODETRAC,DETRACCION,TIPOOPCOM,CREFIYAF,NRODETRAC,IDPDAENCA)" _
                     & "VALUES(" _
                     & "@EMPRESA,@TIDO,@NUDO,@ENDO,@SUENDO,@ENDOFI,@TIGEDO,@SUDO,@LUVTDO,@FEEMDO,@KOFUDO,@ESDO,@ESPGDO,@CAPRCO,@CAPRAD,@CAPREX,@CAPRNC," _
                     & "@MEARDO,@MODO,@TIMODO,@TAMODO,@NUCTAP,@VACTDTNEDO,@VACTDTBRDO,@NUIVDO,@POIVDO,@VAIVDO,@NUIMDO,@VAIMDO,@VANEDO,@VABRDO,@POPIDO,@VAPIDO,@FE01VEDO," _
-                    & "@FEULVEDO,@NUVEDO,@VAABDO,@MARCA,@NUTRANSMI,@NUCOCO,@KOTU,@LIBRO,@ESFADO,@KOTRPCVH,@NULICO,@PERIODO,@NUDONODEFI,@TRANSMASI,@POIVARET,@VAIVARET," _
-                    & "@RESUMEN,@LAHORA,@KOFUAUDO,@KOOPDO,@ESPRODDO,@DESPACHO,@HORAGRAB,@RUTCONTACT,@SUBTIDO,@TIDOELEC,@ESDOIMP,@CUOGASDIF,@BODESTI,@PROYECTO,@NUMOPERVEN," _
+                    & "@FEULVEDO,@NUVEDO,@VAABDO,@MARCA,@FEER,@NUTRANSMI,@NUCOCO,@KOTU,@LIBRO,@LCLV,@ESFADO,@KOTRPCVH,@NULICO,@PERIODO,@NUDONODEFI,@TRANSMASI,@POIVARET,@VAIVARET," _
+                    & "@RESUMEN,@LAHORA,@KOFUAUDO,@KOOPDO,@ESPRODDO,@DESPACHO,@HORAGRAB,@RUTCONTACT,@SUBTIDO,@TIDOELEC,@ESDOIMP,@CUOGASDIF,@BODESTI,@PROYECTO,@FECHATRIB,@NUMOPERVEN," _
                     & "@BLOQUEAPAG,@VALORRET,@FLIQUIFCV,@VADEIVDO,@KOCANAL,@KOCRYPT,@LEYZONA,@KOSIFIC,@LISACTIVA,@KOFUAUTO,@SUENDOFI,@VAIVDOZF,@ENDOMANDA," _
                     & "@FLUVTCALZA,@ARCHIXML,@IDXML,@SERIENUDO,@VALORAJU,@PODETRAC,@DETRACCION,@TIPOOPCOM,@CREFIYAF,@NRODETRAC,@IDPDAENCA)"
             .InsertCommand = New SqlCommand(vSql, oCon)
@@ -1464,10 +1463,12 @@ Public Class clsTablaKASIEDO
             AgregaParametro(.InsertCommand, "@NUVEDO", lcl_NUVEDO)
             AgregaParametro(.InsertCommand, "@VAABDO", lcl_VAABDO)
             AgregaParametro(.InsertCommand, "@MARCA", lcl_MARCA)
+            AgregaParametro(.InsertCommand, "@FEER", lcl_FEER)
             AgregaParametro(.InsertCommand, "@NUTRANSMI", lcl_NUTRANSMI)
             AgregaParametro(.InsertCommand, "@NUCOCO", lcl_NUCOCO)
             AgregaParametro(.InsertCommand, "@KOTU", lcl_KOTU)
             AgregaParametro(.InsertCommand, "@LIBRO", lcl_LIBRO)
+            AgregaParametro(.InsertCommand, "@LCLV", lcl_LCLV)
             AgregaParametro(.InsertCommand, "@ESFADO", lcl_ESFADO)
             AgregaParametro(.InsertCommand, "@KOTRPCVH", lcl_KOTRPCVH)
             AgregaParametro(.InsertCommand, "@NULICO", lcl_NULICO)
@@ -1492,6 +1493,7 @@ Public Class clsTablaKASIEDO
             AgregaParametro(.InsertCommand, "@CUOGASDIF", lcl_CUOGASDIF)
             AgregaParametro(.InsertCommand, "@BODESTI", lcl_BODESTI)
             AgregaParametro(.InsertCommand, "@PROYECTO", lcl_PROYECTO)
+            AgregaParametro(.InsertCommand, "@FECHATRIB", lcl_FECHATRIB)
             AgregaParametro(.InsertCommand, "@NUMOPERVEN", lcl_NUMOPERVEN)
             AgregaParametro(.InsertCommand, "@BLOQUEAPAG", lcl_BLOQUEAPAG)
             AgregaParametro(.InsertCommand, "@VALORRET", lcl_VALORRET)

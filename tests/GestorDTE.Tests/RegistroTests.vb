@@ -97,7 +97,7 @@ Public Class RegistroTests
         Dim C As DataRow = Cabeceras.Rows(0)
         Assert.Equal({"01", "FCC", "0000001234", "96726970", "77111222", "SN", "JPG", "0000001234"},
                      {C("EMPRESA"), C("TIDO"), C("NUDO"), C("ENDO"), C("ENDOFI"), C("SUDO"), C("KOFUDO"), C("LIBRO")})
-        Assert.Equal({#3/2/2026#, #4/1/2026#, #5/31/2026#}, {C("FEEMDO"), C("FE01VEDO"), C("FEULVEDO")})
+        Assert.Equal({#3/2/2026#, #4/1/2026#, #5/31/2026#, #3/2/2026#, Today}, {C("FEEMDO"), C("FE01VEDO"), C("FEULVEDO"), C("FECHATRIB"), C("FEER")})
         Assert.Equal({257500.0, 48925.0, 306425.0, 3.0}, {C("VANEDO"), C("VAIVDO"), C("VABRDO"), C("NUVEDO")})
         ' The second guide has no ENDOFI, so the invoice's secondary supplier is used; its order is not in
         ' MAEEOC, so it has one due date.
@@ -112,6 +112,7 @@ Public Class RegistroTests
         Dim Lineas As DataTable = Consulta("SELECT * FROM KASIDDO WHERE IDMAEEDO = " & Cabeceras.Rows(0)("IDMAEEDO").ToString & " ORDER BY NULIDO")
         Assert.Equal({"00001/TORN10/FCC/GRC/0000005001/9001", "00002/CLAV05/FCC/GRC/0000005001/9002"},
                      Lineas.Rows.Cast(Of DataRow).Take(2).Select(Function(L) String.Join("/", L("NULIDO"), L("KOPRCT"), L("TIDO"), L("TIDOPA"), L("NUDOPA"), L("IDRST"))))
+        Assert.Equal({#3/2/2026#, Today, Today}, {Lineas.Rows(0)("FEEMLI"), Lineas.Rows(0)("FEERLI"), Lineas.Rows(0)("FEERLIMODI")})
         Dim Comision As DataRow = Lineas.Rows(2)
         Assert.Equal({"00003", "ZCOM", "COMISION VENTA", "SN", "B07", "JPG", 7500.0, 8925.0},
                      {Comision("NULIDO"), Comision("KOPRCT"), Comision("NOKOPR"), Comision("SULIDO"), Comision("BOSULIDO"), Comision("KOFULIDO"), Comision("PPPRNE"), Comision("PPPRBR")})
