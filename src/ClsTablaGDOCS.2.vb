@@ -389,9 +389,10 @@ Public Class ClsTablaGDOCS
 		End Get
 		Set(ByVal value As String)
 			lcl_ProveedorDeDatos = value
-			' Rebuilt from Data Source and Provider only, so any other keywords from an earlier
-			' ConnectionString are dropped.
-			lcl_ConnectionString = (New System.Data.OleDb.OleDbConnectionStringBuilder With {.DataSource = lcl_DireccionDatos, .Provider = lcl_ProveedorDeDatos}).ConnectionString
+			' Rebuilt from Data Source only, so any other keywords from an earlier
+			' ConnectionString are dropped. The provider is only stored, as the SqlConnection does
+			' not accept that key.
+			lcl_ConnectionString = (New System.Data.OleDb.OleDbConnectionStringBuilder With {.DataSource = lcl_DireccionDatos}).ConnectionString
 			oCon.ConnectionString = lcl_ConnectionString
 		End Set
 	End Property
@@ -402,7 +403,7 @@ Public Class ClsTablaGDOCS
 		End Get
 		Set(ByVal value As String)
 			lcl_DireccionDatos = value
-			lcl_ConnectionString = (New System.Data.OleDb.OleDbConnectionStringBuilder With {.DataSource = lcl_DireccionDatos, .Provider = lcl_ProveedorDeDatos}).ConnectionString
+			lcl_ConnectionString = (New System.Data.OleDb.OleDbConnectionStringBuilder With {.DataSource = lcl_DireccionDatos}).ConnectionString
 			oCon.ConnectionString = lcl_ConnectionString
 		End Set
 	End Property

@@ -570,14 +570,16 @@ Public Class clsTablaTABFU
         End Get
         Set(ByVal value As String)
             lcl_ConnectionString = value
-            ' The OLE DB builder is used only to pull out the provider and data source. The full
-            ' string is still handed to the SqlConnection unchanged.
+            ' The OLE DB builder pulls out the provider and data source. The provider is then
+            ' taken out of the string, as the SqlConnection does not accept that key.
             Dim ocsb As New OleDb.OleDbConnectionStringBuilder(value)
             lcl_ProveedorDeDatos = ocsb.Provider
             lcl_DireccionDatos = ocsb.DataSource
+            ocsb.Remove("Provider")
+            lcl_ConnectionString = ocsb.ConnectionString
 
             '' Siempre actualizar la conexión
-            oCon.ConnectionString = value
+            oCon.ConnectionString = lcl_ConnectionString
         End Set
     End Property
 
@@ -593,10 +595,10 @@ Public Class clsTablaTABFU
         End Get
         Set(ByVal value As String)
             lcl_ProveedorDeDatos = value
-            ' Builds a new string holding only the data source. The provider just stored and any
-            ' other settings from an earlier ConnectionString are not carried over.
-            Dim sq As New SqlClient.SqlConnectionStringBuilder
-            sq.DataSource = lcl_DireccionDatos
+            ' The string keeps its data source and other settings. The provider is only stored,
+            ' as the SqlConnection does not accept that key.
+            Dim sq As New OleDb.OleDbConnectionStringBuilder(lcl_ConnectionString)
+            sq.Remove("Provider")
             lcl_ConnectionString = sq.ConnectionString
 
             ' Siempre actualizar la conexión
